@@ -1,0 +1,180 @@
+Imports System.Windows
+Imports System.Windows.Controls
+Imports System.Windows.Media
+
+Public Class LabelParpadeante
+
+    Inherits Label
+    Implements IDisposable
+
+
+    Public Property ZColorInicialBoton As Brush = Brushes.White
+
+    Public Property ZColorSegundoDelBoton As Brush = Brushes.Orange
+
+    ''' <summary>
+    ''' Progress captures the synchronization context of the thread that builds the control, so this
+    ''' callback runs on the UI thread and can set Background. Its return value is discarded.
+    ''' </summary>
+    Private ReadOnly informeProgreso As New Progress(Of Boolean)(
+    Function(ByVal ValorSemaforo As Boolean) As Boolean
+
+        Select Case ValorSemaforo
+
+            Case True
+                Me.Background = ZColorInicialBoton
+            Case False
+
+                Me.Background = ZColorSegundoDelBoton
+
+        End Select
+
+
+        Return ValorSemaforo
+
+    End Function)
+
+
+    'Para apagar la alarma disparada  por el Blink
+
+    Dim sourceCancellationToken As New System.Threading.CancellationTokenSource
+    Dim tokenCancellation As Threading.CancellationToken = sourceCancellationToken.Token
+
+
+
+
+    Private Sub ButtonParpadeante_Unloaded(sender As Object, e As RoutedEventArgs) Handles Me.Unloaded
+        ZParpadeoStop()
+        e.Handled = True
+    End Sub
+
+    Public Sub ZParpadeoStop()
+        ' A source that is already cancelled is skipped, so a second stop leaves the disposed
+        ' source alone and only resets the colour.
+        If sourceCancellationToken.IsCancellationRequested = False Then
+
+            If sourceCancellationToken IsNot Nothing Then
+
+                sourceCancellationToken.Cancel()
+
+                ' Disposed here, so blinking again needs ZParpadeoStart to create a new source.
+                sourceCancellationToken.Dispose()
+
+
+            End If
+
+        End If
+
+        Me.Background = ZColorInicialBoton
+
+    End Sub
+
+
+    Private Function DoProcessing(paramProgress As IProgress(Of Boolean), paramTokenCancelacion As System.Threading.CancellationToken) As Boolean
+
+        Dim semaforo As Boolean = False
+        Dim tiempoFinal As DateTime = DateTime.Now.AddMinutes(2)
+
+        Do
+
+            ' A default token never cancels, so the check is skipped for it. Cancellation is only
+            ' seen here, once per tick.
+            If paramTokenCancelacion <> Nothing Then
+
+                If paramTokenCancelacion.IsCancellationRequested Then
+                    'Is a boolean var that tells you if a cancellation 
+                    'has been requested. We can use this value to inform 
+                    'the user that the cancellation has been invoked.
+                    Exit Do
+
+                End If
+
+
+            End If
+            'Frequency Timer        
+            Threading.Thread.Sleep(500)
+
+            'Message we are sending for displaying progress update.
+            'Ahora vemos si se solicitó un reporte de progreso
+            'SI fuera así, lo mandamos y se ejecutaría el informeProgreso.
+            If paramProgress IsNot Nothing Then
+                ' semaforo starts False, so the first report shows Orange by default, then White.
+                ' Two minutes at 500 ms gives about 240 reports.
+                paramProgress.Report(semaforo)
+            End If
+
+
+            semaforo = Not semaforo
+
+        Loop While DateTime.Now < tiempoFinal
+
+
+        Return semaforo
+
+    End Function
+
+
+    Public ReadOnly Property IsDisposed As Boolean
+        Get
+            Return campoDisposedValue
+        End Get
+    End Property
+
+    Dim campoDisposedValue As Boolean  ' To detect redundant calls
+
+    ' IDisposable
+    Protected Overridable Sub Dispose(paramQuienMeLLama As Boolean)
+
+        If Not Me.campoDisposedValue Then
+
+            ' Set first so any later call does nothing.
+            Me.campoDisposedValue = True
+
+            If paramQuienMeLLama Then
+
+                ' Dispose managed state (managed objects).
+                'Libero Los objetos Manejados
+                If sourceCancellationToken IsNot Nothing Then
+                    sourceCancellationToken.Dispose()
+                End If
+
+                If tokenCancellation <> Nothing Then
+                    tokenCancellation = Nothing
+                End If
+
+            End If
+        End If
+
+    End Sub
+
+    ' This code added by Visual Basic to correctly implement the disposable pattern.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ' Do not change this code.  Put cleanup code in Dispose(disposing As Boolean) above.
+        Dispose(True)
+        GC.SuppressFinalize(Me)
+    End Sub
+
+
+    'Todo lo que está relacionado con el Blink
+    <System.Diagnostics.DebuggerStepThrough()>
+    Async Sub ZParpadeoStart()
+
+        ' A fresh source for each start, so an earlier stop does not end the new run at once.
+        sourceCancellationToken = New System.Threading.CancellationTokenSource()
+
+        'Creamos el token
+        tokenCancellation = sourceCancellationToken.Token
+
+        'Lanzamos Una Tarea Asincrona
+        Await System.Threading.Tasks.Task.Run(Function() Me.DoProcessing(informeProgreso, tokenCancellation))
+        'Cuando Se Cumpla será falso
+        Me.Background = Me.ZColorInicialBoton
+
+    End Sub
+
+
+    Public Sub New()
+
+    End Sub
+
+End Class
