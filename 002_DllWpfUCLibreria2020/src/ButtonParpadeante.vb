@@ -38,7 +38,7 @@ Public Class ButtonParpadeante
     'Para apagar la alarma disparada  por el Blink
 
     Dim sourceCancellationToken As New System.Threading.CancellationTokenSource
-    Dim tokenCancellation As Threading.CancellationToken = sourceCancellationToken.Token
+    Dim tokenCancellation As System.Threading.CancellationToken = sourceCancellationToken.Token
 
 
 

@@ -28,8 +28,8 @@ Partial Public Class UC_BuscaFicherosTask
         TextBoxInformes.Text = percentaje.TiempoRestanteParaAcabarToString
     End Sub)
 
-    Private SourceCancellationToken As New Threading.CancellationTokenSource()
-    Private TokenCancellation As Threading.CancellationToken = SourceCancellationToken.Token
+    Private SourceCancellationToken As New System.Threading.CancellationTokenSource()
+    Private TokenCancellation As System.Threading.CancellationToken = SourceCancellationToken.Token
 
     Private objBuscadorFicheros As Util.Ficheros.Busquedas.BuscarFicherosCqsTask
 
@@ -172,7 +172,7 @@ Partial Public Class UC_BuscaFicherosTask
     End Property
 
     'Es usado para listar en la ventana las ocurrencias encontradas 
-    Public ReadOnly Property ZColeccionObservableFicherosEncontradosFI As ObjectModel.ObservableCollection(Of IO.FileInfo)
+    Public ReadOnly Property ZColeccionObservableFicherosEncontradosFI As ObjectModel.ObservableCollection(Of System.IO.FileInfo)
         Get
             ' Before the first search, each call returns a new empty collection. A binding made at
             ' that point will not see later results.
@@ -184,7 +184,7 @@ Partial Public Class UC_BuscaFicherosTask
         End Get
     End Property
 
-    Public ReadOnly Property ZListaFicherosOfFileInfo As List(Of IO.FileInfo)
+    Public ReadOnly Property ZListaFicherosOfFileInfo As List(Of System.IO.FileInfo)
         Get
             If objBuscadorFicheros Is Nothing Then
                 Return New List(Of IO.FileInfo)
@@ -220,7 +220,7 @@ Partial Public Class UC_BuscaFicherosTask
     End Property
 
     'Es usado para listar en la ventana las ocurrencias encontradas 
-    Public ReadOnly Property ZColeccionObservableDirectoriosEncontradosDI As ObjectModel.ObservableCollection(Of IO.DirectoryInfo)
+    Public ReadOnly Property ZColeccionObservableDirectoriosEncontradosDI As ObjectModel.ObservableCollection(Of System.IO.DirectoryInfo)
         Get
             If objBuscadorFicheros Is Nothing Then
                 Return New ObjectModel.ObservableCollection(Of IO.DirectoryInfo)

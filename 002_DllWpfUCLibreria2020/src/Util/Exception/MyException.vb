@@ -1,4 +1,4 @@
-Namespace Util.Exception
+Namespace Util
 
 
     ''' <summary>

@@ -22,7 +22,7 @@ Namespace Util.Ficheros.Busquedas
         ''' <summary>
         ''' Directorio que se va a recorrer buscando ficheros
         ''' </summary>
-        Public Property DirectorioInicialDeBusquedaDI As IO.DirectoryInfo
+        Public Property DirectorioInicialDeBusquedaDI As System.IO.DirectoryInfo
 
         ''' <summary>
         ''' Objeto que se va a usar para poder buscar los ficheros que pedimos
@@ -44,7 +44,7 @@ Namespace Util.Ficheros.Busquedas
         ''' No va a ser read-only, 
         ''' porque debe de servir de modo visual para obtener resultados,
         ''' </remarks>
-        Public ReadOnly Property ColeccionFicherosObservableFI As ObservableCollection(Of IO.FileInfo)
+        Public ReadOnly Property ColeccionFicherosObservableFI As ObservableCollection(Of System.IO.FileInfo)
             Get
                 ' This returns the live collection, not a copy. After Dispose the field is
                 ' Nothing.
@@ -62,7 +62,7 @@ Namespace Util.Ficheros.Busquedas
         ''' + Siempre va a ser proceso
         '''   porque siempre va a estar disponible de forma sincronizada (hay que invocarlo)
         ''' </remarks>
-        Public ReadOnly Property ListaFicherosOfFileInfo As List(Of IO.FileInfo)
+        Public ReadOnly Property ListaFicherosOfFileInfo As List(Of System.IO.FileInfo)
             Get
                 ' Each read builds a new list from the collection's current contents. Changing the
                 ' returned list does not change the collection.
@@ -83,7 +83,7 @@ Namespace Util.Ficheros.Busquedas
         ''' El resultado de esta VARIABLE, es la COLECCION que se va a VISUALIZAR
         ''' SEGÚN el proceso ESTA ORDENADA
         ''' </remarks>
-        Protected campoObservableCollectionFicherosEncontradosFI As New ObservableCollection(Of IO.FileInfo)
+        Protected campoObservableCollectionFicherosEncontradosFI As New ObservableCollection(Of System.IO.FileInfo)
 
         ''' <summary>
         ''' Log que se va a escribir, con las ordenes y los resultados de la aplicación
@@ -138,7 +138,7 @@ Namespace Util.Ficheros.Busquedas
         ''' <param name="paramOpcionesBusqueda">Objeto con los permisos para iniciar la lectura de directorios</param>
         ''' <param name="paramDirectorioInicialDeBusquedaDI">Directorio Inicial De la Búsqueda</param>
         Public Sub New(paramOpcionesBusqueda As OpcionesDeBusquedaVO,
-                       paramDirectorioInicialDeBusquedaDI As IO.DirectoryInfo)
+                       paramDirectorioInicialDeBusquedaDI As System.IO.DirectoryInfo)
 
             ' The parameterless constructor sets every default first. Only the values passed in
             ' are overwritten after it.
@@ -163,7 +163,7 @@ Namespace Util.Ficheros.Busquedas
         ''' Constructor mas sencillo (y más sencillo de usar y preparadisimo para un frontal)
         ''' </summary>
         ''' <param name="paramDirectorioInicialDeBusquedaDI">Directorio a inspeccionar</param>
-        Public Sub New(paramDirectorioInicialDeBusquedaDI As IO.DirectoryInfo)
+        Public Sub New(paramDirectorioInicialDeBusquedaDI As System.IO.DirectoryInfo)
             ' The default search options are used.
             Me.New(New OpcionesDeBusquedaVO, paramDirectorioInicialDeBusquedaDI)
         End Sub
@@ -176,7 +176,7 @@ Namespace Util.Ficheros.Busquedas
         ''' <param name="paramProgress">Progress para el proceso</param>
         ''' <param name="paramTokenCancelacion"></param>
         Public Sub New(ByRef paramOpcionesBusqueda As OpcionesDeBusquedaVO,
-                       paramDirectorioInicialDeBusquedaDI As IO.DirectoryInfo,
+                       paramDirectorioInicialDeBusquedaDI As System.IO.DirectoryInfo,
                        paramProgress As IProgress(Of PorcentajeRealizadoEventArgs),
                        paramTokenCancelacion As CancellationToken)
             ' Progress and the token are the only extras over the two-argument constructor.

@@ -19,7 +19,7 @@ Public Class DirectorioStringValidationRule
 	End Property
 	Public Property OpcionesDeBusqueda As OpcionesDeBusquedaVO
 	Public Property DirectorioQueSeAnalizaString As String
-	Public ReadOnly Property DirectorioQueSeAnalizaDI As IO.DirectoryInfo
+	Public ReadOnly Property DirectorioQueSeAnalizaDI As System.IO.DirectoryInfo
 
 	Sub New()
 		_ResultadoValidacion = New ResultadoValidacionPersonalizada()
@@ -64,7 +64,7 @@ Public Class DirectorioStringValidationRule
 		DirectorioQueSeAnalizaString = paramNombreDirectorioString
 		Return Validate()
 	End Function
-	Public Function Validate(paramNombreDirectorioFileInfo As IO.DirectoryInfo) As ResultadoValidacionPersonalizada
+	Public Function Validate(paramNombreDirectorioFileInfo As System.IO.DirectoryInfo) As ResultadoValidacionPersonalizada
 		' The DirectoryInfo must not be Nothing, because reading FullName on it throws before
 		' validation starts.
 		Return Validate(paramNombreDirectorioFileInfo.FullName)
