@@ -354,7 +354,7 @@ Public Class CargaFicherosDelDirectorioCQSTask
 
 #Region "Implementación Interface ICommand"
 
-    Public Event CanExecuteChanged As EventHandler Implements ICommandSencilla.CanExecuteChanged
+    Public Event CanExecuteChanged As EventHandler
 
     Dim campoCanExecuteAnterior As Boolean = True
     ''' <summary>
@@ -409,7 +409,7 @@ Public Class CargaFicherosDelDirectorioCQSTask
     ''' <summary>
     ''' Runs synchronously on the calling thread.
     ''' </summary>
-    Public Sub ExecuteTrabajo() Implements ICommandSencilla.Execute
+    Public Sub ExecuteTrabajo() Implements ICommandSencilla.ExecuteTrabajo
         Me.Refresh()
     End Sub
 #End Region

@@ -237,7 +237,7 @@ Public Class RenameFicherosSeleccionadosTask
     ''' <summary>
     ''' Evento que se encarga de avisar de los cambios en la posibilidad de Ejecutar el Task
     ''' </summary>
-    Public Event CanExecuteChanged As EventHandler Implements ICommandSencilla.CanExecuteChanged
+    Public Event CanExecuteChanged As EventHandler
 
     ''' <summary>
     ''' Evento que se encarga de avisar de los cambios en la posibilidad de Ejecutar el Task
