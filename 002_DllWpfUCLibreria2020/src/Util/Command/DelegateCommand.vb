@@ -54,8 +54,8 @@ Public Class DelegateCommand
 #End Region
 
 
-    Private _canExecuteAction As Predicate(Of Object) = Nothing
-    Private _executeAction As Action(Of Object) = Nothing
+    Protected _canExecuteAction As Predicate(Of Object) = Nothing
+    Protected _executeAction As Action(Of Object) = Nothing
 
     Public Overloads Function CanExecute(parameter As Object) As Boolean Implements ICommand.CanExecute
         'POR DEFECTO NO TIENE UN CANEXECUTEACTION ASI QUE SE PUEDE LANZAR
@@ -131,6 +131,11 @@ Public Class DelegateCommand
 
 
     Private campoDisposedValue As Boolean = False
+
+    ''' <summary>
+    ''' Para que las clases derivadas detecten las llamadas redundantes a su propio Dispose.
+    ''' </summary>
+    Protected _disposedValue As Boolean
 
     ' IDisposable
     Protected Overridable Sub Dispose(ByVal paramQuienMeLLama As Boolean)

@@ -74,7 +74,7 @@ Namespace Util.IO
         Private Overloads Shared Async Function ExecuteSaveFileAsync(
                     paramNombreFicheroFileInfo As FileInfo,
                     paramTextoQueSeGrabaEnDisco As String,
-                    paramCodificacion As Text.Encoding) As Task
+                    paramCodificacion As Text.Encoding) As System.Threading.Tasks.Task
             '
             ' ('Throw' en algún punto de este código)
             If (Not paramNombreFicheroFileInfo Is Nothing AndAlso
