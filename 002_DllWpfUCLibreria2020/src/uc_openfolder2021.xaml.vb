@@ -344,7 +344,7 @@ Public Class UC_OpenFolder2021
             Dim resultado As MessageBoxResult
 
             'Se compone el error
-            Using errtxtWriter As New IO.StringWriter()
+            Using errtxtWriter As New System.IO.StringWriter()
                 errtxtWriter.WriteLine("ERROR EN: >{0}>{1}>{2}", System.Reflection.MethodBase.GetCurrentMethod().Module.Name, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, System.Reflection.MethodBase.GetCurrentMethod().Name)
                 errtxtWriter.WriteLine(" Fecha (UTC) : {0}", Now.ToUniversalTime())
                 errtxtWriter.WriteLine("DESCRIPCION  : ")
@@ -390,7 +390,7 @@ Public Class UC_OpenFolder2021
     Private Sub AccionMenuArchivoOpen()
         'Se carga un nuevo fichero
 
-        Dim dialogoSeleccionFichero As New DialogoOpenFolderVersion2021()
+        Dim dialogoSeleccionFichero As New WindowOpenFolderDialog()
         ' An empty box leaves the dialog's starting path unchanged.
         If Me.TextBoxDirectorio.Text.Length > 0 Then
             dialogoSeleccionFichero.ZSelectedPath = Me.TextBoxDirectorio.Text

@@ -71,7 +71,7 @@ Public NotInheritable Class WpfLanzarAyudaHerramientaPanelDeControl
             ' Intentamos lanzarlo.
             Try
                 ' Usamos el comando Lanzador LanzarLink
-                Using lanzador As New Util.Command.LanzarLinkProcessStartCommand()
+                Using lanzador As New LanzarLinkProcessStartCqs(f.FullName)
                     ' Lo ejecutamos
                     DirectCast(lanzador, Util.Command.DelegateCommand).Execute(f.FullName)
                     ' Analizamos ahora el resultado de la operacion

@@ -21,7 +21,7 @@ Namespace Util.Lanzar
 ''' <summary>
 ''' Intenta lanzar el navegador web configurado por defecto.
 ''' </summary>
-Public NotInheritable Class WpfLanzarNavegador
+Public NotInheritable Class WpfLanzarUnTextoToNavegador
 
 #Region "CTOR"
 
@@ -45,7 +45,7 @@ Public NotInheritable Class WpfLanzarNavegador
         ' Any failure is thrown as InvalidOperationException with the original as inner exception,
         ' unlike MostarTextoToNavegador, which returns an invalid result.
         Try
-            Using lanzador As New Util.Command.LanzarLinkProcessStartCommand
+            Using lanzador As New LanzarLinkProcessStartCqs("http://www.about.blank")
                 ' Intentamos abrir una pagina web ( no accesible via internet )
                 DirectCast(lanzador, Util.Command.DelegateCommand).Execute("http://www.about.blank")
             End Using
