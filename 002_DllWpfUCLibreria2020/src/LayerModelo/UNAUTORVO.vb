@@ -1,7 +1,7 @@
 Imports System.Text
 Imports System.Xml
 Imports Dll_Wpf_UC_Libreria_2020.LayerModelo.Enumerados
-Imports Dll_Wpf_UC_Libreria_2020.Util.Converter
+Imports Dll_Wpf_UC_Libreria_2020.Util.UtilConverter
 Imports Microsoft.Win32
 
 

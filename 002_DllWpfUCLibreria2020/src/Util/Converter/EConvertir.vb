@@ -1,4 +1,4 @@
-Namespace Util.Converter
+Namespace Util.UtilConverter
 <Flags()>
 Public Enum EConvertir
     None = 0
@@ -9,5 +9,21 @@ Public Enum EConvertir
     SoloCaracteres = 16
     SoloVocalesAcentuadas = 32
     Todo = 64
+    ''' <summary>
+    ''' Todos los caracteres; si a la vez se marca alguno de los cuatro, solo esos.
+    ''' </summary>
+    TODAS = Todo
+    AMPERSAND_AND = SoloAmpersand
+    ANGULITOS = SoloAngulitos
+    COMILLAS_DOBLES = SoloComilasDobles
+    COMILLAS_SENCILLAS = SoloComilasSencillas
+    ''' <summary>
+    ''' Todos los caracteres, dejando como está una entidad que ya trae el texto (no convierte dos veces).
+    ''' </summary>
+    Automatico = 128
+    ''' <summary>
+    ''' Con Automatico, convierte de nuevo también el ampersand de las entidades que ya trae el texto.
+    ''' </summary>
+    NuevoConvert = 256
 End Enum
 End Namespace

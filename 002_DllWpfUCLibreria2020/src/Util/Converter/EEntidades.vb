@@ -1,4 +1,4 @@
-Namespace Util.Converter
+Namespace Util.UtilConverter
 Public Enum EEntidades
     ''' <summary>
     ''' None is 0, the default for an unassigned value.
@@ -6,5 +6,10 @@ Public Enum EEntidades
     None
     Html
     Xml
+    ''' <summary>
+    ''' Código mostrado en una página: solo ampersand y angulitos, como entidades numéricas.
+    ''' </summary>
+    CS
+    NADA = None
 End Enum
 End Namespace

@@ -1,4 +1,4 @@
-Imports Dll_Wpf_UC_Libreria_2020.Util.Converter
+Imports Dll_Wpf_UC_Libreria_2020.Util.UtilConverter
 Imports Dll_Wpf_UC_Libreria_2020.Util.Command
 Imports System.Windows
 
