@@ -4,7 +4,7 @@ Imports System.Windows
 Imports System.Windows.Input
 Imports System.Windows.Controls
 Imports Dll_Wpf_UC_Libreria_2020.LayerModelo
-Imports Dll_Wpf_UC_Libreria_2020.Util.NomFic.ValidationRule
+Imports Dll_Wpf_UC_Libreria_2020.Util.FileDialog
 
 ''' <summary>
 ''' Wraps a MyTextBox with a dialog button, a clear button and a blinking error button. Most

@@ -6,7 +6,7 @@ Imports System.Windows.Controls
 Imports System.Windows.Input
 Imports System.Windows.Media
 Imports Dll_Wpf_UC_Libreria_2020.LayerModelo
-Imports Dll_Wpf_UC_Libreria_2020.Util.NomFic.ValidationRule
+Imports Dll_Wpf_UC_Libreria_2020.Util.FileDialog
 Imports Microsoft.Win32
 
 Public Class Uc_Wpf_OpenFileDialog2020

@@ -72,7 +72,7 @@ Public Class RenameItem
         End If
 
         'Reemplazamos el texto Viejo por el texto Nuevo
-        Dim auxNombreSinExtension = Me.FicheroOriginalViejoNF.GetNombreSinExtension.Replace(paramTextoViejo, paramTextoNuevo)
+        Dim auxNombreSinExtension = Me.FicheroOriginalViejoNF.GetFileNameWithoutExtension.Replace(paramTextoViejo, paramTextoNuevo)
         'Generamos el Nuevo nombre con la misma ruta y la misma extension
         Me.FicheroGeneradoNuevoNF = New NombreDeFichero2020(Me.FicheroOriginalViejoNF.Ruta, auxNombreSinExtension, Me.FicheroOriginalViejoNF.Extension)
 

@@ -43,9 +43,9 @@ Namespace Util.IO
         ''' wrapping FileLoadException, one layer from Result and one from Wait.
         ''' </summary>
         Public Overrides Sub ExecuteTrabajo()
-            Dim miTaskLoad = New Task(Of String)(Function()
+            Dim miTaskLoad = New System.Threading.Tasks.Task(Of String)(Function()
                                                      '
-                                                     Dim taskINTERNO_loadTxtFile As Task(Of String) =
+                                                     Dim taskINTERNO_loadTxtFile As System.Threading.Tasks.Task(Of String) =
                                                                  ExecuteLoadFileAsync(Me.NombreFicheroFileInfo, Me.Codificacion)
                                                      '
                                                      Return taskINTERNO_loadTxtFile.Result
@@ -68,7 +68,7 @@ Namespace Util.IO
         ''' </summary>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Private Shared Async Function ExecuteLoadFileAsync(paramNombreFicheroFileInfo As FileInfo, paramCodificacion As Encoding) As Task(Of String)
+        Private Shared Async Function ExecuteLoadFileAsync(paramNombreFicheroFileInfo As FileInfo, paramCodificacion As Encoding) As System.Threading.Tasks.Task(Of String)
             ' Comprobar que lo que nos llega no tiene errores
             ' Preparamos el flujo de errores
             If Not paramNombreFicheroFileInfo Is Nothing AndAlso

@@ -36,7 +36,7 @@ Namespace Util.IO
         ''' preamble, if it has one, at the start of the file.
         ''' </summary>
         Public Overrides Sub ExecuteTrabajo()
-            Dim miTaskSave = New Task(Sub()
+            Dim miTaskSave = New System.Threading.Tasks.Task(Sub()
                                           ExecuteSaveFileAsync(Me.NombreFicheroFileInfo, Me.TextoQueSeGrabaEnDisco, Me.Codificacion).Wait()
                                       End Sub)
             '

@@ -5,6 +5,128 @@ Imports System.Runtime.Serialization
 Namespace Util.Log
 
     ''' <summary>
+    ''' Log sencillo en un fichero de texto. Al crearlo, si el fichero ya existe se copia con la
+    ''' extensión ".bak" y se empieza uno nuevo; cada entrada queda escrita en el momento.
+    ''' </summary>
+    Public Class LogSencillo2020
+        Implements ILogSencillo2020, IDisposable
+
+        Private Const EXTENSION_POR_DEFECTO As String = "LandavelLog"
+        Private campoEscritor As System.IO.StreamWriter
+        Private campoUltimaEscritura As System.Threading.Tasks.Task = System.Threading.Tasks.Task.CompletedTask
+        Private ReadOnly campoCandado As New Object
+
+        Public Property ZClienteQueEjecutaEsteLog As String Implements ILogSencillo2020.ZClienteQueEjecutaEsteLog
+
+        ''' <summary>
+        ''' Un nombre sin ruta va a la carpeta DatosPrograma junto a esta librería
+        ''' (NombreFicheroGeneradorCqs2021), con la extensión de los logs.
+        ''' </summary>
+        Public Sub New(ByVal paramNombreFichero As String)
+            Me.New(GenerarNombreFichero(paramNombreFichero))
+        End Sub
+
+        Public Sub New(ByVal paramFicheroLog As System.IO.FileInfo)
+            Dim nombreLog As New NomFic.NombreDeFichero2020(paramFicheroLog)
+            Dim nombreBak As NomFic.NombreDeFichero2020 = Nothing
+            Dim copiaRealizada As Boolean = False
+            Try
+                System.IO.Directory.CreateDirectory(paramFicheroLog.DirectoryName)
+                If paramFicheroLog.Exists Then
+                    nombreBak = New NomFic.NombreDeFichero2020(New System.IO.FileInfo(NomFic.UtilExtension.CambiarLaExtension(nombreLog, "bak")))
+                    System.IO.File.Copy(paramFicheroLog.FullName, nombreBak.FullName, True)
+                    copiaRealizada = True
+                End If
+                campoEscritor = New System.IO.StreamWriter(paramFicheroLog.FullName, False, System.Text.Encoding.UTF8) With {.AutoFlush = True}
+            Catch ex As Exception
+                Throw New LogSencillo2020Exception(nombreLog, nombreBak, copiaRealizada, EXTENSION_POR_DEFECTO, campoEscritor, "No se puede crear el fichero del log", ex)
+            End Try
+        End Sub
+
+        Private Shared Function GenerarNombreFichero(ByVal paramNombreFichero As String) As System.IO.FileInfo
+            Using generador As NomFic.NombreFicheroGeneradorCqs2021 = NomFic.NombreFicheroGeneradorCqs2021.Create(paramNombreFichero, EXTENSION_POR_DEFECTO)
+                generador.ExecuteTrabajo()
+                Return generador.NombreFicheroFileInfo
+            End Using
+        End Function
+
+        Private Sub Escribir(ByVal paramTexto As String)
+            SyncLock campoCandado
+                If campoEscritor IsNot Nothing Then campoEscritor.WriteLine(paramTexto)
+            End SyncLock
+        End Sub
+
+        Public Sub WriteEntry(ByVal paramTextoDelEvento As String) Implements ILogSencillo2020.WriteEntry
+            Escribir(paramTextoDelEvento)
+        End Sub
+
+        Public Sub WriteEntry(ByVal paramFormato As String, ByVal ParamArray ParamArgs As Object()) Implements ILogSencillo2020.WriteEntry
+            Escribir(String.Format(System.Globalization.CultureInfo.CurrentCulture, paramFormato, ParamArgs))
+        End Sub
+
+        ''' <summary>
+        ''' La localización es "Clase | Método" del llamador.
+        ''' </summary>
+        Public Sub WriteEntry(ByVal paramEntryType As MyEventLogEntryType, ByVal paramFormato As String, ByVal ParamArray paramArgs As Object()) Implements ILogSencillo2020.WriteEntry
+            Dim llamador As System.Reflection.MethodBase = New StackFrame(1).GetMethod
+            WriteEntry(New LineaLog2020(paramEntryType, $"{llamador.DeclaringType.Name} | {llamador.Name}", String.Format(System.Globalization.CultureInfo.CurrentCulture, paramFormato, paramArgs)))
+        End Sub
+
+        Public Sub WriteEntry(ByVal paramEntryType As MyEventLogEntryType, ByVal paramLocalizacionDelEvento As String, ByVal paramTextoDelEvento As String) Implements ILogSencillo2020.WriteEntry
+            WriteEntry(New LineaLog2020(paramEntryType, paramLocalizacionDelEvento, paramTextoDelEvento))
+        End Sub
+
+        Public Sub WriteEntryAsyncrono(ByVal paramEntryType As MyEventLogEntryType, ByVal paramLocalizacionDelEvento As String, ByVal paramTextoDelEvento As String) Implements ILogSencillo2020.WriteEntryAsyncrono
+            WriteEntryAsyncrono(New LineaLog2020(paramEntryType, paramLocalizacionDelEvento, paramTextoDelEvento))
+        End Sub
+
+        ''' <summary>
+        ''' La localización es el nombre del fichero fuente del llamador, sin extensión.
+        ''' </summary>
+        Public Sub WriteEntryInfo(ByVal paramTextoDelEvento As String, <CallerFilePath()> Optional ByVal paramRutaCompletaClaseLlamadora As String = Nothing) Implements ILogSencillo2020.WriteEntryInfo
+            WriteEntry(MyEventLogEntryType.Information, System.IO.Path.GetFileNameWithoutExtension(paramRutaCompletaClaseLlamadora), paramTextoDelEvento)
+        End Sub
+
+        Public Sub WriteEntryError(ByVal paramTextoDelEvento As String, <CallerFilePath()> Optional ByVal paramRutaCompletaClaseLlamadora As String = Nothing) Implements ILogSencillo2020.WriteEntryError
+            WriteEntry(MyEventLogEntryType.Error, System.IO.Path.GetFileNameWithoutExtension(paramRutaCompletaClaseLlamadora), paramTextoDelEvento)
+        End Sub
+
+        Public Sub WriteEntryWarning(ByVal paramTextoDelEvento As String, <CallerFilePath()> Optional ByVal paramRutaCompletaClaseLlamadora As String = Nothing) Implements ILogSencillo2020.WriteEntryWarning
+            WriteEntry(MyEventLogEntryType.Warning, System.IO.Path.GetFileNameWithoutExtension(paramRutaCompletaClaseLlamadora), paramTextoDelEvento)
+        End Sub
+
+        Public Sub WriteEntry(ByVal paramLineaLog As LineaLog2020) Implements ILogSencillo2020.WriteEntry
+            Escribir(paramLineaLog.ToString)
+        End Sub
+
+        ''' <summary>
+        ''' Las entradas asíncronas se escriben en orden, una tras otra; Close espera a la última.
+        ''' </summary>
+        Public Sub WriteEntryAsyncrono(ByVal paramLineaLog As LineaLog2020) Implements ILogSencillo2020.WriteEntryAsyncrono
+            SyncLock campoCandado
+                campoUltimaEscritura = campoUltimaEscritura.ContinueWith(Sub(t) WriteEntry(paramLineaLog))
+            End SyncLock
+        End Sub
+
+        ''' <summary>
+        ''' Cierra el fichero; las entradas posteriores ya no se escriben.
+        ''' </summary>
+        Public Sub Close() Implements ILogSencillo2020.Close
+            campoUltimaEscritura.Wait()
+            SyncLock campoCandado
+                If campoEscritor IsNot Nothing Then campoEscritor.Dispose()
+                campoEscritor = Nothing
+            End SyncLock
+        End Sub
+
+        Public Sub Dispose() Implements ILogSencillo2020.Dispose, IDisposable.Dispose
+            Close()
+        End Sub
+
+    End Class
+
+
+    ''' <summary>
     ''' Clase para crear las excepciones del Log
     ''' </summary>
     ''' <remarks></remarks>
@@ -49,7 +171,7 @@ Namespace Util.Log
             ' Builds the whole Message text. It is Shared because the constructors call it inside
             ' MyBase.New, before any instance member can be used. Sections are split by "----"
             ' lines and the text ends with "/ Eof".
-            Using Sw As IO.StringWriter = New IO.StringWriter(System.Globalization.CultureInfo.CurrentCulture)
+            Using Sw As System.IO.StringWriter = New System.IO.StringWriter(System.Globalization.CultureInfo.CurrentCulture)
                 Sw.WriteLine("----")
                 ' GetCurrentMethod is this Shared function, so the name printed is always
                 ' LogSencillo2020Exception, even when a derived type is thrown.

@@ -21,7 +21,7 @@ Namespace Util.NomFic
         ''' "/ Eof". Change them together so reports stay comparable.
         ''' </summary>
         Private Shared Function ComponerMensajeERROR(ByVal paramNombreFicheroOriginal As NombreDeFichero2020, ByVal paramMessageDeError As String, ByVal paramExcepcion As Exception) As String
-            Using mensajeNA As New IO.StringWriter(CultureInfo.CurrentCulture) 'Segun la documentación StringWriter usa la culture actual)
+            Using mensajeNA As New System.IO.StringWriter(CultureInfo.CurrentCulture) 'Segun la documentación StringWriter usa la culture actual)
                 mensajeNA.WriteLine("----")
                 ' The declaring type of this method is this exception class, so the header shows
                 ' its class name whichever overload runs.
@@ -119,7 +119,7 @@ Namespace Util.NomFic
         ''' name-without-extension line.
         ''' </summary>
         Private Shared Function ComponerMensajeERROR(ByVal paramNombreFicheroOriginalFileInfo As System.IO.FileInfo, ByVal paramMessageDeError As String, ByVal paramExcepcion As Exception) As String
-            Using mensajeNA As New IO.StringWriter(CultureInfo.CurrentCulture) 'Segun la documentación StringWriter usa la culture actual)
+            Using mensajeNA As New System.IO.StringWriter(CultureInfo.CurrentCulture) 'Segun la documentación StringWriter usa la culture actual)
                 mensajeNA.WriteLine("----")
                 mensajeNA.WriteLine("Error [{0}]", System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.Name)
                 mensajeNA.WriteLine("{0,-16} [{1}]", "Fecha local ", Date.Now.ToString("F", CultureInfo.CurrentCulture))
@@ -203,7 +203,7 @@ Namespace Util.NomFic
         ''' whitespace-only or written as given.
         ''' </summary>
         Private Shared Function ComponerMensajeERROR(ByVal paramNombreFicheroOriginalString As String, ByVal paramMessageDeError As String, ByVal paramExcepcion As Exception) As String
-            Using mensajeNA As New IO.StringWriter(CultureInfo.CurrentCulture) 'Segun la documentación StringWriter usa la culture actual)
+            Using mensajeNA As New System.IO.StringWriter(CultureInfo.CurrentCulture) 'Segun la documentación StringWriter usa la culture actual)
                 mensajeNA.WriteLine("----")
                 mensajeNA.WriteLine("Error [{0}]", System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.Name)
                 mensajeNA.WriteLine("{0,-16} [{1}]", "Fecha local ", Date.Now.ToString("F", CultureInfo.CurrentCulture))

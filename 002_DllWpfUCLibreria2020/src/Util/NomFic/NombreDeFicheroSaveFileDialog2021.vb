@@ -54,7 +54,7 @@ Namespace Util.NomFic
             Catch ex As Exception
 
                 Dim msgError As String
-                Using sw As New IO.StringWriter
+                Using sw As New System.IO.StringWriter
                     sw.Write("ERROR EN:")
                     sw.Write(">{0}", System.Reflection.MethodBase.GetCurrentMethod.Module.Name)
                     sw.Write(">{0}", System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.Name)
