@@ -26,7 +26,7 @@ Namespace Util.Ini
 
         Public Sub New(paramFicheroIni As FileInfo)
             campoIniFileInfo = paramFicheroIni
-            If Not paramFicheroIni.Exists Then Return
+            If Not File.Exists(paramFicheroIni.FullName) Then Return
             Dim seccion As List(Of KeyValuePair(Of String, String)) = Nothing
             For Each linea As String In File.ReadAllLines(paramFicheroIni.FullName, Encoding.UTF8)
                 linea = linea.Trim

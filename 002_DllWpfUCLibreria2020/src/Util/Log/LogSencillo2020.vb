@@ -32,7 +32,7 @@ Namespace Util.Log
             Dim copiaRealizada As Boolean = False
             Try
                 System.IO.Directory.CreateDirectory(paramFicheroLog.DirectoryName)
-                If paramFicheroLog.Exists Then
+                If System.IO.File.Exists(paramFicheroLog.FullName) Then
                     nombreBak = New NomFic.NombreDeFichero2020(New System.IO.FileInfo(NomFic.UtilExtension.CambiarLaExtension(nombreLog, "bak")))
                     System.IO.File.Copy(paramFicheroLog.FullName, nombreBak.FullName, True)
                     copiaRealizada = True
