@@ -36,7 +36,7 @@ Namespace Util.IO
         ''' preamble, if it has one, at the start of the file.
         ''' </summary>
         Public Overrides Sub ExecuteTrabajo()
-            Dim miTaskSave = New Task(Sub()
+            Dim miTaskSave = New System.Threading.Tasks.Task(Sub()
                                           ExecuteSaveFileAsync(Me.NombreFicheroFileInfo, Me.TextoQueSeGrabaEnDisco, Me.Codificacion).Wait()
                                       End Sub)
             '
@@ -74,7 +74,7 @@ Namespace Util.IO
         Private Overloads Shared Async Function ExecuteSaveFileAsync(
                     paramNombreFicheroFileInfo As FileInfo,
                     paramTextoQueSeGrabaEnDisco As String,
-                    paramCodificacion As Text.Encoding) As Task
+                    paramCodificacion As Text.Encoding) As System.Threading.Tasks.Task
             '
             ' ('Throw' en algún punto de este código)
             If (Not paramNombreFicheroFileInfo Is Nothing AndAlso
