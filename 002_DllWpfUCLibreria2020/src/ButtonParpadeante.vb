@@ -85,7 +85,7 @@ Public Class ButtonParpadeante
 
             End If
             'Frequency Timer        
-            Threading.Thread.Sleep(500)
+            System.Threading.Thread.Sleep(500)
 
             'Message we are sending for displaying progress update.
             'Ahora vemos si se solicitó un reporte de progreso

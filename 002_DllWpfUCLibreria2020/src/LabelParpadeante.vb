@@ -92,7 +92,7 @@ Public Class LabelParpadeante
 
             End If
             'Frequency Timer        
-            Threading.Thread.Sleep(500)
+            System.Threading.Thread.Sleep(500)
 
             'Message we are sending for displaying progress update.
             'Ahora vemos si se solicitó un reporte de progreso

@@ -177,7 +177,7 @@ Partial Public Class UC_BuscaFicherosTask
             ' Before the first search, each call returns a new empty collection. A binding made at
             ' that point will not see later results.
             If objBuscadorFicheros Is Nothing Then
-                Return New ObjectModel.ObservableCollection(Of IO.FileInfo)
+                Return New ObjectModel.ObservableCollection(Of System.IO.FileInfo)
             Else
                 Return objBuscadorFicheros.ColeccionFicherosObservableFI
             End If
@@ -187,7 +187,7 @@ Partial Public Class UC_BuscaFicherosTask
     Public ReadOnly Property ZListaFicherosOfFileInfo As List(Of System.IO.FileInfo)
         Get
             If objBuscadorFicheros Is Nothing Then
-                Return New List(Of IO.FileInfo)
+                Return New List(Of System.IO.FileInfo)
             End If
             Return objBuscadorFicheros.ListaFicherosOfFileInfo
         End Get
@@ -207,8 +207,8 @@ Partial Public Class UC_BuscaFicherosTask
                 End If
             End If
 
-            Using writerStr As IO.StringWriter = New IO.StringWriter()
-                For Each unFichero As IO.FileInfo In objBuscadorFicheros.ListaFicherosOfFileInfo
+            Using writerStr As System.IO.StringWriter = New System.IO.StringWriter()
+                For Each unFichero As System.IO.FileInfo In objBuscadorFicheros.ListaFicherosOfFileInfo
                     writerStr.WriteLine(unFichero.FullName)
                 Next
                 writerStr.Flush()
@@ -223,7 +223,7 @@ Partial Public Class UC_BuscaFicherosTask
     Public ReadOnly Property ZColeccionObservableDirectoriosEncontradosDI As ObjectModel.ObservableCollection(Of System.IO.DirectoryInfo)
         Get
             If objBuscadorFicheros Is Nothing Then
-                Return New ObjectModel.ObservableCollection(Of IO.DirectoryInfo)
+                Return New ObjectModel.ObservableCollection(Of System.IO.DirectoryInfo)
             Else
                 Return objBuscadorFicheros.ObjBuscaDirectorios.ColeccionDirectoriosObservableDI
             End If
@@ -251,7 +251,7 @@ Partial Public Class UC_BuscaFicherosTask
         If String.IsNullOrWhiteSpace(ZDirectorioInicialString) Then
             TextBoxInformes.Text = String.Format("¡¡ Problema !! No hay ningún directorio seleccionado")
         Else
-            Using writerLog As IO.StringWriter = New IO.StringWriter()
+            Using writerLog As System.IO.StringWriter = New System.IO.StringWriter()
                 writerLog.WriteLine("Seleccionado el directorio [{0}]", ZDirectorioInicialString)
                 writerLog.WriteLine("Pulsa el botón [Ejecutar] para comenzar el proceso de búsqueda de ficheros")
                 writerLog.WriteLine("Pulsa el botón [Opciones] para seleccionar los criterios de búsqueda de ficheros")
@@ -493,7 +493,7 @@ Partial Public Class UC_BuscaFicherosTask
     Private Async Sub AccionButtonEjecutar()
         ' A CancellationTokenSource cannot be reset once cancelled, so each run gets a fresh
         ' source and token. The searcher receives the token of this run only.
-        SourceCancellationToken = New Threading.CancellationTokenSource()
+        SourceCancellationToken = New System.Threading.CancellationTokenSource()
         TokenCancellation = SourceCancellationToken.Token
         ' The starting text is written before the folder check and is replaced when the folder is
         ' blank.
@@ -503,7 +503,7 @@ Partial Public Class UC_BuscaFicherosTask
             Exit Sub
         End If
 
-        Dim DirectorioInicialDI As New IO.DirectoryInfo(ZDirectorioInicialString)
+        Dim DirectorioInicialDI As New System.IO.DirectoryInfo(ZDirectorioInicialString)
         ' The searcher gets a copy of the options, so edits made through ZOpcionesDeBusqueda or
         ' the dialog during a run do not reach the running search.
         Dim UnObjOpcionesVO As Util.Ficheros.Busquedas.OpcionesDeBusquedaVO = Util.Ficheros.Busquedas.OpcionesDeBusquedaVO.CreateNew()
@@ -515,7 +515,7 @@ Partial Public Class UC_BuscaFicherosTask
 
         ' ExecuteTrabajo runs on a thread-pool thread. The Await resumes on the UI thread, so the
         ' Select below can write to TextBoxInformes directly.
-        Dim ColeccionFicherosEncontrados As ObjectModel.ObservableCollection(Of IO.FileInfo) = Await Task.Run(
+        Dim ColeccionFicherosEncontrados As ObjectModel.ObservableCollection(Of System.IO.FileInfo) = Await System.Threading.Tasks.Task.Run(
             Function()
                 objBuscadorFicheros.ExecuteTrabajo()
                 Return objBuscadorFicheros.ColeccionFicherosObservableFI
@@ -541,7 +541,7 @@ Partial Public Class UC_BuscaFicherosTask
                 TextBoxInformes.Text &= Environment.NewLine
             Case Else
                 Dim MensajeError As String
-                Using writerStr As IO.StringWriter = New IO.StringWriter(CultureInfo.CurrentCulture)
+                Using writerStr As System.IO.StringWriter = New System.IO.StringWriter(CultureInfo.CurrentCulture)
                     writerStr.WriteLine("----")
                     writerStr.WriteLine("ERROR {0} > {1} > {2}", MethodBase.GetCurrentMethod().Module.Name, MethodBase.GetCurrentMethod().DeclaringType.Name, MethodBase.GetCurrentMethod().Name)
                     writerStr.WriteLine("Problema detectado: ")
@@ -574,7 +574,7 @@ Partial Public Class UC_BuscaFicherosTask
             ' The INI name is the module file name without its extension, for example
             ' "Dll_Wpf_UC_Libreria_2020.dll" gives "Dll_Wpf_UC_Libreria_2020". The section is the
             ' class name, so every instance in the same module shares one section.
-            Dim ficheroIni As String = IO.Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
+            Dim ficheroIni As String = System.IO.Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
             Dim Seccion As String = MethodBase.GetCurrentMethod.DeclaringType.Name
             Using objetoIni = New Util.Ini.IniFile(ficheroIni)
                 ObjOpcionesDeBusqueda.PermitirBusquedasRecursivasEnSubdirectorios = objetoIni.GetBoolean(Seccion, "PermitirBusquedasRecursivasEnSubdirectorios", False)
@@ -617,7 +617,7 @@ Partial Public Class UC_BuscaFicherosTask
                 ZMostrarEstadoContraccion = campoEstadoContraccion
             End Using
         Catch ex As Exception
-            Using writerStr As IO.StringWriter = New IO.StringWriter()
+            Using writerStr As System.IO.StringWriter = New System.IO.StringWriter()
                 writerStr.WriteLine("---")
                 writerStr.WriteLine("Ocurrió durante el proceso de Lectura de datos de 'INI' ")
                 writerStr.WriteLine(ex.Message)
@@ -632,7 +632,7 @@ Partial Public Class UC_BuscaFicherosTask
 
     Public Sub GuardarDatosEnIni()
         Try
-            Dim ficheroIni As String = IO.Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
+            Dim ficheroIni As String = System.IO.Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
             Dim Seccion As String = MethodBase.GetCurrentMethod.DeclaringType.Name
             Using objetoIni = New Util.Ini.IniFile(ficheroIni)
                 objetoIni.WriteValue(Seccion, "PermitirBusquedasRecursivasEnSubdirectorios", ObjOpcionesDeBusqueda.PermitirBusquedasRecursivasEnSubdirectorios)
@@ -688,7 +688,7 @@ Partial Public Class UC_BuscaFicherosTask
                 objetoIni.Flush()
             End Using
         Catch ex As Exception
-            Using writerStr As IO.StringWriter = New IO.StringWriter()
+            Using writerStr As System.IO.StringWriter = New System.IO.StringWriter()
                 writerStr.WriteLine("---")
                 writerStr.WriteLine("Ocurrió durante el proceso de escritura de datos de 'INI' ")
                 writerStr.WriteLine(ex.Message)

@@ -169,7 +169,7 @@ Public Class Uc_Wpf_MuchosAutores
                 Dim index As Integer = 0
                 For index = 0 To (Me.UcListBoxDatos.ZCount - 1)
                     ' Every item must be a UnAutorVO, or this throws InvalidCastException.
-                    objVO.Add(DirectCast(Me.UcListBoxDatos.Item(index), UnAutorVO))
+                    objVO.Add(DirectCast(Me.UcListBoxDatos.ZItem(index), UnAutorVO))
                 Next
 
             End If

@@ -103,7 +103,7 @@ Public Class Uc_Wpf_ColeccionUris2020
             If UcListBoxDatos.ZCount() > 0 Then
                 resultado = LayerModelo.UnaUriVO_Coleccion.CreateNew
                 For i As Integer = 0 To UcListBoxDatos.ZCount() - 1
-                    Dim objUnaUriVO As LayerModelo.UnaUriVO = UcListBoxDatos.Item(i)
+                    Dim objUnaUriVO As LayerModelo.UnaUriVO = UcListBoxDatos.ZItem(i)
                     If objUnaUriVO.IsEmpty Then Continue For
                     resultado.Add(objUnaUriVO)
 

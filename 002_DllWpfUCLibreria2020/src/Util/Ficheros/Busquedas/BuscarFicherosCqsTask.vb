@@ -66,9 +66,9 @@ Namespace Util.Ficheros.Busquedas
             Get
                 ' Each read builds a new list from the collection's current contents. Changing the
                 ' returned list does not change the collection.
-                Dim resultado As New List(Of IO.FileInfo)
+                Dim resultado As New List(Of System.IO.FileInfo)
 
-                For Each fi As IO.FileInfo In campoObservableCollectionFicherosEncontradosFI
+                For Each fi As System.IO.FileInfo In campoObservableCollectionFicherosEncontradosFI
                     resultado.Add(fi)
                 Next
 
@@ -110,7 +110,7 @@ Namespace Util.Ficheros.Busquedas
             DirectorioInicialDeBusquedaDI = Nothing
             ObjBuscaDirectorios = Nothing
 
-            campoObservableCollectionFicherosEncontradosFI = New ObservableCollection(Of IO.FileInfo)
+            campoObservableCollectionFicherosEncontradosFI = New ObservableCollection(Of System.IO.FileInfo)
 
             ' - Variables de la tarea
             '   Podemos parametrizar el horizonte de comportamiento de esta tarea 
@@ -249,7 +249,7 @@ Namespace Util.Ficheros.Busquedas
                     TaskStatus = TaskStatus.Faulted
 
                     Dim msgError As String
-                    Using tr As New IO.StringWriter(Globalization.CultureInfo.CurrentCulture)
+                    Using tr As New System.IO.StringWriter(Globalization.CultureInfo.CurrentCulture)
 
                         tr.WriteLine("----")
                         ' The error header names the module, the class and this method, taken by
@@ -363,7 +363,7 @@ Namespace Util.Ficheros.Busquedas
 
                     log.WriteEntry("Obtener la lista de ficheros de la lista de directorios")
 
-                    For Each vrDirectorio As IO.DirectoryInfo In ObjBuscaDirectorios.ColeccionDirectoriosObservableDI
+                    For Each vrDirectorio As System.IO.DirectoryInfo In ObjBuscaDirectorios.ColeccionDirectoriosObservableDI
                         i += 1
 
                         ' 5 - Control de tareas canceladas
@@ -383,7 +383,7 @@ Namespace Util.Ficheros.Busquedas
                             campoPorcentajeTextoInformacion = String.Format("Tratando el directorio [{0,4} de {1,4}] - Con [{2,5}] Ficheros || [{3}] ",
                                                                             i,
                                                                             ObjBuscaDirectorios.ColeccionDirectoriosObservableDI.Count,
-                                                                            IO.Directory.GetFiles(vrDirectorio.FullName).Count,
+                                                                            System.IO.Directory.GetFiles(vrDirectorio.FullName).Count,
                                                                             vrDirectorio.FullName)
                             ProcentajeEvent.ValorParcial = i
                             ProcentajeEvent.Identificador = campoPorcentajeTextoInformacion
@@ -396,7 +396,7 @@ Namespace Util.Ficheros.Busquedas
                         ' Only the files directly inside each accepted directory are listed. Going
                         ' down into subdirectories depends on the list the directory search
                         ' produced.
-                        For Each varFicheros As String In IO.Directory.GetFiles(vrDirectorio.FullName)
+                        For Each varFicheros As String In System.IO.Directory.GetFiles(vrDirectorio.FullName)
                             ' A file is counted as processed before it is validated. The running
                             ' total logged with each file is therefore 1-based across all
                             ' directories: the third file overall is logged as [    3], whichever
@@ -489,7 +489,7 @@ Namespace Util.Ficheros.Busquedas
                 ' already added to the collection stay there.
                 TaskStatus = TaskStatus.Faulted
                 Dim msgError As String
-                Using tr As New IO.StringWriter(Globalization.CultureInfo.CurrentCulture)
+                Using tr As New System.IO.StringWriter(Globalization.CultureInfo.CurrentCulture)
                     tr.WriteLine("----")
                     tr.WriteLine("{0,-16} [{1}]",
                                  "Fecha local ",
@@ -572,7 +572,7 @@ Namespace Util.Ficheros.Busquedas
         Public Function ToInforme() As String
             Dim resultado As String
 
-            Using tr As New IO.StringWriter(Globalization.CultureInfo.CurrentCulture)
+            Using tr As New System.IO.StringWriter(Globalization.CultureInfo.CurrentCulture)
 
                 ' - Version simple
                 tr.WriteLine("----")

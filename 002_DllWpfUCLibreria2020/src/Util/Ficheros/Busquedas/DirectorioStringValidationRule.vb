@@ -40,7 +40,7 @@ Public Class DirectorioStringValidationRule
 													 paramNombreDirectorio As String,
 													 paramTipoProblema As TipoProblemaValidacionE,
 													 paramDescripcionDelProblema As String) As String
-		Using strWriterDatos As New IO.StringWriter
+		Using strWriterDatos As New System.IO.StringWriter
 			' The width of -5 pads "True" to five characters so that True and False headers line
 			' up.
 			strWriterDatos.Write(" ** Ruta IsValid {0,-5} |", Convert.ToString(paramIsValid))
@@ -104,7 +104,7 @@ Public Class DirectorioStringValidationRule
 		End If
 		'-
 		Try
-			Dim oDirectoryInfo = New IO.DirectoryInfo(DirectorioQueSeAnalizaString)
+			Dim oDirectoryInfo = New System.IO.DirectoryInfo(DirectorioQueSeAnalizaString)
 			If Not oDirectoryInfo.Exists Then
 				'- - - - -
 				tipoProblema = TipoProblemaValidacionE.DirectoryNotFoundException
@@ -134,7 +134,7 @@ Public Class DirectorioStringValidationRule
 				End If
 			End If
 			'- - - - -
-			If (oDirectoryInfo.Attributes And IO.FileAttributes.ReadOnly) = IO.FileAttributes.ReadOnly Then
+			If (oDirectoryInfo.Attributes And System.IO.FileAttributes.ReadOnly) = System.IO.FileAttributes.ReadOnly Then
 				'- - - - -
 				tipoProblema = TipoProblemaValidacionE.DirectoryReadOnly
 				If Not OpcionesDeBusqueda.PermitirDirectoriosReadOnly Then
@@ -150,15 +150,15 @@ Public Class DirectorioStringValidationRule
 			Dim directorioOcultoYDeSistema As Boolean = False
 			' Hidden plus System is handled here and sets the flag, so the System-only block below
 			' does not add a second message.
-			If (oDirectoryInfo.Attributes And IO.FileAttributes.Hidden) = IO.FileAttributes.Hidden Then
+			If (oDirectoryInfo.Attributes And System.IO.FileAttributes.Hidden) = System.IO.FileAttributes.Hidden Then
 				'- - - - -
 				tipoProblema = TipoProblemaValidacionE.DirectorySystem
 				'- - - - -
-				If (oDirectoryInfo.Attributes And IO.FileAttributes.System) = IO.FileAttributes.System Then
+				If (oDirectoryInfo.Attributes And System.IO.FileAttributes.System) = System.IO.FileAttributes.System Then
 					' - - - - - -
 					' Es un directorio oculto y de sistema (suelen ser directorios raíz de unidades: C:\, D:\....
 					directorioOcultoYDeSistema = True
-					Dim dic As New IO.DriveInfo(DirectorioQueSeAnalizaString)
+					Dim dic As New System.IO.DriveInfo(DirectorioQueSeAnalizaString)
 					'' Es critero de valor true, siempre que sea True para permitir exploraciones de los directorios raizes de las unidades.
 					If OpcionesDeBusqueda.PermitirDirectoriosRaizDeUnidades AndAlso
 				   	 String.Equals(dic.Name.ToUpper, DirectorioQueSeAnalizaString.ToUpper) Then
@@ -189,12 +189,12 @@ Public Class DirectorioStringValidationRule
 			End If
 			' Reached only for folders that are System but not Hidden.
 			If Not directorioOcultoYDeSistema Then
-				If (oDirectoryInfo.Attributes And IO.FileAttributes.System) = IO.FileAttributes.System Then
+				If (oDirectoryInfo.Attributes And System.IO.FileAttributes.System) = System.IO.FileAttributes.System Then
 					''Los directorios de sistema son ocultos....
 					tipoProblema = TipoProblemaValidacionE.DirectorySystem
 					'' Es critero de valor true, siempre que sea True para permitir exploraciones en los directorios raizes de las unidades. 
 					If OpcionesDeBusqueda.PermitirDirectoriosRaizDeUnidades Then
-						Dim dir As New IO.DriveInfo(DirectorioQueSeAnalizaString)
+						Dim dir As New System.IO.DriveInfo(DirectorioQueSeAnalizaString)
 						If String.Equals(dir.Name.ToUpper, DirectorioQueSeAnalizaString.ToUpper) Then
 							resultado = True
 							mensajeCompuesto = ComponerMensajeParaErrorContent(True, DirectorioQueSeAnalizaString, tipoProblema, "Se permite la exploración de directorio raíz de unidades")
@@ -241,12 +241,12 @@ Public Class DirectorioStringValidationRule
 			tipoProblema = TipoProblemaValidacionE.SecurityException
 			mensajeCompuesto = ComponerMensajeParaErrorContent(resultado, DirectorioQueSeAnalizaString, tipoProblema, "El llamador no dispone del permiso requerido " & aEx.Message)
 			mensajesCompuesto.Add(mensajeCompuesto)
-		Catch aEx As IO.PathTooLongException
+		Catch aEx As System.IO.PathTooLongException
 			resultado = False
 			tipoProblema = TipoProblemaValidacionE.PathTooLongException
 			mensajeCompuesto = ComponerMensajeParaErrorContent(resultado, DirectorioQueSeAnalizaString, tipoProblema, "Ruta demasiado larga " & aEx.Message)
 			mensajesCompuesto.Add(mensajeCompuesto)
-		Catch aEx As IO.IOException
+		Catch aEx As System.IO.IOException
 			resultado = False
 			tipoProblema = TipoProblemaValidacionE.IOException
 			mensajeCompuesto = ComponerMensajeParaErrorContent(resultado, DirectorioQueSeAnalizaString, tipoProblema, "Error no determinado de entrada / salida " & aEx.Message)
@@ -265,7 +265,7 @@ Public Class DirectorioStringValidationRule
 			' Runs on every exit from the Try, including the GoTo, and builds the single result
 			' that is returned.
 			Dim contador = 0
-			Using strWriterDatos As New IO.StringWriter
+			Using strWriterDatos As New System.IO.StringWriter
 				' One message per line, in the order the checks ran, with no line break after the
 				' last one.
 				For Each mensajeStringIteracion In mensajesCompuesto

@@ -264,7 +264,7 @@ Public Class NombreFicheroStringValidationRule
         If lCarpeta.Length > 3 Then
             ' Existe un elemento en la ruta de acceso, debe verificar que existe en el discco.
             Try
-                Dim lDiTmp As System.IO.DirectoryInfo = New IO.DirectoryInfo(lCarpeta)
+                Dim lDiTmp As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(lCarpeta)
                 If Not lDiTmp.Exists Then
                     lIsValid = False
                     lTipoProblema = TipoProblemaValidacionE.DirectoryNotFoundException
