@@ -1,6 +1,7 @@
 Imports System.Windows
 Imports System.Windows.Controls
 Imports Dll_Wpf_UC_Libreria_2020.LayerAccesoDatos
+Imports Dll_Wpf_UC_Libreria_2020.LayerVistas
 Imports Dll_Wpf_UC_Libreria_2020.Util.Lanzar
 
 ''' <summary>
