@@ -8,10 +8,10 @@ Namespace Util.Ficheros.Busquedas
         ''' The key is the enum member's name, so this shares a counter with the string overload
         ''' under that same name.
         ''' </summary>
-        Public Sub ZSumarUno(ByVal paramClave As TipoProblemaValidacionE)
+        Public Overloads Sub ZSumarUno(ByVal paramClave As TipoProblemaValidacionE)
             Me.ZSumarUno(paramClave.ToString)
         End Sub
-        Public Function ZGetValor(ByVal paramClave As TipoProblemaValidacionE) As Integer?
+        Public Overloads Function ZGetValor(ByVal paramClave As TipoProblemaValidacionE) As Integer?
             Return Me.ZGetValor(paramClave.ToString)
         End Function
 
