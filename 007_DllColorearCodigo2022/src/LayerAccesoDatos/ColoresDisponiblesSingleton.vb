@@ -61,7 +61,7 @@ Namespace LayerAccesoDatos
         Public Const ResetColorVbNetTextoNormal As String = "000000"
         Public Const ResetColorVbNetTextoEntreComillas As String = "1971FF"
         Public Const ResetColorVbNetPalabraClave As String = "0000FF"
-        Public Const ResetColorVbNetPalabraClaveDeControl As String = "#800E43"
+        Public Const ResetColorVbNetPalabraClaveDeControl As String = "800E43"
         Public Const ResetColorVbNetPalabraClaveOperador As String = "000000"
         Private Const ResetColorVbNetUnEspacio As String = "FFFFFF"
         Private Const ResetColorVbNetParentesisApertura As String = "000000"

@@ -442,7 +442,7 @@ Namespace LayerModelo
         ''' format is the same one WriteColoreado uses.
         ''' </summary>
         Private Shared Function AuxColorearXml(paramColorTexto As TipoPalabrasE, paramTexto As String) As String
-            Dim colorLocal = GlobalColoresDisponibles
+            Dim colorLocal = GlobalAccesoColores.GlobalColoresDisponibles
             Dim salida As String = String.Format("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(paramColorTexto), paramTexto)
             Return salida
         End Function

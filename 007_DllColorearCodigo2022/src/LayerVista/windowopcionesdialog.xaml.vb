@@ -135,7 +135,7 @@ Public Class WindowOpcionesDialog
                     myIni.WriteValue(objNombreSeccion, CLAVE_HEIGHT, Me.RestoreBounds.Height)
                 End If
                 myIni.WriteValue(objNombreSeccion, CLAVE_TOP_MOST, Me.Topmost)
-                myIni.WriteValue(objNombreSeccion, CLAVE_WINDOW_STATE, Me.WindowState.ToString)
+                myIni.WriteValue(objNombreSeccion, CLAVE_WINDOW_STATE, CInt(Me.WindowState).ToString)
                 myIni.Flush()
             End Using
         Catch ex As System.Exception

@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Reflection
+Imports Dll_Wpf_UC_Libreria_2020
 
 
 Namespace Util.Menus

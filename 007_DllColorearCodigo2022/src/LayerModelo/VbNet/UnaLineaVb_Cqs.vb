@@ -193,7 +193,7 @@ Namespace LayerModelo.VbNet
             Using sw As New StringWriter(CultureInfo.CurrentCulture)
                 '' Inicializador de texto por si tuviera espacios en blanco al principio del código (identación)
                 sw.Write("{0}", String.Empty.PadRight(paramEspaciosEnBlancoDeIdentacion))
-                Dim colorLocal = GlobalColoresDisponibles
+                Dim colorLocal = GlobalAccesoColores.GlobalColoresDisponibles
                 For Each unaPalabra As UnaPalabraInfoVb In paramListaPalabrasDeLaLinea
                     ' Every kind must have a Case. A TipoPalabrasE value not listed here reaches
                     ' Case Else and throws, so a new kind needs a branch here.
