@@ -33,7 +33,7 @@ Public Class ColorearCodigoTests
     Public Sub ColorearVbNet_ComentarioYTextoEntreComillas()
         Dim colores = GlobalAccesoColores.GlobalColoresDisponibles
         Assert.Contains(Span(colores.ColorVbNetComentarioNormal, "' un comentario"), ColorearVb("    ' un comentario"))
-        Assert.Contains(Span(colores.ColorVbNetTextoEntreComillas, ""), ColorearVb("Dim s = ""hola"""))
+        Assert.Contains(Span(colores.ColorVbNetTextoEntreComillas, """hola"""), ColorearVb("Dim s = ""hola"""))
     End Sub
 
     <Fact>
