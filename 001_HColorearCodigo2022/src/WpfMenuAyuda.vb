@@ -1,3 +1,4 @@
+Imports Dll_Wpf_UC_Libreria_2020.LayerVistas
 Imports Dll_Wpf_UC_Libreria_2020.LayerAccesoDatos
 Imports Dll_Wpf_UC_Libreria_2020.Util.Lanzar
 Imports System.IO

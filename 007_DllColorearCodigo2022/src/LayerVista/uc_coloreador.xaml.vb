@@ -315,7 +315,7 @@ Partial Public Class Uc_Coloreador
 
         ' The browser loads the page asynchronously, so this pause gives it one second to read the
         ' file before it is deleted; without it the browser may find no file.
-        Threading.Thread.Sleep(1000)
+        System.Threading.Thread.Sleep(1000)
         aFileInfo.Delete()
         If aDirectorioCreado Then
             ' Only a folder this method created is removed, and Delete(False) removes it only if
