@@ -1,13 +1,12 @@
 Imports System.IO
 
-' En el namespace que importa PropiedadesGlobalesLog.vb
-Namespace Global.Dll_Wpf_UC_Libreria_2020.Util.FileSystem
+Namespace Util.FileSystem
 
     ''' <summary>
     ''' Directorio de trabajo (por ejemplo donde se escriben los Log): un objeto con el path del
     ''' directorio en lugar de una cadena sencilla
     ''' </summary>
-    Friend Class DirectoryDeTrabajo
+    Public Class DirectoryDeTrabajo
 
         Public ReadOnly Property DirectorioDI As DirectoryInfo
 
