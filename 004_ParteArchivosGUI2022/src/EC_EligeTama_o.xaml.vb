@@ -153,8 +153,6 @@ Public Class UC_EligeTamaño
     Private Sub RadioButtonPredefinidosChecked()
         If Me.TextBoxResultado Is Nothing Then Return
         If Me.ComboBoxCapacidades Is Nothing Then Return
-        ' A blank result is left blank when a preset is picked.
-        If String.IsNullOrWhiteSpace(Me.TextBoxResultado.Text) Then Return
 
         Dim seleccionado As TamañoPredefinido = CType(Me.ComboBoxTamañosPredefinidos.SelectedItem, TamañoPredefinido)
         If seleccionado Is Nothing Then Return

@@ -115,8 +115,8 @@ Public Class UC_ProcesoPartir
     Public Sub New()
         InitializeComponent()
         'Establece el estado de los botones
-        'True significa sólo mostrar Cancelar y ocultar el resto
-        ControlBarraBotones.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.SoloCancelar
+        'Aceptar: se puede lanzar el proceso (Aceptar y Terminar)
+        ControlBarraBotones.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Aceptar
 
         ControlInformaProcesoTask.ZSpellCheck = False
         ' Setting IsChecked here fires the Checked handler, so GeneracionRutaDeSalida runs once
@@ -147,7 +147,7 @@ Public Class UC_ProcesoPartir
         ZOnBotonClosePulsado()
         'Establece el estado de los botones
         'Uc_Wpf_TextBoxMultilineaMensajesInformativos TerminarClose_Icon = Esto es ir a cerrado
-        ControlBarraBotones.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Oculatr_IconoClose
+        ControlBarraBotones.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Inicio
         e.Handled = True
     End Sub
 
@@ -275,20 +275,20 @@ Public Class UC_ProcesoPartir
                 ControlInformaProcesoTask.ZWriteEntryInfo(s2)
 
                 'Establece el estado de los botones
-                'True significa sólo mostrar Cancelar y ocultar el resto
-                ControlBarraBotones.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.SoloCancelar
+                'Aceptar: se puede lanzar el proceso (Aceptar y Terminar)
+                ControlBarraBotones.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Aceptar
             Else
                 s2 = Environment.NewLine & s2
                 ControlInformaProcesoTask.ZWriteEntryError(s2)
 
-                'Significa que se tienen que poder mostrar los botones
-                ControlBarraBotones.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Oculatr_IconoClose
+                'Inicio: solo Terminar
+                ControlBarraBotones.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Inicio
             End If
 
         Catch ex As Exception
             ControlInformaProcesoTask.ZWriteEntryError(ex.Message)
-            'Significa que se tienen que poder mostrar los botones
-            ControlBarraBotones.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Oculatr_IconoClose
+            'Inicio: solo Terminar
+            ControlBarraBotones.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Inicio
         End Try
     End Sub
 
@@ -301,7 +301,7 @@ Public Class UC_ProcesoPartir
 
         'Establece el estado de los botones
         'Uc_Wpf_TextBoxMultilineaMensajesInformativos TerminarClose_Icon = Esto es ir a cerrado
-        ControlBarraBotones.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Oculatr_IconoClose
+        ControlBarraBotones.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Inicio
 
     End Sub
 
@@ -311,7 +311,7 @@ Public Class UC_ProcesoPartir
 
     Private Sub AccionProcesoCancelarTask()
         If Not TokenCancelation = Nothing Then
-            TokenCancelation = Nothing
+            SourceCancellationToken.Cancel()
         End If
     End Sub
 
@@ -420,6 +420,8 @@ Public Class UC_ProcesoPartir
             End If
 
             SourceCancellationToken.Dispose()
+            ' Sin proceso en marcha no queda nada que cancelar
+            TokenCancelation = Nothing
 
 
         Catch ex As Exception

@@ -114,7 +114,7 @@ Public Class UC_ProcesoUnir
         InitializeComponent()
         ' Añadir cualquier inicialización después de la llamada a InitializeComponent().
 
-        Me.ControlBarraBotones.ZEstado = Dll_Wpf_UC_Libreria_2020.UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.MostrarBotonCancelar
+        Me.ControlBarraBotones.ZEstado = Dll_Wpf_UC_Libreria_2020.UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Aceptar
         ControlInformaProcesoTask.ZSpellCheck = False
         ' Changing this to True fires Checked, so GeneracionRutaDeSalida already runs inside the
         ' constructor.
@@ -157,7 +157,7 @@ Public Class UC_ProcesoUnir
     ''' <param name="e"></param>
     Private Sub ControlBarraBotones_ZBotonClosePulsado(sender As Object, e As RoutedEventArgs) Handles ControlBarraBotones.ZBotonClosePulsado
         ZOnBotonClosePulsado()
-        ControlBarraBotones.ZEstado = Dll_Wpf_UC_Libreria_2020.UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.MostrarBotonAceptar
+        ControlBarraBotones.ZEstado = Dll_Wpf_UC_Libreria_2020.UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Inicio
         e.Handled = True
     End Sub
 
@@ -265,20 +265,20 @@ Public Class UC_ProcesoUnir
             End Using
 
             ControlInformaProcesoTask.ZClearErrror()
-            ' Valid input leaves the bar in MostrarBotonCancelar, the constructor's state. Invalid
-            ' input or an exception leaves it in MostrarBotonAceptar.
+            ' Valid input leaves the bar in Aceptar, the constructor's state. Invalid
+            ' input or an exception leaves it in Inicio.
             If bRutaCorrectaInput Then
                 ControlInformaProcesoTask.ZWriteEntryInfo(sMensajes)
-                ControlBarraBotones.ZEstado = Dll_Wpf_UC_Libreria_2020.UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.MostrarBotonCancelar
+                ControlBarraBotones.ZEstado = Dll_Wpf_UC_Libreria_2020.UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Aceptar
             Else
                 ' The leading newline starts the error text on a line of its own.
                 sMensajes = Environment.NewLine & sMensajes
                 ControlInformaProcesoTask.ZWriteEntryError(sMensajes)
-                ControlBarraBotones.ZEstado = Dll_Wpf_UC_Libreria_2020.UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.MostrarBotonAceptar
+                ControlBarraBotones.ZEstado = Dll_Wpf_UC_Libreria_2020.UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Inicio
             End If
         Catch ex As Exception
             ControlInformaProcesoTask.ZWriteEntryError(ex.Message)
-            ControlBarraBotones.ZEstado = Dll_Wpf_UC_Libreria_2020.UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.MostrarBotonAceptar
+            ControlBarraBotones.ZEstado = Dll_Wpf_UC_Libreria_2020.UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Inicio
         End Try
 
 
@@ -296,12 +296,12 @@ Public Class UC_ProcesoUnir
         RadioButtonEscribirEnLaCarpetaDelArchivo.IsChecked = True
         CheckBoxCalcularValorHash.IsChecked = False
 
-        Me.ControlBarraBotones.ZEstado = Dll_Wpf_UC_Libreria_2020.UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.MostrarBotonAceptar
+        Me.ControlBarraBotones.ZEstado = Dll_Wpf_UC_Libreria_2020.UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Inicio
     End Sub
 
     Private Sub AccionProcesoCancelarTask()
         If TokenCancelation <> Nothing Then
-            TokenCancelation = Nothing
+            SourceCancellationToken.Cancel()
         End If
 
     End Sub
@@ -415,7 +415,7 @@ Public Class UC_ProcesoUnir
 
 
         '-----------------
-        ControlBarraBotones.ZEstado = Dll_Wpf_UC_Libreria_2020.UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.MostrarBotonCancelar
+        ControlBarraBotones.ZEstado = Dll_Wpf_UC_Libreria_2020.UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Aceptar
         '-----------------
 
     End Sub

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Has no logic of its own; the XAML shows one fixed text block.
+''' Muestra la descripción de la aplicación en el texto de la pestaña Inicio.
 ''' </summary>
 Public Class UcControlInformacion
 
@@ -9,6 +9,7 @@ Public Class UcControlInformacion
         InitializeComponent()
 
         ' Agregue cualquier inicialización después de la llamada a InitializeComponent().
+        TextBlockDescripcion.Text = Util.Menus.TextoDescripcionAplicacion.GetDescripcion()
 
     End Sub
 
