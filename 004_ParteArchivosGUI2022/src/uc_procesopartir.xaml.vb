@@ -102,8 +102,8 @@ Public Class UC_ProcesoPartir
         End Sub)
 
 
-    Private SourceCancellationToken As New Threading.CancellationTokenSource()
-    Private TokenCancelation As Threading.CancellationToken = SourceCancellationToken.Token
+    Private SourceCancellationToken As New System.Threading.CancellationTokenSource()
+    Private TokenCancelation As System.Threading.CancellationToken = SourceCancellationToken.Token
 
 #End Region
 
@@ -325,7 +325,7 @@ Public Class UC_ProcesoPartir
     Private Async Sub AccionProcesoTask()
         Try
             'Nueva instancia del token de cancelación
-            SourceCancellationToken = New Threading.CancellationTokenSource()
+            SourceCancellationToken = New System.Threading.CancellationTokenSource()
             TokenCancelation = SourceCancellationToken.Token
 
             ControlInformaProcesoTask.ZWriteEntryInfo("[Partiendo archivos] Iniciando el proceso....  Espera")

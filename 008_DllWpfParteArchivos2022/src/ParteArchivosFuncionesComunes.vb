@@ -4,6 +4,8 @@ Option Strict On
 Imports System.IO
 Imports System.Security.Cryptography
 
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("Tests")>
+
 ''' <summary>
 ''' Valores y funciones comunes a los procesos de partir y unir archivos.
 ''' Las partes se llaman [Nombre][SeparadorExtension][Extensión][Número con PatronCeros][ExtensionMultipart],
