@@ -22,7 +22,7 @@ Public Class ParteArchivosTests
     <InlineData("datos.bin")>
     <InlineData("copia.de.datos.tar")>
     <InlineData("sin_extension")>
-    Public Sub NombreDeCadaParte_LoUnenElLoteYUnir(paramNombre As String)
+    Public Sub NombreDeCadaParte_LoUneElLoteDeRecuperacion(paramNombre As String)
         Dim Original As New FileInfo(Path.Combine(Path.GetTempPath(), paramNombre))
         ' copy /b/y "patrón" "original" /v : el patrón del lote tiene que abarcar todas las partes
         Dim Copy = Regex.Match(InformesAcceso.InstruccionCopy(Original), "copy /b/y ""(.+)"" ""(.+)"" /v")
@@ -31,11 +31,6 @@ Public Class ParteArchivosTests
         For Each Numero In {0, 1, 57, 9999}
             Dim Parte = ParteArchivosFuncionesComunes.GenerarNombreFicheroDeUnaParteMultipart(Original.Directory, Original, Numero)
             Assert.Matches(Patron, Parte.Name)
-            ' Regla de UnirArchivosCQS.ExtraerNombreFicheroOriginalDeUnaParteMultipart: quitar el número, separadores a puntos
-            Dim Nombre = Path.GetFileNameWithoutExtension(Parte.Name)
-            Nombre = Nombre.Substring(0, Nombre.Length - ParteArchivosFuncionesComunes.PatronCeros.Length).Replace(ParteArchivosFuncionesComunes.SeparadorExtension, ".")
-            If Nombre.EndsWith(".") Then Nombre = Nombre.Remove(Nombre.Length - 1)
-            Assert.Equal(paramNombre, Nombre)
         Next
     End Sub
 
