@@ -185,7 +185,7 @@ Public Class UC_CalculosHashPestañaComprobar
             Select Case ObjDatosParaTask.TaskStatus
                 Case TaskStatus.RanToCompletion
                     AuxiliarMostrarResultadoComparacion(ObjDatosParaTask, TextoHashRecuperado)
-                    ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.CancelarAceptar
+                    ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Aceptar
                 Case TaskStatus.Faulted
                     ' Writing the text box raises TextChanged, which calls ValidarDatosEntrada and
                     ' changes the buttons, so ZEstado must be set after the text.
@@ -361,14 +361,22 @@ Public Class UC_CalculosHashPestañaComprobar
         ValidarDatosEntrada()
         e.Handled = True
     End Sub
+    ''' <summary>
+    ''' El control del fichero con el valor hash sólo está activo mientras se elige ese origen.
+    ''' </summary>
+    Private Sub RadioButtonFicheroHash_CheckedUnchecked(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles RadioButtonFicheroHash.Checked, RadioButtonFicheroHash.Unchecked
+        ControlOpenFileDialogFicheroValorHash.IsEnabled = RadioButtonFicheroHash.IsChecked.Value
+        ValidarDatosEntrada()
+        e.Handled = True
+    End Sub
     Private Sub ControlTextBoxCadenaConValorHash_TextChanged(sender As System.Object, e As System.Windows.Controls.TextChangedEventArgs) Handles ControlTextBoxCadenaConValorHash.TextChanged
         ValidarDatosEntrada()
         e.Handled = True
     End Sub
     ''' <summary>
     ''' The named controls are Nothing until InitializeComponent assigns them, and the guards make
-    ''' an early call return without effect. Valid input puts the buttons in CancelarAceptar, and
-    ''' invalid input puts them in Aceptar.
+    ''' an early call return without effect. Valid input puts the buttons in Aceptar, and invalid
+    ''' input puts them in Inicio (only Terminar).
     ''' </summary>
     Private Sub ValidarDatosEntrada()
         If IsNothing(ControlOpenFileDialog) Then
@@ -407,11 +415,11 @@ Public Class UC_CalculosHashPestañaComprobar
         End If
 
         If auxHayError = False Then
-            ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.CancelarAceptar
+            ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Aceptar
         Else
 
 
-            ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Aceptar
+            ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Inicio
         End If
     End Sub
 

@@ -230,7 +230,7 @@ End Sub)
                             Debugger.Break()
                         End If
 
-                        ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Terminar
+                        ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Aceptar
 
                     Case TaskStatus.Faulted
 
@@ -481,12 +481,12 @@ End Sub)
         If HayErrores = False Then
 
             ' -- Si llego aquí activo el acceso al botón aceptar porque los datos entrada son correctos.
-            ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Terminar
+            ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Aceptar
 
         Else
 
             ' -- Si llego aquí desactivo el acceso al botón aceptar porque los datos entrada son incorrectos.
-            ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Aceptar
+            ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Inicio
 
         End If
 

@@ -32,7 +32,7 @@ Public Class UC_CalculosHashPestañaString
         CheckBoxSaveEnFichero.IsChecked = False
         ProgressBarPorcentajeRealizado.Visibility = System.Windows.Visibility.Collapsed
         TextBoxInformes.Clear()
-        ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Inicializado
+        ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Inicio
     End Sub
 
     'Event que identifica cuando se pulsa el botón cerrar
@@ -367,12 +367,12 @@ Public Class UC_CalculosHashPestañaString
             auxErrorDeEntradaDatos = True
         End If
 
-        ' The button state is Inicializado when any input is missing and Terminado when all are
-        ' present.
+        ' The button state is Inicio (only Terminar) when any input is missing and Aceptar when all
+        ' are present.
         If auxErrorDeEntradaDatos = True Then
-            ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Inicializado
+            ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Inicio
         Else
-            ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Terminado
+            ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Aceptar
         End If
 
     End Sub
@@ -455,7 +455,7 @@ Public Class UC_CalculosHashPestañaString
         ' Terminado state below is never set.
         AuxiliarTaskSaveToFile(CheckBoxSaveEnFichero.IsChecked.Value, ObjDatosDeLaCadenaParaTask)
 
-        ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Terminado
+        ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Aceptar
     End Sub
 
 #End Region

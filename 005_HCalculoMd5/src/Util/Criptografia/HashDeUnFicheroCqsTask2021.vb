@@ -462,7 +462,7 @@ Public Class HashDeUnFicheroCqsTask2021
 #Region "Metodos miembros de la interface de commandos Sencillos"
 
 	'Obsoleta = Not supported (but used by wpf)
-	Public Event CanExecuteChanged As System.EventHandler Implements ICommandSencilla.CanExecuteChanged
+	Public Event CanExecuteChanged As System.EventHandler
 
 	''' <summary>
 	''' Starts True, so the first check that finds the task not executable raises CanExecuteChanged.
@@ -504,7 +504,7 @@ Public Class HashDeUnFicheroCqsTask2021
 
     End Function
 
-    Public Overloads Sub ExecuteTrabajo() Implements ICommandSencilla.execute
+    Public Overloads Sub ExecuteTrabajo() Implements ICommandSencilla.ExecuteTrabajo
         ' Runs synchronously on the calling thread.
         Me.ExecuteCalculoHash()
     End Sub

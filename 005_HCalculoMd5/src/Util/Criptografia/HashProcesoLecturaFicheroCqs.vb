@@ -294,7 +294,7 @@ Namespace Util.Criptografia
 #Region "Miembros de ICommando y del Interface y de PropertyChanged"
 
         ''' <summary>Se lanza cuando cambia el valor que devuelve CanExecute</summary>
-        Public Event CanExecuteChanged As EventHandler Implements Dll_Wpf_UC_Libreria_2020.Util.Interfaces.ICommandSencilla.CanExecuteChanged
+        Public Event CanExecuteChanged As EventHandler
 
         '''<summary>OJO al: Microsoft: La intención de los eventos es permitir que varios objetos z escuchen un evento enumerando sus delegados y controladores de eventos..
         ''' Por tanto no debo llamar a EventoExterno omás de una vez</summary>
