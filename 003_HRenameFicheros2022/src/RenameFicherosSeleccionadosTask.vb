@@ -167,16 +167,16 @@ Public Class RenameFicherosSeleccionadosTask
                         'Suma uno al total de los ficheros renamebles
                         ControlContadores.ZSumarUnoTotalAceptados()
                         'Creamos el mensaje descriptivo de OK
-                        mensaje = MyBase.ComponerMensajeParaErrorContent(paramIsValid:=True, paramNombreDelFicheroFI:=Nothing, paramIdentificacion:=Nothing,
-                                                                        paramNombreDelError:=Nothing,
-                                                            paramTextoConLaDescripcion:=$"[{campoPorcentajeTareaRealizada,5:N0}] Renombrado [{item.FicheroOriginalViejoNF.Name}]  -->  [{item.FicheroGeneradoNuevoNF.Name}]")
+                        mensaje = MyBase.ComponerMensajeParaErrorContent(isOk:=True, informacionFichero:=Nothing, metodoOrigen:=Nothing,
+                                                                        lineaMetodoOigen:=Nothing,
+                                                            mensajeError:=$"[{campoPorcentajeTareaRealizada,5:N0}] Renombrado [{item.FicheroOriginalViejoNF.Name}]  -->  [{item.FicheroGeneradoNuevoNF.Name}]")
                     Else
                         'Suma uno al total de los ficheros no renamebles
                         ControlContadores.ZSumarUnoTotalRechazados()
                         'Creamos el mensaje descriptivo de Error
-                        mensaje = MyBase.ComponerMensajeParaErrorContent(paramIsValid:=True, paramNombreDelFicheroFI:=Nothing, paramIdentificacion:=Nothing,
-                                                                        paramNombreDelError:=Nothing,
-                                                            paramTextoConLaDescripcion:=WorkFileRename.ResultadoValidacion.ErrorContent.ToString)
+                        mensaje = MyBase.ComponerMensajeParaErrorContent(isOk:=True, informacionFichero:=Nothing, metodoOrigen:=Nothing,
+                                                                        lineaMetodoOigen:=Nothing,
+                                                            mensajeError:=WorkFileRename.ResultadoValidacion.ErrorContent.ToString)
                     End If
 
                     'Incrementamos el numero de documentos tratados

@@ -452,7 +452,7 @@ Public Class UC_CalculosHashPestañaString
         AuxiliarTaskCopiarPortapapeles(CheckBoxCopiarPortapapeles.IsChecked.Value, ObjDatosDeLaCadenaParaTask)
 
         ' The file dialog opens after the result is shown and copied. If saving throws, the
-        ' Terminado state below is never set.
+        ' Aceptar state below is never set.
         AuxiliarTaskSaveToFile(CheckBoxSaveEnFichero.IsChecked.Value, ObjDatosDeLaCadenaParaTask)
 
         ControlBotonesAceptarCancelarTerminar.ZEstado = UC_Wpf_BotonesAceptarCancelarTerminar.EstadoE.Aceptar

@@ -20,8 +20,8 @@ Namespace Util.Interfaces
         ''' <summary>
         ''' Una línea para el texto del resultado, con el formato de las líneas del log.
         ''' </summary>
-        Protected Shared Function ComponerMensajeParaErrorContent(ByVal paramIsValid As Boolean, ByVal paramNombreDelFicheroFI As FileInfo, ByVal paramIdentificacion As String, ByVal paramNombreDelError As String, ByVal paramTextoConLaDescripcion As String) As String
-            Return TextoInformativoLog.ComponerMensaje(paramIsValid, paramNombreDelFicheroFI, paramIdentificacion, paramNombreDelError, paramTextoConLaDescripcion)
+        Protected Shared Function ComponerMensajeParaErrorContent(ByVal isOk As Boolean, ByVal informacionFichero As FileInfo, ByVal metodoOrigen As String, ByVal lineaMetodoOigen As String, ByVal mensajeError As String) As String
+            Return TextoInformativoLog.ComponerMensaje(isOk, informacionFichero, metodoOrigen, lineaMetodoOigen, mensajeError)
         End Function
 
     End Class
