@@ -118,6 +118,10 @@ EventManager.RegisterRoutedEvent("ZBotonCancelarPulsado", RoutingStrategy.Bubble
     ''' are generated.
     ''' </summary>
     Private Property BotonValidarNuevosNombresCanEjecute As Boolean = False
+    ''' <summary>
+    ''' Read by BotonCancelarCmd_CanExecute. It is True only while a load or a rename runs.
+    ''' </summary>
+    Private Property BotonCancelarCanEjecute As Boolean = False
 
 
 #End Region
@@ -199,6 +203,7 @@ EventManager.RegisterRoutedEvent("ZBotonCancelarPulsado", RoutingStrategy.Bubble
             ' not cancel this one.
             SourceCancellationToken = New CancellationTokenSource
             TokenCancelacion = SourceCancellationToken.Token
+            BotonCancelarCanEjecute = True
 
             ControlTextBoxInformesDelProceso.ZWriteEntryInfo(" Iniciando el proceso....  Espera")
             ObjCargaFicherosDelDirectorio = New CargaFicherosDelDirectorioCQSTask(directorioDI) With {.Progress = Progress, .TokenCancelacion = TokenCancelacion, .SeEscribeElLog = Me.SeEscribeElLog}
@@ -273,6 +278,8 @@ EventManager.RegisterRoutedEvent("ZBotonCancelarPulsado", RoutingStrategy.Bubble
         Catch ex As Exception
             WpfLanzarNotepad.MostarTextoToNotePad(ex.Message)
             My.Application.WriteEntryError(ex.ToString)
+        Finally
+            BotonCancelarCanEjecute = False
         End Try
     End Sub
 
@@ -668,6 +675,7 @@ EventManager.RegisterRoutedEvent("ZBotonCancelarPulsado", RoutingStrategy.Bubble
         Try
             SourceCancellationToken = New CancellationTokenSource
             TokenCancelacion = SourceCancellationToken.Token
+            BotonCancelarCanEjecute = True
 
             ControlTextBoxInformesDelProceso.ZWriteEntryInfo(" Iniciando el proceso....  Espera")
 
@@ -738,6 +746,8 @@ EventManager.RegisterRoutedEvent("ZBotonCancelarPulsado", RoutingStrategy.Bubble
 
         Catch ex As Exception
             WpfLanzarNotepad.MostarTextoToNotePad(ex.Message)
+        Finally
+            BotonCancelarCanEjecute = False
         End Try
     End Sub
 #End Region
@@ -841,13 +851,15 @@ EventManager.RegisterRoutedEvent("ZBotonCancelarPulsado", RoutingStrategy.Bubble
 #Region "Botn Cancelar  BotonCancelarCmd"
 
     Private Sub BotonCancelarCmd_Executed(sender As Object, e As ExecutedRoutedEventArgs)
+        SourceCancellationToken.Cancel()
         e.Handled = True
     End Sub
 
     ''' <summary>
-    ''' CanExecute is left at its default False, so Cancelar stays disabled.
+    ''' Cancelar is enabled only while a load or a rename runs.
     ''' </summary>
     Private Sub BotonCancelarCmd_CanExecute(sender As Object, e As CanExecuteRoutedEventArgs)
+        e.CanExecute = Me.BotonCancelarCanEjecute
         e.Handled = True
     End Sub
 #End Region
