@@ -297,8 +297,9 @@ Public Class UC_CalculosHashPestañaComprobar
     End Sub
 
     ''' <summary>
-    ''' String.Equals compares ordinally, so letter case and any spaces or line breaks in the
-    ''' expected text count as differences.
+    ''' String.Equals compares ordinally, so any spaces in the expected text count as differences,
+    ''' and so does letter case, except in a hexadecimal value. Line breaks count only outside a
+    ''' Base64 value, which the program writes on two lines for SHA-512.
     ''' </summary>
     Private Sub AuxiliarMostrarResultadoComparacion(
         paramObjDatosParaTask As HashDeUnFicheroCqsTask2021,
@@ -326,7 +327,7 @@ Public Class UC_CalculosHashPestañaComprobar
             Case HashFormatoSalidaE.Hexadecimal_Base16
                 'miramos si con Hexadecimal_Base16
 
-                If String.Equals(paramObjDatosParaTask.ValorHashCalculadoHexadecimal, paramTextoHashRecuperado) Then
+                If String.Equals(paramObjDatosParaTask.ValorHashCalculadoHexadecimal, paramTextoHashRecuperado, StringComparison.OrdinalIgnoreCase) Then
                     LabelValoresCorrectos.Visibility = Visibility.Visible
                 Else
                     LabelValoresNoCoinciden.Visibility = Visibility.Visible
@@ -340,7 +341,7 @@ Public Class UC_CalculosHashPestañaComprobar
                 End If
             Case HashFormatoSalidaE.Base64
                 'miramos si coincide el string con la resolución del algorimo
-                If String.Equals(paramObjDatosParaTask.ValorHashCalculadoBase64, paramTextoHashRecuperado) Then
+                If String.Equals(paramObjDatosParaTask.ValorHashCalculadoBase64.Replace(Environment.NewLine, String.Empty), paramTextoHashRecuperado.Replace(Environment.NewLine, String.Empty)) Then
                     LabelValoresCorrectos.Visibility = Visibility.Visible
                 Else
                     LabelValoresNoCoinciden.Visibility = Visibility.Visible

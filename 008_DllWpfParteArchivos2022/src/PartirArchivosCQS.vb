@@ -279,13 +279,14 @@ Public Class PartirArchivosCQS
     ''' Constructor copia
     ''' </summary>
     Public Sub New(paramObjPartirArchivos As PartirArchivosCQS)
-        ' Only the paths, the requested size and the part list are copied. The log and hash
-        ' flags, progress, token and hash value are not, so the copy starts with this class's
+        ' Only the paths, the requested size, the part list and the hash value are copied. The
+        ' log and hash flags, progress and token are not, so the copy starts with this class's
         ' defaults for them.
         MyBase.New
         DirectorioConLosFicherosMultipartDI = New DirectoryInfo(paramObjPartirArchivos.DirectorioConLosFicherosMultipartDI.FullName)
         NombreFicheroOriginalFI = New FileInfo(paramObjPartirArchivos.NombreFicheroOriginalFI.FullName)
         TamañoDeUnaParteSolicitadoPorElClienteEnBytes = paramObjPartirArchivos.TamañoDeUnaParteSolicitadoPorElClienteEnBytes
+        campoHashMd5FicheroOriginal = paramObjPartirArchivos.campoHashMd5FicheroOriginal
 
         campoListaFicherosMultipart = New List(Of FileInfo)
         If paramObjPartirArchivos.campoListaFicherosMultipart.Count > 0 Then

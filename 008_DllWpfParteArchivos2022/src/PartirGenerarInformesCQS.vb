@@ -127,8 +127,9 @@ Friend Class PartirGenerarInformesCQS
     ''' <remarks></remarks>
     Public Sub ExecuteTrabajo()
 
-        ' Writes the script first and then the readme; each file is named from the parts
+        ' Writes both scripts first and then the readme; each file is named from the parts
         ' directory, the original name and its own suffix.
+        SaveRecuperarBatUno(ObjContenidoPartirArchivos)
         SaveRecuperarBatDos(ObjContenidoPartirArchivos)
         SaveRecuperarLeeme(ObjContenidoPartirArchivos)
 

@@ -266,6 +266,11 @@ Namespace Util.Criptografia
                                 result = New ValidationResult(False, auxStr)
                                 campoTextoHashRecuperado = "0x0000"
                             End If
+                        ElseIf result.IsValid Then
+                            ' Sin línea "Huella ", el texto entero sin sus saltos de línea es el
+                            ' hash: el Base64 de un SHA-512 (88 caracteres) se graba en dos líneas.
+                            campoTextoHashRecuperado = auxCadenaEntrada.Replace(vbCr, String.Empty).Replace(vbLf, String.Empty)
+                            result = New ValidationResult(True, TextoHashRecuperado)
                         Else
                             ' No hay huella digital
                             result = New ValidationResult(False, "Formato del fichero incorrecto " & Environment.NewLine & "La cadena con la huella digital no existe")
