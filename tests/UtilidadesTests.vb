@@ -1,5 +1,6 @@
 Imports Dll_Wpf_UC_Libreria_2020.Util.Numeros
 Imports Dll_Wpf_UC_Libreria_2020.Util.Ficheros.Busquedas
+Imports Dll_Wpf_UC_Libreria_2020.Util.IO.Soap
 
 Public Class UtilidadesTests
 
@@ -22,6 +23,26 @@ Public Class UtilidadesTests
             Assert.Equal(1, contadores.ZGetTotalTratados)
             Assert.Equal(0, contadores.ZGetTotalRechazados)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Guardar (SOAP) y Abrir (SOAP) de los paneles de texto: el texto vuelve tal cual se guardó.
+    ''' </summary>
+    <Fact>
+    Public Sub TextoGuardadoEnSoapSeLeeIgual()
+        Dim Fichero As New System.IO.FileInfo(System.IO.Path.GetTempFileName())
+        Try
+            Using Serializa As New SerializaSoap(Fichero)
+                Serializa.ObjetoQueSeSerializa = "Línea 1" & vbCrLf & "<b>&amp;</b>"
+                Serializa.ExecuteTrabajo()
+            End Using
+            Using Deserializa As New DeserializaSoap(Fichero)
+                Deserializa.ExecuteTrabajo()
+                Assert.Equal("Línea 1" & vbCrLf & "<b>&amp;</b>", Deserializa.ObjetoQueSeDeserializa)
+            End Using
+        Finally
+            Fichero.Delete()
+        End Try
     End Sub
 
 End Class

@@ -107,6 +107,8 @@ Public Class WindowMenuSencillo
                     If WindowStartupLocation <> WindowStartupLocation.CenterOwner Then
                         Left = ficheroIni.GetDouble(nombreCabecera, CLAVE_LEFT, 0)
                         Top = ficheroIni.GetDouble(nombreCabecera, CLAVE_TOP, 0)
+                        ' CenterScreen would centre the window when shown, whatever Left and Top hold.
+                        WindowStartupLocation = WindowStartupLocation.Manual
                     End If
                     Width = ficheroIni.GetDouble(nombreCabecera, CLAVE_WIDTH, 0)
                     Height = ficheroIni.GetDouble(nombreCabecera, CLAVE_HEIGHT, 0)

@@ -347,21 +347,14 @@ Partial Public Class Uc_Wpf_TxtBoxMultiLinea2018
 
     Private Sub FileLoadAsSoapCmd_Executed(sender As Object, e As ExecutedRoutedEventArgs)
 
-        ' Both SOAP commands only play the system beep. The text and files are left untouched.
-        Dim sonido As New Devices.Audio
-        sonido.PlaySystemSound(System.Media.SystemSounds.Beep)
-
-
+        ObjetoContenidoMenuArchivo.FileLoadAsSoap()
         e.Handled = True
 
     End Sub
 
     Private Sub FileSaveAsSoapCmd_Executed(sender As Object, e As ExecutedRoutedEventArgs)
 
-
-        Dim sonido As New Devices.Audio
-        sonido.PlaySystemSound(System.Media.SystemSounds.Beep)
-
+        ObjetoContenidoMenuArchivo.FileSaveAsSoap()
         e.Handled = True
 
     End Sub
