@@ -12,11 +12,11 @@ Public Class ConvertEntidadesTests
     ''' Las mismas llamadas que UC_Principal.AccionConvertirTexto (el control no carga sin WPF).
     ''' </summary>
     Private Shared Function ComoUC_Principal(texto As String, destino As String, amp As Boolean, ang As Boolean, dob As Boolean, sen As Boolean) As String
-        Dim zEConvertir As EConvertir = EConvertir.TODAS
-        If amp Then zEConvertir = zEConvertir Or EConvertir.AMPERSAND_AND
-        If ang Then zEConvertir = zEConvertir Or EConvertir.ANGULITOS
-        If dob Then zEConvertir = zEConvertir Or EConvertir.COMILLAS_DOBLES
-        If sen Then zEConvertir = zEConvertir Or EConvertir.COMILLAS_SENCILLAS
+        Dim zEConvertir As EConvertir = EConvertir.Todo
+        If amp Then zEConvertir = zEConvertir Or EConvertir.SoloAmpersand
+        If ang Then zEConvertir = zEConvertir Or EConvertir.SoloAngulitos
+        If dob Then zEConvertir = zEConvertir Or EConvertir.SoloComilasDobles
+        If sen Then zEConvertir = zEConvertir Or EConvertir.SoloComilasSencillas
         Select Case destino
             Case "TXT" : Return ConvertEntidades.EntidadToCaracter(texto, zEConvertir)
             Case "HTML" : Return ConvertEntidades.CaracterToEntidad(texto, zEConvertir, EEntidades.HTML)

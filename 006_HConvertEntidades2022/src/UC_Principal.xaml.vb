@@ -95,14 +95,14 @@ Public Class UC_Principal
         If Me.RadioButtonEntidadDeDestinoURL Is Nothing Then Exit Sub
 
         ' The chosen characters are combined as bit flags.
-        Dim zEConvertir As EConvertir = EConvertir.TODAS
+        Dim zEConvertir As EConvertir = EConvertir.Todo
 
-        If Me.CheckBoxConvertirAmpersand.IsChecked = True Then zEConvertir = zEConvertir Or EConvertir.AMPERSAND_AND
-        If Me.CheckBoxConvertirAngulitos.IsChecked = True Then zEConvertir = zEConvertir Or EConvertir.ANGULITOS
-        If Me.CheckBoxConvertirComillasDobles.IsChecked = True Then zEConvertir = zEConvertir Or EConvertir.COMILLAS_DOBLES
-        If Me.CheckBoxConvertirComillasSencillas.IsChecked = True Then zEConvertir = zEConvertir Or EConvertir.COMILLAS_SENCILLAS
+        If Me.CheckBoxConvertirAmpersand.IsChecked = True Then zEConvertir = zEConvertir Or EConvertir.SoloAmpersand
+        If Me.CheckBoxConvertirAngulitos.IsChecked = True Then zEConvertir = zEConvertir Or EConvertir.SoloAngulitos
+        If Me.CheckBoxConvertirComillasDobles.IsChecked = True Then zEConvertir = zEConvertir Or EConvertir.SoloComilasDobles
+        If Me.CheckBoxConvertirComillasSencillas.IsChecked = True Then zEConvertir = zEConvertir Or EConvertir.SoloComilasSencillas
 
-        Dim zEEntidadDestino As EEntidades = EEntidades.NADA
+        Dim zEEntidadDestino As EEntidades = EEntidades.None
 
         If Me.RadioButtonEntidadDeDestinoTXT.IsChecked = True Then
             Me.ControltextoConvertido.ZText = Dll_Wpf_UC_Libreria_2020.Util.UtilConverter.ConvertEntidades.CaracterToURL(Me.ControlTextoEnClaro.ZText)

@@ -8,15 +8,10 @@ Public Enum EConvertir
     SoloComilasSencillas = 8
     SoloCaracteres = 16
     SoloVocalesAcentuadas = 32
-    Todo = 64
     ''' <summary>
     ''' Todos los caracteres; si a la vez se marca alguno de los cuatro, solo esos.
     ''' </summary>
-    TODAS = Todo
-    AMPERSAND_AND = SoloAmpersand
-    ANGULITOS = SoloAngulitos
-    COMILLAS_DOBLES = SoloComilasDobles
-    COMILLAS_SENCILLAS = SoloComilasSencillas
+    Todo = 64
     ''' <summary>
     ''' Todos los caracteres, dejando como está una entidad que ya trae el texto (no convierte dos veces).
     ''' </summary>

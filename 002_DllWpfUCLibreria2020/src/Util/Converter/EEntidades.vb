@@ -10,6 +10,5 @@ Public Enum EEntidades
     ''' Código mostrado en una página: solo ampersand y angulitos, como entidades numéricas.
     ''' </summary>
     CS
-    NADA = None
 End Enum
 End Namespace
