@@ -129,6 +129,9 @@ Public Class ButtonParpadeante
                 ' Dispose managed state (managed objects).
                 'Libero Los objetos Manejados
                 If sourceCancellationToken IsNot Nothing Then
+                    If Not sourceCancellationToken.IsCancellationRequested Then
+                        sourceCancellationToken.Cancel()
+                    End If
                     sourceCancellationToken.Dispose()
                 End If
 
@@ -154,6 +157,11 @@ Public Class ButtonParpadeante
     Async Sub ZParpadeoStart()
 
         ' A fresh source for each start, so an earlier stop does not end the new run at once.
+        ' Any run still going on the previous source is ended first.
+        Try
+            sourceCancellationToken.Cancel()
+        Catch ex As ObjectDisposedException
+        End Try
         sourceCancellationToken = New System.Threading.CancellationTokenSource()
 
         'Creamos el token
