@@ -135,6 +135,9 @@ Public Class LabelParpadeante
                 ' Dispose managed state (managed objects).
                 'Libero Los objetos Manejados
                 If sourceCancellationToken IsNot Nothing Then
+                    If Not sourceCancellationToken.IsCancellationRequested Then
+                        sourceCancellationToken.Cancel()
+                    End If
                     sourceCancellationToken.Dispose()
                 End If
 
@@ -160,6 +163,10 @@ Public Class LabelParpadeante
     Async Sub ZParpadeoStart()
 
         ' A fresh source for each start, so an earlier stop does not end the new run at once.
+        If Not sourceCancellationToken.IsCancellationRequested Then
+            sourceCancellationToken.Cancel()
+            sourceCancellationToken.Dispose()
+        End If
         sourceCancellationToken = New System.Threading.CancellationTokenSource()
 
         'Creamos el token
