@@ -27,8 +27,11 @@ Public Class ReproducirSonidoHelp
         Try
             ' SoundPlayer.Play returns at once and plays on another thread, so only errors raised
             ' while loading or starting the sound reach the Catch.
-            Dim player As New SoundPlayer(My.Resources.Help_BeatlesTruncada)
-            player.Play()
+            Using sonido As IO.Stream = My.Resources.Help_BeatlesTruncada
+                campoPlayer?.Dispose()
+                campoPlayer = New SoundPlayer(sonido)
+                campoPlayer.Play()
+            End Using
         Catch ex As Exception
             ' Failures are only logged under the module name, never rethrown, so the caller never
             ' sees an exception from playing the tune.
@@ -49,12 +52,14 @@ Public Class ReproducirSonidoHelp
     End Property
 
     Private campoDisposedValue As Boolean = False
+    Private campoPlayer As SoundPlayer
     ''' <summary>
-    ''' There is nothing else to release; overriding classes call this base so that IsDisposed turns
+    ''' Releases the last sound player; overriding classes call this base so that IsDisposed turns
     ''' True.
     ''' </summary>
     Protected Overridable Overloads Sub Dispose(ParamQuienMeLLama As Boolean)
         'Nota: Recuerda llamar siempre en una versión sobrecargada: MyBase.Dispose(paramQuienMeLLama)
+        If ParamQuienMeLLama Then campoPlayer?.Dispose()
         campoDisposedValue = True
     End Sub
 
