@@ -32,10 +32,11 @@ Public Class UtilMediaPlayer
 #Region "Constructores Factorias"
 
     ''' <summary>
-    ''' This leaves the player and NombreFichero unset; only the constructor that takes a file name
-    ''' creates the MediaPlayer.
+    ''' This creates the MediaPlayer and leaves NombreFichero unset; it must be assigned before
+    ''' Open or Play.
     ''' </summary>
     Protected Sub New()
+        campoMediaPlayer = New Windows.Media.MediaPlayer()
     End Sub
 
     ''' <summary>
@@ -47,7 +48,7 @@ Public Class UtilMediaPlayer
     ''' del objeto.
     ''' </remarks>
     Public Shared Function CreateNew() As UtilMediaPlayer
-        ' The returned object has no MediaPlayer and no file name.
+        ' The returned object has a MediaPlayer but no file name.
         Return New UtilMediaPlayer()
     End Function
 
