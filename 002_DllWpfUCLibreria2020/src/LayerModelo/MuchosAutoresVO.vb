@@ -322,17 +322,17 @@ Public Class MuchosAutoresVO
                 Dim oUnAutorVO As UnAutorVO = UnAutorVO.CreateNew
                 ' A new author is created for each match, so each list entry is a separate
                 ' instance.
-                While (lector.Read())
-                    If (lector.NodeType = XmlNodeType.Element) Then
-                        ' Only the author element name is matched, at any depth, and the root name
-                        ' is never checked. ReadOuterXml moves the reader past the whole author
-                        ' element, so its children are not visited again by the loop.
-                        If lector.Name.Equals(oUnAutorVO.XMLGetNombreNodoRaiz) Then
-                            Dim myXml As String = lector.ReadOuterXml
-                            oUnAutorVO = UnAutorVO.CreateNew
-                            oUnAutorVO.XMLFromCadena(myXml)
-                            Me.Add(oUnAutorVO)
-                        End If
+                While (Not lector.EOF)
+                    ' Only the author element name is matched, at any depth, and the root name
+                    ' is never checked. ReadOuterXml moves the reader past the whole author
+                    ' element, so its children are not visited again by the loop.
+                    If (lector.NodeType = XmlNodeType.Element) AndAlso lector.Name.Equals(oUnAutorVO.XMLGetNombreNodoRaiz) Then
+                        Dim myXml As String = lector.ReadOuterXml
+                        oUnAutorVO = UnAutorVO.CreateNew
+                        oUnAutorVO.XMLFromCadena(myXml)
+                        Me.Add(oUnAutorVO)
+                    Else
+                        lector.Read()
                     End If
                 End While
                 'fin:  DESERIALIZAR EL OBJETO A XML 
