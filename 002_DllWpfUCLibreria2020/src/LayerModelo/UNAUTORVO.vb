@@ -783,7 +783,7 @@ Public Class UnAutorVO
                 ' is inserted as built, line breaks included. For type Autor with Nombre "X" and
                 ' nothing else, the content is CrLf plus "     name=X".
                 MiBufferOutPut.Append(
-                    String.Format("< meta name={0}author{0} content={0}{1}{0} />",
+                    String.Format("<meta name={0}author{0} content={0}{1}{0} />",
                                   comilla, MiBufferAuxiliar.ToString))
 
             Case Is = EnumTipoAutor.Publicador
@@ -795,7 +795,7 @@ Public Class UnAutorVO
                     MiBufferOutPut.Append("<!-- Publicador (editor), quien lo pone en la red  --> " & vbCrLf)
                 End If
                 MiBufferOutPut.Append(
-                    String.Format("< meta name={0}Publisher{0} content={0}{1}{0} />",
+                    String.Format("<meta name={0}Publisher{0} content={0}{1}{0} />",
                                   comilla, MiBufferAuxiliar.ToString))
 
             Case Is = EnumTipoAutor.Colaborador
@@ -807,7 +807,7 @@ Public Class UnAutorVO
                     MiBufferOutPut.Append("<!-- Contribuidor (Contributor), alguien que contribuye a escribir el documento --> " & vbCrLf)
                 End If
                 MiBufferOutPut.Append(
-                    String.Format("< meta name={0}Contributor{0} content={0}{1}{0} />",
+                    String.Format("<meta name={0}Contributor{0} content={0}{1}{0} />",
                                   comilla, MiBufferAuxiliar.ToString))
 
             ' Any value other than the four handled above ends here. The message carries the
@@ -945,7 +945,7 @@ Public Class UnAutorVO
                     MiBufferOutPut.Append("<!-- Autor, El autor del documento  --> " & vbCrLf)
                 End If
                 MiBufferOutPut.Append(
-                    String.Format("< meta name={0}DC.creator{0} content={0}{1}{0} />",
+                    String.Format("<meta name={0}DC.creator{0} content={0}{1}{0} />",
                                   comilla, MiBufferAuxiliar.ToString))
 
             Case Is = EnumTipoAutor.Publicador
@@ -956,7 +956,7 @@ Public Class UnAutorVO
                     MiBufferOutPut.Append("<!-- Publicador (editor), quien lo pone en la red  --> " & vbCrLf)
                 End If
                 MiBufferOutPut.Append(
-                    String.Format("< meta name={0}DC.publisher{0} content={0}{1}{0} />",
+                    String.Format("<meta name={0}DC.publisher{0} content={0}{1}{0} />",
                                   comilla, MiBufferAuxiliar.ToString))
 
             Case Is = EnumTipoAutor.Colaborador
@@ -967,7 +967,7 @@ Public Class UnAutorVO
                     MiBufferOutPut.Append("<!-- Contribuidor, alguien que contribuye en el documento --> " & vbCrLf)
                 End If
                 MiBufferOutPut.Append(
-                    String.Format("< meta name={0}DC.contributor{0} content={0}{1}{0} />",
+                    String.Format("<meta name={0}DC.contributor{0} content={0}{1}{0} />",
                                   comilla, MiBufferAuxiliar.ToString))
 
             ' None adds nothing, so the result is an empty string, as in ToMeta.
