@@ -349,7 +349,14 @@ Public Class WindowEntraUriDialog
 
         ' The value object is disposed once its fields are copied into the controls.
         Using vo As UnaUriVO = LayerModelo.UnaUriVO.CreateNew()
-            vo.XMLOpenFileDialog()
+            Try
+                vo.XMLOpenFileDialog()
+            Catch ex As Exception
+                ' A file that cannot be read, such as malformed XML, leaves the controls as they were.
+                MessageBox.Show(ex.Message, "Abrir", MessageBoxButton.OK, MessageBoxImage.Error)
+                e.Handled = True
+                Return
+            End Try
             ZFromUnaUriVO(vo)
         End Using
 

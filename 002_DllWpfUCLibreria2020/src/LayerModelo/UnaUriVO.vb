@@ -69,8 +69,8 @@ Public Class UnaUriVO
     ''' <remarks></remarks>
     Public Property ZText As String
         Get
-            ' ZText and ZUriGenerada share campoZUriGenerada; setting either changes both, but
-            ' PropertyChanged names only the property actually set.
+            ' ZText and ZUriGenerada share campoZUriGenerada; setting either changes both and
+            ' raises PropertyChanged for both names.
             Return campoZUriGenerada
         End Get
         Set(value As String)
@@ -80,6 +80,7 @@ Public Class UnaUriVO
             If String.Equals(value, campoZUriGenerada) = False Then
                 campoZUriGenerada = value
                 OnPropertyChanged()
+                OnPropertyChanged(NameOf(ZUriGenerada))
             End If
         End Set
     End Property
@@ -99,6 +100,7 @@ Public Class UnaUriVO
             If String.Equals(value, campoZUriGenerada) = False Then
                 campoZUriGenerada = value
                 OnPropertyChanged()
+                OnPropertyChanged(NameOf(ZText))
             End If
         End Set
     End Property
@@ -442,8 +444,8 @@ Public Class UnaUriVO
     ''' <remarks></remarks>
     Public Overloads Shared Function Equals(ByVal paramItem1 As UnaUriVO, ByVal paramItem2 As UnaUriVO) As Boolean
         Dim devuelve As Boolean = False
-        ' ToUpper uses the current culture to ignore case; both arguments must be non-Nothing
-        ' because their members are read directly.
+        ' ToUpper uses the current culture to ignore case; Nothing equals only Nothing.
+        If (paramItem1 Is Nothing) OrElse (paramItem2 Is Nothing) Then Return (paramItem1 Is Nothing) AndAlso (paramItem2 Is Nothing)
         If (
             String.Equals(paramItem1.ZUriGenerada.ToUpper, paramItem2.ZUriGenerada.ToUpper) _
             AndAlso
@@ -468,11 +470,11 @@ Public Class UnaUriVO
         ' folded back into range.
         Dim devuelve As Double = 0
 
-        devuelve = ZUriGenerada.GetHashCode
-        devuelve += ZDireccionLlegada.GetHashCode
+        devuelve = ZUriGenerada.ToUpper.GetHashCode
+        devuelve += ZDireccionLlegada.ToUpper.GetHashCode
         ' ZTipoDireccionQueSeGenera is not part of the hash, so objects that differ only in the
         ' kind of link share a hash code.
-        devuelve += ZDireccionSalida.GetHashCode
+        devuelve += ZDireccionSalida.ToUpper.GetHashCode
 
         'Aseguramos que el valor a devolver está dentro del rangos de Int32
         Do While devuelve < Int32.MinValue
@@ -524,8 +526,7 @@ Public Class UnaUriVO
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Shared Operator =(ByVal paramItem1 As UnaUriVO, ByVal paramItem2 As UnaUriVO) As Boolean
-        ' Both operands are passed on and dereferenced, so comparing against Nothing with = or <>
-        ' raises NullReferenceException rather than returning a result.
+        ' Both operands are passed on; Nothing equals only Nothing.
         Return UnaUriVO.Equals(paramItem1, paramItem2)
     End Operator
 
@@ -687,7 +688,7 @@ Public Class UnaUriVO
                 m_XML = sr.ReadToEnd
             End Using
             ' The file is loaded into this object and also returned as raw text; malformed XML
-            ' does not throw, as XMLFromCadena swallows XmlException.
+            ' makes XMLFromCadena throw, and the error is wrapped below.
             Me.XMLFromCadena(m_XML)
             Return m_XML
 
@@ -953,9 +954,9 @@ Public Class UnaUriVO
             ' strings and Relativa.
             Me.Reset()
 
-            ' Malformed XML and cast failures are swallowed, leaving the values read before the
-            ' error and reset values for the rest. Any other failure, such as an unknown name
-            ' reaching Enum.Parse, is wrapped and rethrown.
+            ' Malformed XML is rethrown as is. Cast failures are swallowed, leaving the values read
+            ' before the error and reset values for the rest. Any other failure, such as an unknown
+            ' name reaching Enum.Parse, is wrapped and rethrown.
             Try
 
                 'Creamos un stream en memoria para meter el documento XML.
@@ -1004,7 +1005,7 @@ Public Class UnaUriVO
                 End Using
 
             Catch ex As System.Xml.XmlException
-                'en principio no hago nada
+                Throw
             Catch ex As InvalidCastException
                 'en principio no hago nada
             Catch ex As Exception
