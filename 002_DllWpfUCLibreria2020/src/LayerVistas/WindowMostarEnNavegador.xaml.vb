@@ -92,7 +92,7 @@ Public Class WindowMostarEnNavegador
                     ini.WriteValue(section, "Height", Me.RestoreBounds.Height)
                 End If
                 ini.WriteValue(section, "Topmost", Me.Topmost)
-                ini.WriteValue(section, "WindowState", Me.WindowState.ToString)
+                ini.WriteValue(section, "WindowState", CInt(Me.WindowState).ToString())
                 ini.Flush()
             End Using 'ini
         Catch ex As Exception
@@ -149,7 +149,11 @@ Public Class WindowMostarEnNavegador
     ''' </summary>
     Public Property Text As String
         Get
-            Return myWebBrowser.Document.ToString()
+            Dim doc As Object = myWebBrowser.Document
+            If doc Is Nothing Then Return String.Empty
+            Dim root As Object = CallByName(doc, "documentElement", CallType.Get)
+            If root Is Nothing Then Return String.Empty
+            Return CStr(CallByName(root, "outerHTML", CallType.Get))
         End Get
         Set(value As String)
             ' Null, empty or whitespace-only input shows a fixed notice instead of a blank page.
