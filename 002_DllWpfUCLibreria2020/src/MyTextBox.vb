@@ -18,6 +18,11 @@ Public Class MyTextBox
     Private Separador As Separator
 
     ''' <summary>
+    ''' The command and key bindings for Nuevo are added only once, on the first menu build.
+    ''' </summary>
+    Private bindingsArchivoNuevoAñadidos As Boolean
+
+    ''' <summary>
     ''' Created once in a field initializer, which runs in the constructor after MyBase.New. It is
     ''' not recreated when the menus are rebuilt, so the file name and the pending-save state
     ''' survive each menu opening.
@@ -170,11 +175,14 @@ Public Class MyTextBox
         ' Nuevo is the only item with a real key binding here, and it uses Ctrl+U. The
         ' InputGestureText on the other items is display text only. Any key working for them comes
         ' from the TextBox itself or from elsewhere.
-        Dim cb As New CommandBinding(ApplicationCommands.[New], AddressOf MenuArchivo01NuevoExecuted, AddressOf MenuArchivo01NuevoCanExecute)
-        Dim KeyG As New KeyGesture(Key.U, ModifierKeys.Control, "Ctrl+U")
-        Dim kb As New KeyBinding(ApplicationCommands.[New], KeyG)
-        Me.InputBindings.Add(kb)
-        Me.CommandBindings.Add(cb)
+        If Not bindingsArchivoNuevoAñadidos Then
+            Dim cb As New CommandBinding(ApplicationCommands.[New], AddressOf MenuArchivo01NuevoExecuted, AddressOf MenuArchivo01NuevoCanExecute)
+            Dim KeyG As New KeyGesture(Key.U, ModifierKeys.Control, "Ctrl+U")
+            Dim kb As New KeyBinding(ApplicationCommands.[New], KeyG)
+            Me.InputBindings.Add(kb)
+            Me.CommandBindings.Add(cb)
+            bindingsArchivoNuevoAñadidos = True
+        End If
 
         MenuArchivo01Nuevo.Name = "MenuArchivoNuevo"
         MenuArchivo01Nuevo.Header = "_Nuevo"
@@ -611,6 +619,10 @@ Public Class MyTextBox
         ObjVentanaBuscar = Nothing
     End Sub
 
+    Private Sub ObjVentanaBuscar_Closed(sender As Object, e As EventArgs) Handles ObjVentanaBuscar.Closed
+        ObjVentanaBuscar = Nothing
+    End Sub
+
     Private Sub MenuEdicion09Buscar_Click(sender As Object, e As RoutedEventArgs) Handles MenuEdicion09Buscar.Click
         Me.ZMenuEdicion09BuscarExecute()
         e.Handled = True
@@ -621,7 +633,7 @@ Public Class MyTextBox
     ''' last word searched for, and the search resumes from the last position.
     ''' </summary>
     Dim campoPalabraQueSeBusca As String
-    Dim campoPosicionInicioPalabra As Integer
+    Dim campoPosicionInicioPalabra As Integer = -1
     Dim campoCoincidirMayusculasYMinusculas As System.Nullable(Of Boolean)
     Dim campoComparacionTipo As StringComparison
     Dim campoDireccionDeBusqueda As WindowMenuEdicionBuscarDialog.DireccionDeBusquedaEnum
@@ -730,7 +742,7 @@ Public Class MyTextBox
                   MessageBoxResult.OK,
                   MessageBoxOptions.None)
             ' When nothing is found, the position is reset and the selection is left unchanged.
-            campoPosicionInicioPalabra = 0
+            campoPosicionInicioPalabra = -1
 
         Else
             SelectionStart = campoPosicionInicioPalabra
@@ -761,10 +773,10 @@ Public Class MyTextBox
             Exit Sub
         End If
 
-        ' LastIndexOf searches backwards from the character before the previous match. A position
-        ' of 0 is raised to 1 so the start index passed is 0 and not -1. Example: with the last
-        ' match at 5, the search starts at index 4 and moves towards the start.
-        If campoPosicionInicioPalabra = 0 Then campoPosicionInicioPalabra = 1
+        ' LastIndexOf searches backwards from the character before the previous match. When there
+        ' is no previous match inside the text, the search starts from the last character.
+        ' Example: with the last match at 5, the search starts at index 4 and moves towards the start.
+        If campoPosicionInicioPalabra <= 0 OrElse campoPosicionInicioPalabra > Text.Length Then campoPosicionInicioPalabra = Text.Length
         campoPosicionInicioPalabra = Text.LastIndexOf(campoPalabraQueSeBusca, campoPosicionInicioPalabra - 1, campoComparacionTipo)
 
         If campoPosicionInicioPalabra = -1 Then
@@ -776,9 +788,9 @@ Public Class MyTextBox
                   MessageBoxImage.Information,
                   MessageBoxResult.OK,
                   MessageBoxOptions.None)
-            ' When nothing is found, the next backward search resumes near the end of the text.
+            ' When nothing is found, the next backward search resumes from the end of the text.
             ' The current selection is left as it was.
-            campoPosicionInicioPalabra = Text.Length - 1
+            campoPosicionInicioPalabra = Text.Length
         Else
             SelectionStart = campoPosicionInicioPalabra
             SelectionLength = campoPalabraQueSeBusca.Length
@@ -806,7 +818,11 @@ Public Class MyTextBox
 
         If Not ZMenuEdicion13AuxiliarSeEjecutaReemplazar() Then Exit Sub
 
-        Text = Text.Replace(ObjVentanaBuscar.TextBoxBuscar.Text, ObjVentanaBuscar.TextBoxReemplazar.Text)
+        If ObjVentanaBuscar.ZCoincidirMayusculasYMinusculas = False Then
+            Text = If(Microsoft.VisualBasic.Strings.Replace(Text, ObjVentanaBuscar.TextBoxBuscar.Text, ObjVentanaBuscar.TextBoxReemplazar.Text, 1, -1, Microsoft.VisualBasic.CompareMethod.Text), String.Empty)
+        Else
+            Text = Text.Replace(ObjVentanaBuscar.TextBoxBuscar.Text, ObjVentanaBuscar.TextBoxReemplazar.Text)
+        End If
         SelectionLength = 0
     End Sub
 
@@ -1234,7 +1250,7 @@ Public Class MyTextBox
     ''' </summary>
     Private Shared Sub OnZTextPropertyChanged(target As DependencyObject, e As DependencyPropertyChangedEventArgs)
         Dim myUserControl = TryCast(target, MyTextBox)
-        myUserControl.Text = e.NewValue.ToString()
+        myUserControl.Text = CStr(e.NewValue)
     End Sub
 
 #End Region
