@@ -15,6 +15,10 @@ Public Class MyWpfProgressBar
 
     Public Shadows Property Value() As Double
         Get
+            If Not Dispatcher.CheckAccess() Then
+                Return CDbl(Dispatcher.Invoke(New Func(Of Double)(
+                    Function() CDbl(GetValue(Controls.Primitives.RangeBase.ValueProperty)))))
+            End If
             Return MyBase.Value
         End Get
         Set(value As Double)
