@@ -299,10 +299,15 @@ Public Class TextBoxToXml : Implements System.IDisposable
     Public Property ZFontSize As Double
         Get
             Try
-                ' CDbl here and ToString in the setter both use the current culture. Text
-                ' written under one culture may not convert the same way under another. Text
+                ' The text is read with the invariant culture first and then with the current
+                ' culture, in both cases without group separators. Text
                 ' that cannot be converted gives 10.0, the same as the default size.
-                Return CDbl(campoCadenaFontSize)
+                Dim resultado As Double
+                If Double.TryParse(campoCadenaFontSize, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, resultado) OrElse
+                   Double.TryParse(campoCadenaFontSize, Globalization.NumberStyles.Float, Globalization.CultureInfo.CurrentCulture, resultado) Then
+                    Return resultado
+                End If
+                Return 10.0
             Catch ex As Exception
                 Return 10.0
             End Try
