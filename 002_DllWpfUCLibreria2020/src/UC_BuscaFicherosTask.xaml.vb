@@ -559,6 +559,8 @@ Partial Public Class UC_BuscaFicherosTask
         ' Disposal is reached only when nothing was thrown above. A later Cancel lands in the
         ' ObjectDisposedException catch.
         SourceCancellationToken.Dispose()
+        AccionEjecurtarEnPorceso = False
+        CommandManager.InvalidateRequerySuggested()
         ' This is raised for completed, faulted and cancelled runs alike. Listeners must inspect
         ' the searcher to tell them apart.
         OnTaskCompletado()
