@@ -105,7 +105,7 @@ Public Class Uc_Wpf_TextBoxUnaLineaConLabel2022
 #End Region
 #Region "Encargado de Actualizar El Valor Al Cambiar la Dependency Property"
     ''' <summary>
-    ''' ZText must not be set to Nothing, because e.NewValue.ToString() would throw here. WPF does
+    ''' When ZText is set to Nothing, the inner text box receives an empty string. WPF does
     ''' not run this callback for the default "El TextBox", so the inner text box keeps its own
     ''' initial text until ZText is first given a different value.
     ''' </summary>
@@ -118,7 +118,7 @@ Public Class Uc_Wpf_TextBoxUnaLineaConLabel2022
         ' Cargamos el valor que tiene la Dependency porpery
         ' Al textbox local.
         ' El value Changed cambia el valor de la referencia.
-        my_usercontrol.ControlLocalTextBox.ZText = e.NewValue.ToString()
+        my_usercontrol.ControlLocalTextBox.ZText = If(CStr(e.NewValue), String.Empty)
     End Sub
 #End Region
 #Region "ZText_ZValueChanged"
@@ -336,13 +336,12 @@ Public Class Uc_Wpf_TextBoxUnaLineaConLabel2022
 
 #Region "ZLabelBackground_BackgroundChanged"
     ''' <summary>
-    ''' A change of the label's background is reported through ZValueChanged, not through
-    ''' ZLabelBackgroundChanged.
+    ''' A change of the label's background is reported through ZLabelBackgroundChanged.
     ''' </summary>
     Private Sub LabelNombre_ZBackgroundChanged(sender As Object, e As RoutedEventArgs) Handles LabelNombre.ZBackgroundChanged
         'Cambiamos el valor que deseamos mostrar al externo.
         ZLabelBackground = LabelNombre.Background
-        OnValueChanged()
+        OnLabelBackgroundChanged()
     End Sub
 #End Region
 
@@ -373,7 +372,7 @@ Public Class Uc_Wpf_TextBoxUnaLineaConLabel2022
 
 #Region "Encargado de Actualizar El Valor Al Cambiar la Dependency Property"
     ''' <summary>
-    ''' ZContent must not be Nothing, because ToString() on it would throw. The default "El Label"
+    ''' When ZContent is set to Nothing, the label receives an empty string. The default "El Label"
     ''' never reaches the label, since no change callback runs for a default.
     ''' </summary>
     Private Shared Sub OnZLabelContentPropertyChanged(target As DependencyObject,
@@ -382,7 +381,7 @@ Public Class Uc_Wpf_TextBoxUnaLineaConLabel2022
         Dim my_usercontrol As Uc_Wpf_TextBoxUnaLineaConLabel2022 = TryCast(target, Uc_Wpf_TextBoxUnaLineaConLabel2022)
 
         ' Cargamos el valor que tiene la Dependency porpery a la propiedad del objeto.
-        my_usercontrol.LabelNombre.Content = e.NewValue.ToString()
+        my_usercontrol.LabelNombre.Content = If(CStr(e.NewValue), String.Empty)
     End Sub
 #End Region
 #End Region
