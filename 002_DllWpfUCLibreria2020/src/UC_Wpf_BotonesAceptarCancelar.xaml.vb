@@ -97,10 +97,13 @@ Partial Public Class UC_Wpf_BotonesAceptarCancelar
     ' Empieza físicamente a funcionar Me.ZBotonAceptarIsEnabled = True va al control
     Private Sub ButtonAceptar_IsEnabledChanged(sender As Object, e As DependencyPropertyChangedEventArgs) Handles ButtonAceptar.IsEnabledChanged
 
-        ' Reverse sync. The button's IsEnabled also follows the Save command's CanExecute and the
-        ' enabled state of its parents, so those changes land in ZBotonAceptarIsEnabled too. The
+        ' Reverse sync of values set directly on the button. The button's IsEnabled also follows the
+        ' Save command's CanExecute and the enabled state of its parents; those changes differ from its
+        ' local value and are not copied. The
         ' loop with the change callback stops because both sides fire only on an actual change.
-        ZBotonAceptarIsEnabled = e.NewValue
+        If Object.Equals(ButtonAceptar.ReadLocalValue(UIElement.IsEnabledProperty), e.NewValue) Then
+            SetCurrentValue(UC_Wpf_BotonesAceptarCancelar.ZBotonAceptarIsEnabledProperty, e.NewValue)
+        End If
 
     End Sub
 
