@@ -94,7 +94,7 @@ Public Class UC_Wpf_LabelTextoMultilinea2020
     End Sub
 
     Private Sub PasteCommandBinding_CanExecute(sender As Object, e As CanExecuteRoutedEventArgs)
-        e.CanExecute = AuxValidacionElTextBoxTieneTexto()
+        e.CanExecute = Me.TextBoxEntraFichero IsNot Nothing AndAlso Clipboard.ContainsText()
     End Sub
 
     Private Sub DeleteCommandBinding_Executed(sender As Object, e As ExecutedRoutedEventArgs)
@@ -125,7 +125,7 @@ Public Class UC_Wpf_LabelTextoMultilinea2020
 
     ''' <summary>
     ''' Returns True only when the TextBox exists and holds at least one character. Every menu
-    ''' command except Print is enabled through this check.
+    ''' command except Print and Paste is enabled through this check.
     ''' </summary>
     Private Function AuxValidacionElTextBoxTieneTexto() As Boolean
 
