@@ -68,9 +68,9 @@ Public Class Uc_Wpf_TxtBoxMultiLinea2019Contadores
 
         If ControlLocalTextBox Is Nothing Then Return
         Dim NumeroCaracteres = Me.ZText.Length
-        ' Counts runs of non-word characters rather than words: "uno dos tres" gives 2, and "uno
+        ' Counts runs of word characters: "uno dos tres" gives 3, and "uno
         ' dos tres." gives 3.
-        Dim NumeroPalabras As Integer = Regex.Matches(Me.ZText, "[\W]+").Count
+        Dim NumeroPalabras As Integer = Regex.Matches(Me.ZText, "[\w]+").Count
         If NumeroPalabras < 0 Then NumeroPalabras = 0
 
         ' Splits on Environment.NewLine and drops empty pieces, so blank lines are not counted:
