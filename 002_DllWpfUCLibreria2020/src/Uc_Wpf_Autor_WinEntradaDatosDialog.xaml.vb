@@ -72,15 +72,14 @@ Friend Class Uc_Wpf_Autor_WinEntradaDatosDialog
 
                 ' leemos los valores desde 'iniFile'
 
-                If inifile.GetDouble(clase_Nombre_Actual, "Left", 0.0) > 0.0 Then
+                If inifile.GetDouble(clase_Nombre_Actual, "Width", 0.0) > 0.0 Then
                     ' While the start location is CenterOwner, as the XAML and both callers set
                     ' it, the stored Left and Top are skipped and only the size is restored.
                     If Not (Me.WindowStartupLocation = Windows.WindowStartupLocation.CenterOwner) Then
                         Me.Left = inifile.GetDouble(clase_Nombre_Actual, "Left", 0.0)
                         Me.Top = inifile.GetDouble(clase_Nombre_Actual, "Top", 0.0)
                     End If
-                    ' Width and Height fall back to 0.0 if they are absent, even when Left is
-                    ' present.
+                    ' Height falls back to 0.0 if it is absent, even when Width is present.
                     Me.Width = inifile.GetDouble(clase_Nombre_Actual, "Width", 0.0)
                     Me.Height = inifile.GetDouble(clase_Nombre_Actual, "Height", 0.0)
                 End If
@@ -142,8 +141,8 @@ Friend Class Uc_Wpf_Autor_WinEntradaDatosDialog
                     inifile.WriteValue(clase_Nombre_Actual, "Height", Me.RestoreBounds.Height)
                 End If
                 inifile.WriteValue(clase_Nombre_Actual, "Topmost", Me.Topmost)
-                ' The state is stored as the enum name, for example "Maximized".
-                inifile.WriteValue(clase_Nombre_Actual, "WindowState", Me.WindowState.ToString)
+                ' The state is stored as its numeric value, for example 2 for Maximized.
+                inifile.WriteValue(clase_Nombre_Actual, "WindowState", CInt(Me.WindowState).ToString)
 
                 ' persistimos los cambios en el archivo 'INI'
                 inifile.Flush()
