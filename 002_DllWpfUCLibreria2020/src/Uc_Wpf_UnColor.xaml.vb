@@ -232,11 +232,12 @@ Public Class Uc_Wpf_UnColor
 
     Public Property ZValorHexadecimalRGB As String
         Get
-            Dim respuesta As String = TextBoxColorHexadecimal.Text
-            ' Drops "#" and the two alpha digits, so "#FF00FF00" becomes "00FF00" and is returned
-            ' as "#00FF00".
-            respuesta = respuesta.Remove(0, 3)
-            respuesta = "#" & respuesta
+            ' Built from the red, green and blue channels without alpha, so the colour
+            ' "#FF00FF00" is returned as "#00FF00".
+            Dim comToRojo As New Conversiones.ColorHexadecimalDecimalEstructura(ComponenteRojo.ZValueHexadecimal)
+            Dim comToVerde As New Conversiones.ColorHexadecimalDecimalEstructura(ComponenteVerde.ZValueHexadecimal)
+            Dim comToAzul As New Conversiones.ColorHexadecimalDecimalEstructura(ComponenteAzul.ZValueHexadecimal)
+            Dim respuesta As String = $"#{comToRojo.ZValueHexadecimalDosCaracteres}{comToVerde.ZValueHexadecimalDosCaracteres}{comToAzul.ZValueHexadecimalDosCaracteres}"
 
             Return respuesta   '----->  Incluido Formato "#"
 
