@@ -108,6 +108,7 @@ Friend Class Uc_Wpf_UnComponenteDeColor
         'Recoger el valor numero del ScrollBarVertical
         'Siempre tiene que estar dentro del rango los componentes de un color 
         'Entre cero y 255
+        Dim textoAnterior As String = TextBoxHexadecimal.Text
         Using miConversorDeControlNumericoWpfAHexadecimal As New Conversiones.DecimalToHexadecimalConverter()
             ' Kept between 0 and 255 before conversion; 300 would become 255.
             Dim miColor As Decimal = CDec(Uc_ScrollBar.Value)
@@ -117,14 +118,14 @@ Friend Class Uc_Wpf_UnComponenteDeColor
             If miColor > 255 Then
                 miColor = CDec(255)
             End If
-            ' The flag is True here, so the text handler runs too: it updates the label and
-            ' tooltip and raises ZValueChanged, and the line below raises it again.
+            ' The flag is True here, so the text handler runs too when the text changes: it updates
+            ' the label and tooltip and raises ZValueChanged. Below it is raised only if the text stayed.
             TextBoxHexadecimal.Text = miConversorDeControlNumericoWpfAHexadecimal.Convert(miColor)
 
         End Using
 
 
-        OnValueChanged()
+        If TextBoxHexadecimal.Text = textoAnterior Then OnValueChanged()
         semaforoPuedoEjecutarEventoTextChanged = True
         e.Handled = True
 
