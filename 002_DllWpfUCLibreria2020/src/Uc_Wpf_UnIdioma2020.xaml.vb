@@ -320,6 +320,10 @@ Public Class UnIdiomaVO
 
         Dim resultado As Boolean = False
 
+        If item1 Is Nothing OrElse item2 Is Nothing Then
+            Return item1 Is item2
+        End If
+
         If (String.Equals(item1.Codigo_ISO_3166_ALPHA_2, item2.Codigo_ISO_3166_ALPHA_2) AndAlso
             String.Equals(item1.Codigo_ISO_3166_ALPHA_3, item2.Codigo_ISO_3166_ALPHA_3) AndAlso
             String.Equals(item1.Codigo_ISO_3166_ALPHA_3_Terminologico, item2.Codigo_ISO_3166_ALPHA_3_Terminologico) AndAlso
@@ -359,7 +363,7 @@ Public Class UnIdiomaVO
 
         ' This overload also requires the exact same runtime type. A UnIdiomaVONothing never
         ' equals a plain UnIdiomaVO here, even when every field matches.
-        If (obj.GetType IsNot Me.GetType) Then
+        If (obj Is Nothing OrElse obj.GetType IsNot Me.GetType) Then
             Return False
         End If
 
