@@ -53,9 +53,9 @@ Public NotInheritable Class MenuEdicionBuscarEnGoogleCommand
         Try
             Dim strTextoQueSeBusca As String = paramCadenaQueSeBusca
             strTextoQueSeBusca = strTextoQueSeBusca.Trim
-            ' Only spaces become '+'. For example, " hola mundo " becomes "hola+mundo"; every
-            ' other character goes into the query as it is.
-            strTextoQueSeBusca = strTextoQueSeBusca.Replace(CChar(" "), CChar("+"))
+            ' Spaces become '+'. For example, " hola mundo " becomes "hola+mundo"; every
+            ' other reserved character is percent-encoded for the query.
+            strTextoQueSeBusca = System.Uri.EscapeDataString(strTextoQueSeBusca).Replace("%20", "+")
             Dim strLinkBing As String = String.Format("https://www.bing.com/search?q={0}&form=NPCTXT", strTextoQueSeBusca)
             Using objProcessStartUrlCommnad As New InternetProcessStartUrlCommnad
                 objProcessStartUrlCommnad.Execute(strLinkBing)
