@@ -83,6 +83,7 @@ Public Class DelegateCommand
 
     Public Sub Execute(parameter As Object) Implements ICommand.Execute
         EstaEjecutandose = True
+        Try
         ' With the events off, exceptions from the action propagate to the caller.
         If (DispararEventosExecuterStartCompleted = False) Then
             _executeAction.Invoke(parameter)
@@ -108,7 +109,9 @@ Public Class DelegateCommand
                 OnExecuteCompleted(parameter, exTratarLetraraise)
             End Try
         End If
+        Finally
         EstaEjecutandose = False
+        End Try
     End Sub
 
     Protected Friend Sub OnExecuteStart(parameter As Object)
