@@ -240,7 +240,7 @@ Public Class InternetProcessStartUrlCommnad
         End If
     End Sub
 
-    Protected Shadows Sub Dispose(paramQuienMeLLama As Boolean)
+    Protected Overrides Sub Dispose(paramQuienMeLLama As Boolean)
         ' Si el objeto se ha liberado salgo
         If IsDisposed Then
             ' Salgo porque ya se libero
