@@ -54,7 +54,9 @@ Public Class MenuArchivoLoadTextoFicheroCommand
                     If txtBox.Text.Length > 0 Then
                         ' Si tiene texto, es que hay algo grabado
                         ' Vamos a comprabar si la operación de Cargar el fichero está permitida.
-                        PreguntarSiGuardoTextoViejo(txtBox)
+                        If PreguntarSiGuardoTextoViejo(txtBox) = False Then
+                            Return
+                        End If
                     End If
                     ' ------------------------------------------------------------
 
@@ -78,8 +80,6 @@ Public Class MenuArchivoLoadTextoFicheroCommand
                         'Tiene los valores para realizar el guardado del archivo.
                         If miDialogo.FicheroSalidaValorElegido IsNot Nothing Then
                             ' Paso por perfecto
-                            txtBox.Tag = CType(miDialogo.FicheroSalidaValorElegido.FullName, String)
-
                             ' Lectura del fichero de textos
                             Using miLeerTxt As New FileLoadTxtCqs2021(miDialogo.FicheroSalidaValorElegido)
                                 ' The text is read fully first and then assigned in one step. The
@@ -87,12 +87,14 @@ Public Class MenuArchivoLoadTextoFicheroCommand
                                 miLeerTxt.ExecuteTrabajo()
                                 txtBox.Text = miLeerTxt.TextoLeidoDelDisco
                             End Using
+                            txtBox.Tag = CType(miDialogo.FicheroSalidaValorElegido.FullName, String)
 
                         End If
                     End Using
                 End If
             Catch ex As Exception
                 ' Vamos a ver si pasa algo 
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButton.OK, MessageBoxImage.Error)
             Finally
                 'Se destruye el objeto
                 If txtBox IsNot Nothing Then
