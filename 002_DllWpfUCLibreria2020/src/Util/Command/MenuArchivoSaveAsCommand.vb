@@ -27,7 +27,7 @@ Public Class MenuArchivoSaveAsCommand
         ComandoNombre = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
         ComandoDescripcion = descriptionOutPut
         DispararEventosExecuterStartCompleted = False
-        KeyGesture = New KeyGesture(Key.None, ModifierKeys.None, "Ctrl+Shift+S")
+        KeyGesture = New KeyGesture(Key.S, ModifierKeys.Control Or ModifierKeys.Shift, "Ctrl+Shift+S")
         TextoParaInterfazUsuario = "Guardar como"
     End Sub
 
@@ -98,6 +98,7 @@ Public Class MenuArchivoSaveAsCommand
                 End If
             Catch ex As Exception
                 ' Vamos a ver si pasa algo 
+                System.Windows.MessageBox.Show("No se ha podido guardar el fichero." & Environment.NewLine & ex.Message, "Guardar como", System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Error)
             Finally
                 'Se destruye el objeto
                 If txtBox IsNot Nothing Then
