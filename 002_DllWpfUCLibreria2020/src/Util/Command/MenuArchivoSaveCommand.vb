@@ -117,6 +117,7 @@ Public Class MenuArchivoSaveCommand
                     End If
                 End If
             Catch ex As Exception
+                System.Windows.MessageBox.Show(ex.Message, TextoParaInterfazUsuario, System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Error)
                 ' Vamos a ver si pasa algo 
             Finally
                 'Se destruye el objeto
