@@ -17,8 +17,8 @@ Public NotInheritable Class MenuEdicionCopiarTodoCommand
         Me._canExecuteAction = AddressOf CmdCanExecute
         Me.ComandoNombre = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
         Me.ComandoDescripcion = "Copiar TODO el contenido de un TextBox en el portapapeles"
-        ' The gesture holds Key.None with no modifiers; "Ctrl+Shift+C" is only its display text.
-        Me.KeyGesture = New KeyGesture(Key.None, ModifierKeys.None, "Ctrl+Shift+C")
+        ' The gesture binds Ctrl+Shift+C, which is also its display text.
+        Me.KeyGesture = New KeyGesture(Key.C, ModifierKeys.Control Or ModifierKeys.Shift, "Ctrl+Shift+C")
         Me.DispararEventosExecuterStartCompleted = False
         Me.TextoParaInterfazUsuario = "Copiar Todo"
     End Sub
