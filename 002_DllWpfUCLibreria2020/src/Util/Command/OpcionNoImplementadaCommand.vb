@@ -10,8 +10,8 @@ Public NotInheritable Class OpcionNoImplementadaCommand
 
     Public Sub New()
         MyBase.New()
-        Me._executeAction = AddressOf Execute
-        Me._canExecuteAction = AddressOf CanExecute
+        Me._executeAction = AddressOf CmdExecute
+        Me._canExecuteAction = AddressOf CmdCanExecute
         Me.ComandoNombre = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
         Me.ComandoDescripcion = "Opción No Implementada"
         Me.DispararEventosExecuterStartCompleted = False
