@@ -47,9 +47,9 @@ Public Class FileSizeBytesToStringMenorTamañoPosibleConverter
         Dim unit As Integer = 0
 
         ' Divides by 1024 while the whole part of the quotient is at least 1, stopping at TB.
-        ' Example: 1536 gives 1.5 and shows "1.50 KB". Negative values stay in Bytes. A quotient
-        ' above Integer range (inputs from about 2.2e12) makes CInt throw OverflowException.
-        While CInt(Fix(Bytes / 1024)) > 0 AndAlso unit < Size.Length - 1
+        ' Example: 1536 gives 1.5 and shows "1.50 KB". Negative values stay in Bytes. The
+        ' quotient is compared as Single, so large inputs (disk sizes) reach TB.
+        While Fix(Bytes / 1024) > 0 AndAlso unit < Size.Length - 1
             Bytes = CSng(Bytes / 1024)
             unit += 1
         End While
