@@ -25,9 +25,9 @@ Public MustInherit Class HexadecimalBaseConverter
             Exit Function
         End If
         For Each CaracterEnCuestion In paramCadenaConUnNumeroHexadecimal
-            ' A pure code-range test: a character passes when it sorts from '0' through 'F'.
+            ' A code-range test: a character passes when it sorts from '0' through '9' or from 'A' through 'F'.
             ' CaracterHexadecimal_ValorNumericoDecimal still rejects anything outside 0-9 and A-F.
-            If CaracterEnCuestion.CompareTo("0"c) < 0 Or CaracterEnCuestion.CompareTo("F"c) > 0 Then
+            If CaracterEnCuestion.CompareTo("0"c) < 0 Or CaracterEnCuestion.CompareTo("F"c) > 0 Or (CaracterEnCuestion.CompareTo("9"c) > 0 And CaracterEnCuestion.CompareTo("A"c) < 0) Then
                 EsUnNumeroHexadecimal = False
                 Exit For
             End If
