@@ -40,15 +40,15 @@ Friend Class StringToIntegerConverter
     End Function
 
     ''' <summary>
-    ''' The sign is dropped: -42 becomes "42", so a round trip of a negative value comes back
-    ''' positive.
+    ''' The sign is kept: -42 becomes "-42", so a round trip of a negative value comes back
+    ''' negative.
     ''' </summary>
     Private Shared Function ConvertirNumeroToTexto(unNumeroInteger As Integer) As String
         If unNumeroInteger = 0 Then
             Return "0"
         End If
         If unNumeroInteger < 0 Then
-            unNumeroInteger = 0 - unNumeroInteger
+            Return System.Convert.ToString(unNumeroInteger, System.Globalization.CultureInfo.CurrentCulture)
         End If
         Dim ValorDevuelto As String
         Try
