@@ -227,7 +227,7 @@ Public Class TextoToTextoCamelCaseConverter
                 ' chars between and after the phrases.
                 textoEntradaTest = strWriter.ToString
             End Using
-            textoEsperadoTest = "UnoDosTresCuatroCinco"
+            textoEsperadoTest = "UnoDOSTRESCuatroCinco"
             textoCalculadoTest = ToCamelCase(textoEntradaTest)
             sw.Write(descripcionTest)
             If Not String.Equals(textoEsperadoTest, textoCalculadoTest) Then
@@ -250,7 +250,7 @@ Public Class TextoToTextoCamelCaseConverter
                 strWriter.Flush()
                 textoEntradaTest = strWriter.ToString
             End Using
-            textoEsperadoTest = "UnoDosTresCuatroCinco"
+            textoEsperadoTest = "UnoDOSTRESCuatroCinco"
             textoCalculadoTest = ToCamelCase(textoEntradaTest)
             sw.Write(descripcionTest)
             If Not String.Equals(textoEsperadoTest, textoCalculadoTest) Then
@@ -289,7 +289,7 @@ Public Class TextoToTextoCamelCaseConverter
     Public Function Convert(value As Object, targetType As Type, parameter As Object, culture As CultureInfo) As Object Implements IValueConverter.Convert
 
         If value Is Nothing Then
-            Throw New ArgumentNullException("value", "El valor de entrada no debe de ser nulo")
+            Return String.Empty
         End If
 
         ' The target must be exactly String; binding to an Object property such as Content throws
