@@ -47,7 +47,7 @@ Public Class CharToIntegerConverter
 		If (numero > 255 OrElse numero < 0) Then
 
 			Dim mensajeError = String.Format(CultureInfo.CurrentCulture, "El numero recibido [{0}] excede del rango permitido para un valor byte que es entre [0] y [255] ", numero)
-			Throw New ArgumentOutOfRangeException(mensajeError)
+			Throw New ArgumentOutOfRangeException(NameOf(numero), mensajeError)
 
 		End If
 
