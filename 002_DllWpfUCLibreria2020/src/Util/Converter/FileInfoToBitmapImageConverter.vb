@@ -173,7 +173,7 @@ Public Class FileInfoToBitmapImageConverter
 		If value Is Nothing Then Throw New ArgumentNullException(NameOf(value), "El valor de entrada no debe de ser nulo")
 		' A Nothing target type is allowed here. Only a non-matching type is rejected.
 		If targetType IsNot Nothing Then
-			If targetType IsNot GetType(BitmapImage) Then Throw New ArgumentException("El tipo  convertido tiene que ser exactamente [System.Windows.Media.Imaging.BitmapImage] ", NameOf(targetType))
+			If Not targetType.IsAssignableFrom(GetType(BitmapImage)) Then Throw New ArgumentException("El tipo  convertido tiene que ser exactamente [System.Windows.Media.Imaging.BitmapImage] ", NameOf(targetType))
 		End If
 
 		Try
