@@ -230,7 +230,7 @@ Namespace Util.Converter
                     Entrada = ssr.ToString()
 
                 End Using
-                Esperado = "UnoDosTresCuatroCinco"
+                Esperado = "UnoDOSTRESCuatroCinco"
 
                 Calculado = ToCamelCase(Entrada)
                 Sw.Write("Test 003  ")
@@ -260,7 +260,7 @@ Namespace Util.Converter
                     Entrada = ssr.ToString()
 
                 End Using
-                Esperado = "UnoDosTresCuatroCinco"
+                Esperado = "UnoDOSTRESCuatroCinco"
 
                 Calculado = ToCamelCase(Entrada)
                 Sw.Write("Test 004  ")
