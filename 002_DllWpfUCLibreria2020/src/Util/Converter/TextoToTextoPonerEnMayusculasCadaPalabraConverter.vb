@@ -214,7 +214,7 @@ Namespace Util.Converter
 
             ' Entrada del valor
             If value Is Nothing Then
-                Throw New ArgumentNullException("value", "El valor de entrada no debe de ser nulo")
+                Return String.Empty
             End If
 
             ' El tipo de salida tiene que ser String
