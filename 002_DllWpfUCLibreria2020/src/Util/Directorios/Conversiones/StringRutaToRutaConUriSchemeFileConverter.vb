@@ -18,7 +18,7 @@ Namespace Util.Directorios.Conversiones
         Private campoDisposedValue As Boolean
 
         ''' <summary>
-        ''' Adds the Uri.UriSchemeFile text in front of the path and turns every "\" into "/". Input
+        ''' Adds the Uri.UriSchemeFile text and Uri.SchemeDelimiter in front of the path and turns every "\" into "/". Input
         ''' that already starts with that text is returned unchanged, slashes included.
         ''' </summary>
         Public Shared Function Convert(paramNombreFicheroString As String) As String
@@ -31,12 +31,11 @@ Namespace Util.Directorios.Conversiones
             Dim retCadena As String
             retCadena = paramNombreFicheroString
 
-            ' The CurrentCulture comparison is case-sensitive, so a differently cased prefix
-            ' counts as missing and a second prefix is added. ConvertBack matches the prefix in
-            ' any case.
-            If Not retCadena.StartsWith(Uri.UriSchemeFile, StringComparison.CurrentCulture) Then
+            ' The prefix is matched in any case, as in ConvertBack.
+            Dim prefijo As String = Uri.UriSchemeFile & Uri.SchemeDelimiter
+            If Not retCadena.StartsWith(prefijo, StringComparison.OrdinalIgnoreCase) Then
 
-                retCadena = Uri.UriSchemeFile & retCadena
+                retCadena = prefijo & retCadena
                 retCadena = retCadena.Replace(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar)
 
             End If
@@ -59,11 +58,12 @@ Namespace Util.Directorios.Conversiones
             Dim retCadena As String
             retCadena = paramNombreFicheroString
 
-            If retCadena.ToUpper(System.Globalization.CultureInfo.CurrentCulture).StartsWith(Uri.UriSchemeFile.ToUpper(System.Globalization.CultureInfo.CurrentCulture), StringComparison.CurrentCulture) Then
+            Dim prefijo As String = Uri.UriSchemeFile & Uri.SchemeDelimiter
+            If retCadena.StartsWith(prefijo, StringComparison.OrdinalIgnoreCase) Then
 
-                ' Exactly the scheme length is removed. Any separators right after it stay and
+                ' The scheme and its delimiter are removed. Any further separators stay and
                 ' become "\". Text without the prefix keeps its forward slashes.
-                retCadena = retCadena.Substring(Uri.UriSchemeFile.Length)
+                retCadena = retCadena.Substring(prefijo.Length)
                 retCadena = retCadena.Replace(Path.AltDirectorySeparatorChar, Path.DirectorySeparatorChar)
             End If
 
@@ -100,10 +100,10 @@ Namespace Util.Directorios.Conversiones
                                 parameter As Object,
                                 culture As Globalization.CultureInfo) As Object Implements IValueConverter.Convert
 
-            ' Nothing throws out of the binding. Blank text and failed conversions are caught
+            ' Nothing gives Nothing. Blank text and failed conversions are caught
             ' inside the Try and give Nothing instead.
             If value Is Nothing Then
-                Throw New ArgumentNullException(paramName:=NameOf(value), message:="El valor de entrada no debe de ser nulo")
+                Return Nothing
             End If
 
             Try
@@ -139,7 +139,7 @@ Namespace Util.Directorios.Conversiones
                                     parameter As Object,
                                     culture As Globalization.CultureInfo) As Object Implements IValueConverter.ConvertBack
 
-            ' Same rule as Convert: Nothing throws, and any other failure returns Nothing.
+            ' Nothing throws here, and any other failure returns Nothing.
             If value Is Nothing Then
                 Throw New ArgumentNullException(paramName:=NameOf(value), message:="El valor de entrada no debe de ser nulo")
             End If
