@@ -31,9 +31,11 @@ Namespace Util.Directorios
 
             paramUnaRuta = paramUnaRuta.Trim
 
-            ' Any single character is treated as a drive letter, so "C" becomes "C:\" and "x"
-            ' becomes "x:\".
-            If paramUnaRuta.Length = 1 Then
+            ' Any single character other than a separator or "." is treated as a drive letter,
+            ' so "C" becomes "C:\" and "x" becomes "x:\".
+            If paramUnaRuta.Length = 1 AndAlso
+               paramUnaRuta(0) <> Path.DirectorySeparatorChar AndAlso
+               paramUnaRuta(0) <> "."c Then
                 paramUnaRuta = paramUnaRuta & ":" & Path.DirectorySeparatorChar
             End If
 
