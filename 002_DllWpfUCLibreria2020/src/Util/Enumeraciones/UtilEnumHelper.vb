@@ -51,6 +51,7 @@ Namespace Util.Enumeraciones
             ' The field is looked up by the value's name. The member's Description wins, and its
             ' name is the fallback.
             Dim fieldInfo = value.[GetType]().GetField(value.ToString())
+            If fieldInfo Is Nothing Then Return value.ToString()
 
             Dim atributo As DescriptionAttribute = TryCast(Attribute.GetCustomAttribute(fieldInfo, GetType(DescriptionAttribute)), DescriptionAttribute)
 
