@@ -57,7 +57,7 @@ Namespace Util
 
             ' Debemos controlar que los parámetros principales NO son nulos
             If String.IsNullOrWhiteSpace(message) Then
-                Throw New ArgumentException("Falta un [Mensaje] describiendo el error", message)
+                Throw New ArgumentException("Falta un [Mensaje] describiendo el error", NameOf(message))
             End If
             If (innerException Is Nothing) Then
                 Throw New ArgumentException("Falta el objeto [System.Exception] que contiene el error", innerException)
@@ -80,6 +80,13 @@ Namespace Util
         Protected Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo,
             ByVal context As System.Runtime.Serialization.StreamingContext)
             MyBase.New(info, context)
+            TextoDelError = info.GetString("TextoDelError")
+        End Sub
+
+        Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo,
+            ByVal context As System.Runtime.Serialization.StreamingContext)
+            MyBase.GetObjectData(info, context)
+            info.AddValue("TextoDelError", TextoDelError)
         End Sub
 
 
