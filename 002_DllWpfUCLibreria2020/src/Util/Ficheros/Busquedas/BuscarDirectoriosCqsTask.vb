@@ -254,7 +254,12 @@ Public Class BuscarDirectoriosCqsTask : Inherits VariablesTaskBase : Implements 
             log.WriteEntry(ContadoresDirectorios.ZToInforme)
 
             'Paso 9: Componiendo el la salida de mensaje
-            TaskStatus = System.Threading.Tasks.TaskStatus.RanToCompletion
+            If TaskStatus = System.Threading.Tasks.TaskStatus.Canceled Then
+                ResultadoValidacion = New Controls.ValidationResult(False, "Tarea cancelada por el usuario")
+                log.WriteEntryWarning("Tarea cancelada por el usuario")
+            Else
+                TaskStatus = System.Threading.Tasks.TaskStatus.RanToCompletion
+            End If
         Catch ex As Exception
             TaskStatus = System.Threading.Tasks.TaskStatus.Faulted
             Dim strMensaje As String
@@ -347,11 +352,12 @@ Public Class BuscarDirectoriosCqsTask : Inherits VariablesTaskBase : Implements 
 
             'Programa que se llama recursivamente.
             For Each directorio As String In System.IO.Directory.GetDirectories(paramDirectorioString)
-                paramDirectorioString = UtilDirectorios.RutaAñadirAlFinalElCaracterDirectorySeparatorChar(paramDirectorioString)
+                Dim DirectorioString As String
+                DirectorioString = UtilDirectorios.RutaAñadirAlFinalElCaracterDirectorySeparatorChar(directorio)
                 ' Directory.GetDirectories throws on folders it cannot read. That exception
                 ' reaches the Catch in CargarDirectorios, so the whole run ends Faulted. Folders
                 ' already collected stay in the collection.
-                CargarDirectoriosRecursiva(directorio)
+                CargarDirectoriosRecursiva(DirectorioString)
             Next
         End If
     End Sub
