@@ -420,11 +420,10 @@ Namespace Util.Ficheros.Busquedas
                             ' 4 TRIS Control para el SetProcess
                             If Progress IsNot Nothing Then
                                 campoPorcentajeTextoInformacion = String.Format("Tratando el fichero [{0}] ", varFicheros)
-                                ' ValorParcial starts each directory at that directory's index and
-                                ' then goes up by one per file. So in directory 2 of 5 with 3
-                                ' files it reports 2, then 3, 4 and 5, against a total of 5. It is
-                                ' reset to i when the next directory starts.
-                                ProcentajeEvent.ValorParcial += 1
+                                ' ValorParcial stays at the current directory's index for each of
+                                ' its files. So in directory 2 of 5 with 3 files it reports 2 for
+                                ' every file, against a total of 5.
+                                ProcentajeEvent.ValorParcial = i
                                 ProcentajeEvent.Identificador = campoPorcentajeTextoInformacion
                                 Progress.Report(ProcentajeEvent)
                             End If
