@@ -256,12 +256,24 @@ Public Class NombreFicheroStringValidationRule
         ' #######################################################################################################
 
         ' Si la carpeta no está en la cadena, puede significar que sea el archivo de la carpeta actual.
-        Dim lCarpeta As String = Path.GetDirectoryName(NombreCompletoFicheroQueSeAnalizaString)
+        Dim lCarpeta As String = Nothing
+        Try
+            lCarpeta = Path.GetDirectoryName(NombreCompletoFicheroQueSeAnalizaString)
+        Catch ex As Exception
+            lIsValid = False
+            lTipoProblema = TipoProblemaValidacionE.Exception
+            lMensaje = ComponerMensajeParaErrorContent(lIsValid,
+                                             System.Reflection.MethodBase.GetCurrentMethod.Name,
+                                             lTipoProblema,
+                                            String.Format("ERROR - La ruta de acceso especificada no es válida [{0}] - [{1}]", NombreCompletoFicheroQueSeAnalizaString, ex.Message))
+            _ResultadoValidacion = New ResultadoValidacionPersonalizada(lIsValid, lTipoProblema, lMensaje)
+            Return _ResultadoValidacion
+        End Try
         ' Only a directory part longer than 3 characters is checked. "C:\datos\a.txt" gives
         ' "C:\datos" (8) and is checked. "C:\a.txt" gives "C:\" (3) and is not checked. A bare
         ' "a.txt" gives "", is not checked, and FileInfo resolves it against the current
         ' directory.
-        If lCarpeta.Length > 3 Then
+        If lCarpeta IsNot Nothing AndAlso lCarpeta.Length > 3 Then
             ' Existe un elemento en la ruta de acceso, debe verificar que existe en el discco.
             Try
                 Dim lDiTmp As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(lCarpeta)
@@ -278,6 +290,7 @@ Public Class NombreFicheroStringValidationRule
             Catch ex As Exception
                 ' A malformed directory text can make DirectoryInfo throw. This is reported with
                 ' the generic Exception type and stops the validation.
+                lIsValid = False
                 lTipoProblema = TipoProblemaValidacionE.Exception
                 lMensaje = ComponerMensajeParaErrorContent(False,
                                              System.Reflection.MethodBase.GetCurrentMethod.Name,
