@@ -122,6 +122,7 @@ Namespace Util.IO
 
         ' EN nuestro caso no se usa, podemos necesitarlo el día de mañana
 
+        <NonSerialized()>
         Public Event CanExecuteChanged As EventHandler
 
 
