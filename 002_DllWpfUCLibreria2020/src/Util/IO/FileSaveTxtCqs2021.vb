@@ -88,7 +88,7 @@ Namespace Util.IO
                     paramTextoQueSeGrabaEnDisco,
                     paramCodificacion,
                     "Los parámetros de entrada no pasan el control",
-                    New ArgumentNullException(paramTextoQueSeGrabaEnDisco,
+                    New ArgumentNullException(If(paramNombreFicheroFileInfo Is Nothing, NameOf(paramNombreFicheroFileInfo), If(paramCodificacion Is Nothing, NameOf(paramCodificacion), NameOf(paramTextoQueSeGrabaEnDisco))),
                                               "Los parámetros de entrada no pasan el control"))
             End If
             '
