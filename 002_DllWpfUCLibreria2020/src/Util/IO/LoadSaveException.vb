@@ -12,7 +12,7 @@ Public Class LoadSaveException
         End If
     End Sub
     Public Sub New(innerException As Exception)
-        MyBase.New(innerException.Message, innerException)
+        MyBase.New(If(innerException IsNot Nothing, innerException.Message, Nothing), innerException)
         If innerException Is Nothing Then
             Throw New ArgumentException("Falta el objeto 'Exception' que contiene el error", innerException)
         End If
