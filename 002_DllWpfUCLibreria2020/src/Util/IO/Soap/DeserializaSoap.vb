@@ -346,7 +346,10 @@ Public Class DeserializaSoap
                                            Nothing,
                                            mensajeAuxiliar
                                            )
-            Throw New ArgumentNullException(mensaje)
+            Throw New ArgumentNullException(If(paramNombreFicheroFileInfo Is Nothing,
+                                               "paramNombreFicheroFileInfo",
+                                               "paramCodificacion"),
+                                            mensaje)
         End If
     End Sub 'AuxArgumentNullException
 
@@ -478,7 +481,7 @@ Public Class DeserializaSoap
     Public Function CanExecute() As Boolean Implements ICommandSencilla.CanExecute
         Dim resultado As Boolean = True
 
-        If (Not (Not NombreFicheroFileInfo Is Nothing AndAlso Not ObjetoQueSeDeserializa Is Nothing)) _
+        If (NombreFicheroFileInfo Is Nothing) _
             OrElse (Codificacion Is Nothing) Then
             resultado = False
         End If
