@@ -79,7 +79,7 @@ Namespace Util.IO.Soap
 
                 If MiOpenFileDialog.ShowDialog() = True Then
                     Me._NombreFicheroOpenFileDialog = MiOpenFileDialog.FileName
-                    Using fs As New FileStream(MiOpenFileDialog.FileName, FileMode.Open)
+                    Using fs As New FileStream(MiOpenFileDialog.FileName, FileMode.Open, FileAccess.Read)
                         Dim sf As New SoapFormatter
                         Me._ObjetoQueSeDeserializa = sf.Deserialize(fs)
                     End Using
