@@ -181,7 +181,9 @@ Namespace Util.IO
             pfileDialog.CheckPathExists = Me.CheckPathExists
             pfileDialog.ValidateNames = Me.ValidateNames
             pfileDialog.AddExtension = Me.AddExtension
-            pfileDialog.DefaultExt = Me.DefaultExt
+            If Not String.IsNullOrEmpty(Me.DefaultExt) Then
+                pfileDialog.DefaultExt = Me.DefaultExt
+            End If
             pfileDialog.Title = Me.TituloCuadroDialogo
         Catch ex As Exception
             If ex.InnerException Is Nothing Then
