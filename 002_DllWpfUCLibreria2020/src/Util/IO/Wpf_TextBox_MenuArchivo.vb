@@ -85,6 +85,7 @@ Public Class Wpf_TextBox_MenuArchivo
 
 #Region "Para poder distinguir los ficheros que siu esram en pantalla pero no se han grabado en el disco"
     Private campoPendienteDeGrabar As Boolean
+    Private ReadOnly nombreFicheroInicial As FileInfo
     Public ReadOnly Property PendienteDeGrabar As Boolean
         Get
             Return campoPendienteDeGrabar
@@ -101,6 +102,7 @@ Public Class Wpf_TextBox_MenuArchivo
     ''' </summary>
     Public Sub New(paramReferenciaTextBox As TextBox)
         Me.CampoReferenciaTextBox = paramReferenciaTextBox
+        nombreFicheroInicial = MyBase.NombreFicheroFileInfo
 
     End Sub
 
@@ -114,6 +116,7 @@ Public Class Wpf_TextBox_MenuArchivo
     ''' </summary>
     Public Sub FileNew()
         Me.CampoReferenciaTextBox.Clear()
+        Me.NombreFicheroFileInfo = nombreFicheroInicial
         campoPendienteDeGrabar = False
         OnTextChanged()
     End Sub
@@ -130,6 +133,7 @@ Public Class Wpf_TextBox_MenuArchivo
             DialogoObtenerNombreFile.FullName = Me.ObjLector.NombreCompletoFicheroString
             If DialogoObtenerNombreFile.ShowDialog() = True Then
 
+                Dim nombreAnterior As FileInfo = Me.NombreFicheroFileInfo
                 Me.FullName = DialogoObtenerNombreFile.FullName
                 Me.ObjLector.NombreCompletoFicheroString = DialogoObtenerNombreFile.FullName
                 Me.ObjLector.ExecuteTrabajo()
@@ -141,11 +145,11 @@ Public Class Wpf_TextBox_MenuArchivo
                 Me.CampoReferenciaTextBox.CaretIndex = Me.CampoReferenciaTextBox.SelectionStart + (Me.CampoReferenciaTextBox.SelectedText.Length)
                 Me.CampoReferenciaTextBox.SelectedText = String.Empty
 
-                Me.NombreFicheroFileInfo = Me.ObjLector.NombreFicheroFileInfo
+                Me.NombreFicheroFileInfo = nombreAnterior
 
-                ' The edits above fire TextChanged, which sets the flag; this resets it after
-                ' them.
-                campoPendienteDeGrabar = False
+                ' The merged text is not on disk yet, so it stays marked as unsaved unless the
+                ' box is empty.
+                campoPendienteDeGrabar = (Me.CampoReferenciaTextBox.Text.Length > 0)
 
                 'dispara el envento publico de  RaiseEvent TextChanged(Me, New EventArgs)
                 OnTextChanged()
