@@ -66,7 +66,7 @@ Namespace Util.IO.Xml
             Try
                 ' This throws ArgumentNullException when the object is Nothing. The XML is stored
                 ' before the disk write, so CadenaXml keeps the text even if writing fails.
-                campoCadenaXml = ExecuteCreacionCadenaXml(ObjetoQueSeSerializa)
+                campoCadenaXml = ExecuteCreacionCadenaXml(ObjetoQueSeSerializa, If(Codificacion, System.Text.Encoding.UTF8))
 
                 'Paso el texto en memoria (variable) al disco 
                 Using ElFile As New FileSaveTxtCqs2021(NombreFicheroFileInfo)
@@ -91,6 +91,9 @@ Namespace Util.IO.Xml
 
 #Region "Métodos de Shared"
         Private Shared Function ExecuteCreacionCadenaXml(paramObjetoQueSeSerializa As Object) As String
+            Return ExecuteCreacionCadenaXml(paramObjetoQueSeSerializa, System.Text.Encoding.UTF8)
+        End Function
+        Private Shared Function ExecuteCreacionCadenaXml(paramObjetoQueSeSerializa As Object, paramCodificacion As System.Text.Encoding) As String
             AuxArgumentNullException(paramObjetoQueSeSerializa)
             Try
                 Dim Resultado As String
@@ -98,14 +101,16 @@ Namespace Util.IO.Xml
                     ' Built from the runtime type, so a derived instance is written as its own
                     ' type and not as a base type.
                     Dim Serializer As New System.Xml.Serialization.XmlSerializer(paramObjetoQueSeSerializa.GetType)
-                    Serializer.Serialize(ElmemorySteam, paramObjetoQueSeSerializa)
+                    Using ElXmlWriter As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(ElmemorySteam, New System.Xml.XmlWriterSettings With {.Encoding = paramCodificacion, .Indent = True})
+                        Serializer.Serialize(ElXmlWriter, paramObjetoQueSeSerializa)
+                    End Using
                     ' Rewind is needed because serialization leaves the position at the end.
                     ' Without it, ReadToEnd returns an empty string.
                     ElmemorySteam.Seek(0, SeekOrigin.Begin)
 
                     ' Disposing the reader also closes the memory stream. The outer Using then
                     ' disposes it a second time, which MemoryStream tolerates.
-                    Using ElReader As New StreamReader(ElmemorySteam)
+                    Using ElReader As New StreamReader(ElmemorySteam, paramCodificacion)
                         Resultado = ElReader.ReadToEnd
                     End Using
 
