@@ -163,16 +163,22 @@ Namespace Util.Interfaces
 
         Private Sub NotifyDataErrorInfoSetListaErrores(ByVal listaErrores As Dictionary(Of String, String))
             ' The clear runs before the null check, so Nothing or an empty dictionary removes all
-            ' errors. Cleared properties get no ErrorsChanged; only re-added ones do, one event
+            ' errors. Each cleared property gets ErrorsChanged; re-added ones also get one event
             ' each.
-            _diccionarioErrores.Clear()
-            If listaErrores Is Nothing OrElse listaErrores.Count = 0 Then
-                Return
-            End If
+            SyncLock _lockDiccionarioErrores
+                Dim propiedadesBorradas As New List(Of String)(_diccionarioErrores.Keys)
+                _diccionarioErrores.Clear()
+                For Each propiedad As String In propiedadesBorradas
+                    OnErrorsChanged(propiedad)
+                Next
+                If listaErrores Is Nothing OrElse listaErrores.Count = 0 Then
+                    Return
+                End If
 
-            For Each elemento As KeyValuePair(Of String, String) In listaErrores
-                NotifyDataErrorInfoAddUnError(elemento.Value, elemento.Key)
-            Next
+                For Each elemento As KeyValuePair(Of String, String) In listaErrores
+                    NotifyDataErrorInfoAddUnError(elemento.Value, elemento.Key)
+                Next
+            End SyncLock
         End Sub
 
 #End Region
