@@ -22,8 +22,8 @@ Public NotInheritable Class WpfLanzarLink
             Return New ValidationResult(False, "Problema - Parámetro 'RecursoALanzar' con valor Nothing o Empty")
         Else
             Dim comp As New Computer
-            ' This check runs for every resource, local folders and files included.
-            If comp.Network.IsAvailable = False Then
+            ' This check is skipped for local folders and files that exist.
+            If comp.Network.IsAvailable = False AndAlso Not System.IO.Directory.Exists(RecursoALanzar) AndAlso Not System.IO.File.Exists(RecursoALanzar) Then
                 Return New ValidationResult(False, "Problema - No hay conexión con Internet. No se puede cargar el recurso")
             Else
                 ' Opens the resource with its default program; a failure to start it throws rather
