@@ -102,6 +102,8 @@ Public NotInheritable Class WpfLanzarUnTextoToNavegador
                 directorioTemp.Create()
                 borrarDirectorioTemp = True
             End If
+            ' Only the name of the temporary file is needed; the empty file itself is removed.
+            File.Delete(rutaFichTemporal)
             ' A leftover file with the same name is removed before writing.
             If fichTempHtml.Exists Then
                 fichTempHtml.Delete()
