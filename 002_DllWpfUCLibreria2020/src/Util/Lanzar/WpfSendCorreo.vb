@@ -1,5 +1,6 @@
 Imports Dll_Wpf_UC_Libreria_2020.Util.UtilConverter
 Imports Dll_Wpf_UC_Libreria_2020.Util.Command
+Imports System
 Imports System.Windows
 
 Namespace Util.Lanzar
@@ -63,19 +64,18 @@ Public NotInheritable Class WpfSendCorreo
             End If
 
             Dim auxDireccionCorreoElectronico As String = "mailto:falta@falta.falta"
-            ' Local time, zero-padded to yyyy/MM/dd HH:mm:ss. Each part reads Date.Now separately,
-            ' so a call across a second or day boundary can mix two instants.
-            Dim auxTextoDelAsunto As String = $"Texto enviado a las: {Date.Now.Year,4:0000}/{Date.Now.Month,2:00}/{Date.Now.Day,2:00} {Date.Now.Hour,2:00}:{Date.Now.Minute,2:00}:{Date.Now.Second,2:00} "
+            ' Local time, zero-padded to yyyy/MM/dd HH:mm:ss. Date.Now is read once, so every part
+            ' comes from the same instant.
+            Dim auxAhora As Date = Date.Now
+            Dim auxTextoDelAsunto As String = $"Texto enviado a las: {auxAhora.Year,4:0000}/{auxAhora.Month,2:00}/{auxAhora.Day,2:00} {auxAhora.Hour,2:00}:{auxAhora.Minute,2:00}:{auxAhora.Second,2:00} "
             Dim auxTextoDelCuerpoMensaje As String = Me.TextoQueSeEnviaPorCorreo
-            ' The body is converted with SoloAngulitos and Xml before it goes into the URL.
-            auxTextoDelCuerpoMensaje = ConvertEntidades.CaracterToEntidad(auxTextoDelCuerpoMensaje,
-                                                                          EConvertir.SoloAngulitos, EEntidades.Xml)
+            ' The body is percent-encoded before it goes into the URL.
+            auxTextoDelCuerpoMensaje = Uri.EscapeDataString(auxTextoDelCuerpoMensaje)
 
             Dim auxUrlCompleta As String = String.Empty
-            ' Subject and body go into the query exactly as built. This method adds no URL
-            ' escaping, so an ampersand or question mark in the text becomes part of the query
-            ' string.
-            auxUrlCompleta = String.Format("{0}?subject={1}&body={2}", auxDireccionCorreoElectronico, auxTextoDelAsunto, auxTextoDelCuerpoMensaje)
+            ' Subject and body go into the query percent-encoded, so an ampersand or question mark
+            ' in the text stays part of its value.
+            auxUrlCompleta = String.Format("{0}?subject={1}&body={2}", auxDireccionCorreoElectronico, Uri.EscapeDataString(auxTextoDelAsunto), auxTextoDelCuerpoMensaje)
 
             Using auxClaseLanzarCorrero As New InternetProcessStartUrlCommnad()
                 auxClaseLanzarCorrero.Execute(auxUrlCompleta)
