@@ -69,6 +69,7 @@ Namespace Util.NomFic
                     sw.WriteLine("GetType: [{0}]", ex.GetType.ToString)
                     sw.WriteLine("Message: [{0}]", ex.Message)
                     sw.WriteLine("/Eof")
+                    Throw New Exception(sw.ToString, ex)
 
                 End Using
 
