@@ -197,8 +197,8 @@ Public Class PorcentajeRealizado2021
     Public Shared Function Create(pValorParcial As Int64, pValorCienPorCien As Int64, pIdentificacionObjetoLanzador As String) As PorcentajeRealizado2021
         Return New PorcentajeRealizado2021() With
         {
-            .ValorParcial = pValorParcial,
             .Valor100Por100 = pValorCienPorCien,
+            .ValorParcial = pValorParcial,
             ._identificacionObjetoLanzador = pIdentificacionObjetoLanzador
         }
     End Function
@@ -208,7 +208,7 @@ Public Class PorcentajeRealizado2021
     ''' </summary>
     Protected Sub New()
         ' Defaults are 0, 0 and "PorcentajeRealizado". IsEmpty expects 0, 100 and an empty
-        ' identifier, so an instance from CreateNew or Empty is not IsEmpty until Reset is called.
+        ' identifier, so an instance from CreateNew is not IsEmpty until Reset is called. Empty calls Reset.
         Me.New(0, 0, "PorcentajeRealizado")
     End Sub
 
@@ -244,11 +244,11 @@ Public Class PorcentajeRealizado2021
     ''' Constructor principal
     ''' </summary>
     Public Sub New(ByVal paramValorParcial As Long, ByVal paranValorCienPorCien As Long, ByVal paramIdentificacionObjetoLanzador As String)
-        ' ValorParcial is set while Valor100Por100 is still 0, so it is not clamped against the
-        ' new total. With 150 and 100, ValorParcial stays 150 and ValorParcialNoRealizado is -50.
-        ' Create behaves the same because its initializer sets ValorParcial first.
-        Me.ValorParcial = paramValorParcial
+        ' Valor100Por100 is set first, so ValorParcial is clamped against the new total. With 150
+        ' and 100, ValorParcial becomes 100. Create behaves the same because its initializer sets
+        ' Valor100Por100 first.
         Me.Valor100Por100 = paranValorCienPorCien
+        Me.ValorParcial = paramValorParcial
 
         Me._identificacionObjetoLanzador = paramIdentificacionObjetoLanzador
     End Sub
@@ -473,12 +473,12 @@ Public Class PorcentajeRealizado2021
                     Else 'No queda ningún segundo
 
                         ' Under a minute, 11 to 59 seconds are shown whole. Up to 10 seconds add
-                        ' hundredths from Milliseconds / 10. The width-2 field pads with a space:
-                        ' 7 s 340 ms prints " 7.34", and 7 s 40 ms prints " 7. 4".
+                        ' hundredths from Milliseconds \ 10, truncated and zero-padded:
+                        ' 7 s 340 ms prints " 7.34", and 7 s 40 ms prints " 7.04".
                         If paramElapsedTime.Seconds > 10 Then
                             auxElapsedEstimatedTiempoRestante = String.Format("Quedan menos de {0,2:#0} segundos", paramElapsedTime.Seconds)
                         Else
-                            auxElapsedEstimatedTiempoRestante = String.Format("{0,2:#0}.{1,2:#0} segundos", paramElapsedTime.Seconds, (paramElapsedTime.Milliseconds / 10))
+                            auxElapsedEstimatedTiempoRestante = String.Format("{0,2:#0}.{1:00} segundos", paramElapsedTime.Seconds, (paramElapsedTime.Milliseconds \ 10))
                         End If
 
                     End If
@@ -517,7 +517,9 @@ Public Class PorcentajeRealizado2021
     ''' Devuelve un objeto vacio de tipoPorcentajeRealizado.
     ''' </summary>
     Public Shared Function Empty() As PorcentajeRealizado2021
-        Return CreateNew()
+        Dim auxVacio As PorcentajeRealizado2021 = CreateNew()
+        auxVacio.Reset()
+        Return auxVacio
     End Function
 
     ''' <summary>
