@@ -267,6 +267,9 @@ Namespace Util
         Public Overrides Function ToString() As String
             ' Devolvemos la versión entera con la cadena URI cmpleta. 
             ' Con todas las protecciones y modificaciones.
+            If (_localUri Is Nothing) Then
+                Return String.Empty
+            End If
             Return _localUri.ToString()
         End Function
 
@@ -443,7 +446,7 @@ Namespace Util
         ''' Turns free text into an absolute address. On success IsValid is True and ErrorContent
         ''' holds the canonical string; on a parse failure IsValid is False and ErrorContent holds
         ''' the parser's message. Null or empty input throws instead. The first match wins, in this
-        ''' order: file, ftp, gopher, https, news, nntp, mailto, any "@", then http as the fallback.
+        ''' order: file, ftp, gopher, https, news, nntp, mailto, any "@" without "/", then http as the fallback.
         ''' </summary>
         Friend Shared Function CorregirComprobarURI(ByVal pUnaDireccionURI As String) As ValidationResult
 
@@ -484,7 +487,7 @@ Namespace Util
                 '' 1.- Cuando comienza con el protocolo [ftp.]
                 '' 2.- Cuando comienza con la declaracion del protocolo [ftp:]
                 ''
-                binputAux = pUnaDireccionURI.Substring(0, Uri.UriSchemeFtp.Length + 1)
+                binputAux = PrefijoAux(pUnaDireccionURI, Uri.UriSchemeFtp.Length + 1)
 
                 inputMinusculasAux = binputAux.ToLower
 
@@ -504,7 +507,7 @@ Namespace Util
 
             If (Not comprobacionYaRealizada) Then
 
-                binputAux = pUnaDireccionURI.Substring(0, Uri.UriSchemeGopher.Length + 1)
+                binputAux = PrefijoAux(pUnaDireccionURI, Uri.UriSchemeGopher.Length + 1)
 
                 inputMinusculasAux = binputAux.ToLower
 
@@ -523,7 +526,7 @@ Namespace Util
 
             If (Not comprobacionYaRealizada) Then
 
-                binputAux = pUnaDireccionURI.Substring(0, Uri.UriSchemeHttps.Length + 1)
+                binputAux = PrefijoAux(pUnaDireccionURI, Uri.UriSchemeHttps.Length + 1)
 
                 inputMinusculasAux = binputAux.ToLower
 
@@ -537,7 +540,7 @@ Namespace Util
 
             If (Not comprobacionYaRealizada) Then
 
-                binputAux = pUnaDireccionURI.Substring(0, Uri.UriSchemeNews.Length + 1)
+                binputAux = PrefijoAux(pUnaDireccionURI, Uri.UriSchemeNews.Length + 1)
 
                 inputMinusculasAux = binputAux.ToLower
 
@@ -556,7 +559,7 @@ Namespace Util
 
             If (Not comprobacionYaRealizada) Then
 
-                binputAux = pUnaDireccionURI.Substring(0, Uri.UriSchemeNntp.Length + 1)
+                binputAux = PrefijoAux(pUnaDireccionURI, Uri.UriSchemeNntp.Length + 1)
 
                 inputMinusculasAux = binputAux.ToLower
 
@@ -568,7 +571,7 @@ Namespace Util
 
             If (Not comprobacionYaRealizada) Then
 
-                binputAux = pUnaDireccionURI.Substring(0, Uri.UriSchemeMailto.Length + 1)
+                binputAux = PrefijoAux(pUnaDireccionURI, Uri.UriSchemeMailto.Length + 1)
 
                 inputMinusculasAux = binputAux.ToLower
 
@@ -581,7 +584,7 @@ Namespace Util
 
             If (Not comprobacionYaRealizada) Then
 
-                If pUnaDireccionURI.IndexOf("@", 0) <> -1 Then
+                If pUnaDireccionURI.IndexOf("@", 0) <> -1 AndAlso pUnaDireccionURI.IndexOf("/"c) = -1 Then
                     comprobacionYaRealizada = True
                     unaURLCorrecta_aStringAux = Uri.UriSchemeMailto & ":" & pUnaDireccionURI
                     esMailto_realizada = True
@@ -601,7 +604,7 @@ Namespace Util
 
             If (Not comprobacionYaRealizada) Then
 
-                binputAux = pUnaDireccionURI.Substring(0,
+                binputAux = PrefijoAux(pUnaDireccionURI,
                                                        Uri.UriSchemeHttp.Length + 1)
 
                 inputMinusculasAux = binputAux.ToLower
@@ -636,6 +639,10 @@ Namespace Util
             Return resultadoValidacion
 
 
+        End Function
+
+        Private Shared Function PrefijoAux(ByVal cadena As String, ByVal longitud As Integer) As String
+            Return cadena.Substring(0, Math.Min(longitud, cadena.Length))
         End Function
 
         ''' <summary>
