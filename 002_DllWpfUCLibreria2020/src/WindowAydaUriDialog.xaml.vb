@@ -97,7 +97,7 @@ Class WindowAydaUriDialog
                 End If
 
                 _IniFile.WriteValue(seccion_nombre, "Topmost", Me.Topmost)
-                _IniFile.WriteValue(seccion_nombre, "WindowState", Me.WindowState.ToString)
+                _IniFile.WriteValue(seccion_nombre, "WindowState", CInt(Me.WindowState).ToString)
                 _IniFile.Flush()
             End Using
 
