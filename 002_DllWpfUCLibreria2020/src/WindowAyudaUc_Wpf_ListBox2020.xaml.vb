@@ -178,7 +178,7 @@ Public Class WindowAyudaUc_Wpf_ListBox2020
 
                 ImageINIContext.WriteValue(NombreClase, "Topmost", Me.Topmost)
 
-                ImageINIContext.WriteValue(NombreClase, "WindowState", Me.WindowState.ToString)
+                ImageINIContext.WriteValue(NombreClase, "WindowState", CInt(Me.WindowState).ToString)
 
 
                 ImageINIContext.Flush()
