@@ -122,7 +122,7 @@ Public Class WindowControlEntraSoloUnaUriDialog
                 End If
                 '-----------------------
                 objFileIni.WriteValue(itemNombreSeccion, "Topmost", Topmost)
-                objFileIni.WriteValue(itemNombreSeccion, "WindowState", WindowState.ToString)
+                objFileIni.WriteValue(itemNombreSeccion, "WindowState", CInt(WindowState).ToString())
                 '----------------------
                 objFileIni.Flush()
             End Using
