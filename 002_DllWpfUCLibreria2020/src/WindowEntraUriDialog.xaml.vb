@@ -116,7 +116,7 @@ Public Class WindowEntraUriDialog
                     ini.WriteValue(seccion, "Height", Me.RestoreBounds.Height)
                 End If
                 ini.WriteValue(seccion, "Topmost", Me.Topmost)
-                ini.WriteValue(seccion, "WindowState", Me.WindowState.ToString())
+                ini.WriteValue(seccion, "WindowState", CInt(Me.WindowState).ToString(CultureInfo.InvariantCulture))
                 ini.Flush()
             End Using
         Catch ex As Exception
@@ -371,9 +371,9 @@ Public Class WindowEntraUriDialog
 
 
     Private Sub SaveCommandBinding_Executed(sender As Object, e As ExecutedRoutedEventArgs)
-        Dim vo As UnaUriVO = ZToUnaUriVO()
-
-        vo.XMLSaveFileDialog()
+        Using vo As UnaUriVO = ZToUnaUriVO()
+            vo.XMLSaveFileDialog()
+        End Using
         e.Handled = True
     End Sub
 
@@ -519,7 +519,7 @@ Public Class WindowEntraUriDialog
     End Sub
 
     Private Sub PasteCommandBinding_CanExecute(sender As Object, e As CanExecuteRoutedEventArgs)
-        e.CanExecute = Me.AuxValidacionElTextBoxTieneTexto()
+        e.CanExecute = Me.UcTextBoxUriGenerada IsNot Nothing
         e.Handled = True
     End Sub
 
