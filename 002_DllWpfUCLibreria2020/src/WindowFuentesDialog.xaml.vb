@@ -29,10 +29,10 @@ Public Class WindowFuentesDialog
         For Each fontFamily As FontFamily In Fonts.SystemFontFamilies
             ListBox_Fuentes.Items.Add(fontFamily)
         Next
-        ' Works only if Courier New is installed. Otherwise nothing is selected, SelectedIndex is
-        ' -1 and the next line throws.
+        ' Selects Courier New if it is installed. Otherwise nothing is selected and nothing is
+        ' scrolled into view.
         ListBox_Fuentes.SelectedItem = New FontFamily("Courier New")
-        ListBox_Fuentes.ScrollIntoView(ListBox_Fuentes.Items.GetItemAt(ListBox_Fuentes.SelectedIndex))
+        If ListBox_Fuentes.SelectedIndex >= 0 Then ListBox_Fuentes.ScrollIntoView(ListBox_Fuentes.Items.GetItemAt(ListBox_Fuentes.SelectedIndex))
 
         ' Maximizo ListBox_FontStyle
         ListBox_FontStyle.Items.Clear()
@@ -166,7 +166,7 @@ Public Class WindowFuentesDialog
                     objIniFile.WriteValue(nombreClave, "Height", Me.RestoreBounds.Height)
                 End If
                 objIniFile.WriteValue(nombreClave, "Topmost", Me.Topmost)
-                objIniFile.WriteValue(nombreClave, "WindowState", Me.WindowState.ToString)
+                objIniFile.WriteValue(nombreClave, "WindowState", CInt(Me.WindowState).ToString)
 
                 objIniFile.Flush()
 
@@ -257,9 +257,13 @@ Public Class WindowFuentesDialog
         End Get
         Set(ByVal value As System.Windows.Media.FontFamily)
             ' A fresh FontFamily built from the name is compared by equality with the system
-            ' families. A name that is not installed leaves SelectedIndex at -1, and GetItemAt(-1)
-            ' then throws.
-            ListBox_Fuentes.SelectedItem = New FontFamily(value.ToString)
+            ' families. A family that is not among them is added to the list so it can be selected.
+            Dim familia As New FontFamily(value.ToString)
+            If Not ListBox_Fuentes.Items.Contains(familia) Then
+                ListBox_Fuentes.Items.Add(value)
+                familia = value
+            End If
+            ListBox_Fuentes.SelectedItem = familia
             ListBox_Fuentes.ScrollIntoView(ListBox_Fuentes.Items.GetItemAt(ListBox_Fuentes.SelectedIndex))
         End Set
     End Property
