@@ -128,7 +128,7 @@ Public Class WindowMenuEdicionBuscarDialog
                 End If
 
                 ini.WriteValue(miSeccion, NameOf(Me.Topmost), Me.Topmost)
-                ini.WriteValue(miSeccion, NameOf(Me.WindowState), Me.WindowState.ToString)
+                ini.WriteValue(miSeccion, NameOf(Me.WindowState), CInt(Me.WindowState).ToString)
 
                 ini.Flush()
             End Using
