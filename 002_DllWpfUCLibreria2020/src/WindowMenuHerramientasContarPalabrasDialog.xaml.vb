@@ -98,7 +98,7 @@ Public Class WindowMenuHerramientasContarPalabrasDialog
                 End If
 
                 archivoINI.WriteValue(NombreGrupoReferenciado, "Topmost", Topmost)
-                archivoINI.WriteValue(NombreGrupoReferenciado, "WindowState", WindowState.ToString())
+                archivoINI.WriteValue(NombreGrupoReferenciado, "WindowState", CInt(WindowState).ToString())
 
                 archivoINI.Flush()
             End Using
