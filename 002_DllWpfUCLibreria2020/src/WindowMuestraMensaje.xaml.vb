@@ -115,7 +115,7 @@ Public Class WindowMuestraMensaje
                     ficheroIni.WriteValue(iniSectionName, "Height", Me.RestoreBounds.Height)
                 End If
                 ficheroIni.WriteValue(iniSectionName, "Topmost", Me.Topmost)
-                ficheroIni.WriteValue(iniSectionName, "WindowState", Me.WindowState.ToString)
+                ficheroIni.WriteValue(iniSectionName, "WindowState", CInt(Me.WindowState).ToString())
                 ficheroIni.Flush()
             End Using
         Catch ex As System.Exception
