@@ -86,8 +86,8 @@ Partial Public Class WindowOpenFolderDialog
             ' The menu check is kept in step with the button, so the menu matches whatever the
             ' caller chose.
             If (value = False) Then
-                Me.ButtonNuevaCarpeta.Visibility = Visibility.Collapsed
                 Me.MenuOpcionesMostrarBotonAñadirCarpeta.IsChecked = False
+                Me.ButtonNuevaCarpeta.Visibility = Visibility.Collapsed
             Else
                 Me.ButtonNuevaCarpeta.Visibility = Visibility.Visible
                 Me.MenuOpcionesMostrarBotonAñadirCarpeta.IsChecked = True
@@ -463,10 +463,11 @@ Partial Public Class WindowOpenFolderDialog
                         End If
                     End If
                 Next
+                If (encontrado = False) Then Exit While
             End While
 
         End If
-        ' When the drive or the last segment is not found, the top-level node is collapsed and
+        ' When the drive or any segment is not found, the top-level node is collapsed and
         ' deselected.
         If (encontrado = False) Then
             For Each trvItemPrimerHijoAux In Me.TRVArbolDirectoriosDisco.Items
@@ -554,10 +555,10 @@ Partial Public Class WindowOpenFolderDialog
             End If
             itemHijo = Me.CreateTreeItem(nodoNvoDirectoryInfo)
 
-            ' The placeholder must go before a real child is added, or an empty row would stay in
-            ' the list.
+            ' A node that still holds the placeholder has not read its subfolders yet; the new
+            ' folder is read with them on first expansion, so it is not added here.
             If (padre.Items.Count = 1 AndAlso padre.Items(0) Is CampoNodoNothing) Then
-                padre.Items.Clear()
+                Return
             End If
 
             Dim resultado As Integer = padre.Items.Add(itemHijo)
