@@ -169,7 +169,7 @@ Public Class WindowOpenFolderDialogAyudaAcercaDe
                     ini_file_handler.WriteValue(ini_Section_Name, "Height", Me.RestoreBounds.Height)
                 End If
                 ini_file_handler.WriteValue(ini_Section_Name, "Topmost", Me.Topmost)
-                ini_file_handler.WriteValue(ini_Section_Name, "WindowState", Me.WindowState.ToString())   ' el estado maximizada/minimizada 
+                ini_file_handler.WriteValue(ini_Section_Name, "WindowState", CInt(Me.WindowState).ToString())   ' el estado maximizada/minimizada 
                 ini_file_handler.Flush()
             End Using
 
