@@ -310,7 +310,7 @@ Public Class WindowPruebaMontajeMenuContextual
 #Region "METODOS PARA EL MENÚ DE BUSQUEDA"
     Private WithEvents ObjVentanaBuscar As WindowMenuEdicionBuscarDialog
     Private campoPalabraQueSeBusca As String
-    Private campoPosicionInicioPalabra As Integer
+    Private campoPosicionInicioPalabra As Integer = -1
 
     ''' <summary>
     ''' In VB a Nothing Boolean? passes neither the If nor the ElseIf test below, so the final
@@ -345,6 +345,10 @@ Public Class WindowPruebaMontajeMenuContextual
         ObjVentanaBuscar.Close()
         ObjVentanaBuscar = Nothing
 
+    End Sub
+
+    Private Sub ObjVentanaBuscar_Closed(sender As Object, e As EventArgs) Handles ObjVentanaBuscar.Closed
+        ObjVentanaBuscar = Nothing
     End Sub
 
     ''' <summary>
@@ -443,8 +447,8 @@ Public Class WindowPruebaMontajeMenuContextual
         ' Si no hay texto buscado
         If campoPosicionInicioPalabra = -1 Then
             MessageBox.Show(String.Format("No se encontró [{0}] ", campoPalabraQueSeBusca), "Buscar", MessageBoxButton.OK, MessageBoxImage.Information, MessageBoxResult.OK, MessageBoxOptions.None)
-            ' After a miss the cursor goes back to 0, so the next search starts at index 1.
-            campoPosicionInicioPalabra = 0
+            ' After a miss the cursor goes back to -1, so the next search starts at index 0.
+            campoPosicionInicioPalabra = -1
 
         Else
             ' The cursor stays at the start of the match and is also the starting point for find
@@ -512,10 +516,14 @@ Public Class WindowPruebaMontajeMenuContextual
             Return
         End If
 
-        ' A cursor of 0 would give a start index of -1, so 1 is used and the search starts at
-        ' index 0.
-        If campoPosicionInicioPalabra = 0 Then
-            campoPosicionInicioPalabra = 1
+        ' A cursor past the end of the text is brought back to its length.
+        If campoPosicionInicioPalabra > LocalTextBox.Text.Length Then
+            campoPosicionInicioPalabra = LocalTextBox.Text.Length
+        End If
+        ' A cursor of 0 or below has no match before it, so the search starts from the last
+        ' character.
+        If campoPosicionInicioPalabra <= 0 Then
+            campoPosicionInicioPalabra = LocalTextBox.Text.Length
         End If
         ' Searches backward and only matches lying within the first cursor characters. For
         ' example, with the cursor at 5, only indices 0 to 4 are scanned, so the current match is
@@ -525,9 +533,9 @@ Public Class WindowPruebaMontajeMenuContextual
         ' Si no hay texto buscado
         If campoPosicionInicioPalabra = -1 Then
             MessageBox.Show(String.Format("No se encontró [{0}] ", campoPalabraQueSeBusca), "Buscar", MessageBoxButton.OK, MessageBoxImage.Information, MessageBoxResult.OK, MessageBoxOptions.None)
-            ' After a miss the cursor wraps to the last index, and the next backward search starts
-            ' near the end.
-            campoPosicionInicioPalabra = LocalTextBox.Text.Length - 1
+            ' After a miss the cursor wraps past the last index, and the next backward search starts
+            ' from the last character.
+            campoPosicionInicioPalabra = LocalTextBox.Text.Length
 
         Else
             LocalTextBox.SelectionStart = campoPosicionInicioPalabra
@@ -601,9 +609,13 @@ Public Class WindowPruebaMontajeMenuContextual
             Return
         End If
 
-        ' String.Replace here is ordinal and case-sensitive and uses the untrimmed dialog text.
-        ' This differs from the find actions, which trim and honour the case option.
-        LocalTextBox.Text = LocalTextBox.Text.Replace(ObjVentanaBuscar.TextBoxBuscar.Text, ObjVentanaBuscar.TextBoxReemplazar.Text)
+        ' Replace all uses the untrimmed dialog text and, like the find actions, honours the case
+        ' option.
+        If ObjVentanaBuscar.ZCoincidirMayusculasYMinusculas = False Then
+            LocalTextBox.Text = If(Microsoft.VisualBasic.Strings.Replace(LocalTextBox.Text, ObjVentanaBuscar.TextBoxBuscar.Text, ObjVentanaBuscar.TextBoxReemplazar.Text, 1, -1, Microsoft.VisualBasic.CompareMethod.Text), String.Empty)
+        Else
+            LocalTextBox.Text = LocalTextBox.Text.Replace(ObjVentanaBuscar.TextBoxBuscar.Text, ObjVentanaBuscar.TextBoxReemplazar.Text)
+        End If
         ' Earlier selection offsets no longer match the rewritten text, so the selection is
         ' collapsed.
         LocalTextBox.SelectionLength = 0
