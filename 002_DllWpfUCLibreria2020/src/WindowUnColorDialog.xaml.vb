@@ -98,7 +98,7 @@ Public Class WindowUnColorDialog
                     iniFile.WriteValue(section, "Height", RestoreBounds.Height)
                 End If
                 iniFile.WriteValue(section, "Topmost", Topmost)
-                iniFile.WriteValue(section, "WindowState", WindowState.ToString)
+                iniFile.WriteValue(section, "WindowState", CInt(WindowState).ToString())
                 iniFile.Flush()
             End Using
         Catch ex As Exception
