@@ -113,7 +113,7 @@ Friend Class Window_Wpf_EntraFechaDialog
                     Datos_INI_GUARDAR.WriteValue(zayc_name_method_class, "Height", Me.RestoreBounds.Height)
                 End If
                 Datos_INI_GUARDAR.WriteValue(zayc_name_method_class, "Topmost", Me.Topmost)
-                Datos_INI_GUARDAR.WriteValue(zayc_name_method_class, "WindowState", Me.WindowState.ToString)
+                Datos_INI_GUARDAR.WriteValue(zayc_name_method_class, "WindowState", CInt(Me.WindowState).ToString)
                 Datos_INI_GUARDAR.Flush()
             End Using
         Catch ex As Exception
@@ -231,6 +231,7 @@ Friend Class Window_Wpf_EntraFechaDialog
         ' This guard blocks re-entry while the text is being rebuilt, so change events raised
         ' during the write cannot loop back here.
         If localSemafaroEstoyEscribiendoTextoHora = True Then Exit Sub
+        If Not ControlCalendario.SelectedDate.HasValue Then Exit Sub
 
         '"Section_01_Activar_Semaforo"
         localSemafaroEstoyEscribiendoTextoHora = True
