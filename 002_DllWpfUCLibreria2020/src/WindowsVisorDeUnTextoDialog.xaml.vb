@@ -128,7 +128,7 @@ Partial Public Class WindowsVisorDeUnTextoDialog
                 End If
                 inif.WriteValue(nombreSeccionIni, WIN_TOP_MOST, Topmost)
 
-                inif.WriteValue(nombreSeccionIni, WIN_WINDOW_STATE, WindowState.ToString)
+                inif.WriteValue(nombreSeccionIni, WIN_WINDOW_STATE, CInt(WindowState))
 
                 inif.Flush()
             End Using
