@@ -170,18 +170,18 @@ Public Class UnPaisVo
 
             ' Every field is wrapped in double quotes. A field that is Nothing is formatted as
             ' empty, giving "".
-            sw.Write("{0}{1}{0},", Chr(34), Codigo_ISO_3166_ALPHA_2)
-            sw.Write("{0}{1}{0},", Chr(34), Codigo_ISO_3166_ALPHA_3)
-            sw.Write("{0}{1}{0},", Chr(34), Codigo_Numerico)
-            sw.Write("{0}{1}{0},", Chr(34), Nombre_ISO_oficial)
-            sw.Write("{0}{1}{0},", Chr(34), Nombre_Español)
-            sw.Write("{0}{1}{0},", Chr(34), Nombre_Ingles)
-            sw.Write("{0}{1}{0},", Chr(34), Nombre_Frances)
-            sw.Write("{0}{1}{0},", Chr(34), Capital_DelPais)
-            sw.Write("{0}{1}{0},", Chr(34), Dominio_Nivel_Superior)
-            sw.Write("{0}{1}{0},", Chr(34), Prefijo_Telefonico_Internacional)
+            sw.Write("{0}{1}{0},", Chr(34), EscaparComillas(Codigo_ISO_3166_ALPHA_2))
+            sw.Write("{0}{1}{0},", Chr(34), EscaparComillas(Codigo_ISO_3166_ALPHA_3))
+            sw.Write("{0}{1}{0},", Chr(34), EscaparComillas(Codigo_Numerico))
+            sw.Write("{0}{1}{0},", Chr(34), EscaparComillas(Nombre_ISO_oficial))
+            sw.Write("{0}{1}{0},", Chr(34), EscaparComillas(Nombre_Español))
+            sw.Write("{0}{1}{0},", Chr(34), EscaparComillas(Nombre_Ingles))
+            sw.Write("{0}{1}{0},", Chr(34), EscaparComillas(Nombre_Frances))
+            sw.Write("{0}{1}{0},", Chr(34), EscaparComillas(Capital_DelPais))
+            sw.Write("{0}{1}{0},", Chr(34), EscaparComillas(Dominio_Nivel_Superior))
+            sw.Write("{0}{1}{0},", Chr(34), EscaparComillas(Prefijo_Telefonico_Internacional))
             ' No line terminator is written here, so the caller separates records with newlines.
-            sw.Write("{0}{1}{0}", Chr(34), Observaciones)
+            sw.Write("{0}{1}{0}", Chr(34), EscaparComillas(Observaciones))
 
             sw.Flush()
             resultado = sw.ToString()
@@ -189,6 +189,14 @@ Public Class UnPaisVo
         Return resultado
     End Function
 
+
+    ''' <summary>
+    ''' Duplica las comillas dobles de un campo CSV. Nothing se devuelve tal cual.
+    ''' </summary>
+    Private Shared Function EscaparComillas(valor As String) As String
+        If valor Is Nothing Then Return Nothing
+        Return valor.Replace("""", """""")
+    End Function
 
 #Region "IDisposable Support Ordenación y Búsqueda Binaria"
     Private campoDisposedValue As Boolean
