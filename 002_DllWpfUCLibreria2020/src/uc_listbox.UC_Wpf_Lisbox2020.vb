@@ -36,7 +36,7 @@ Public Class Uc_Wpf_listboxEventArgs
     ''' </summary>
     Public Overrides Function ToString() As String
         Dim elResultado As String = ""
-        elResultado = m_Indice.ToString & " " & Me.m_objetoAModifiar.ToString()
+        elResultado = m_Indice.ToString & " " & Convert.ToString(Me.m_objetoAModifiar)
         Return elResultado
     End Function
 
