@@ -95,15 +95,12 @@ Public Class UC_OpenFolder2021
         e.Handled = True
     End Sub
     ''' <summary>
-    ''' OnZTextChanged already raises ZValueChanged, and the call below raises it again, so each
-    ''' change of the text reaches ZValueChanged subscribers twice.
+    ''' OnZTextChanged raises ZValueChanged, so each change of the text reaches ZValueChanged
+    ''' subscribers once.
     ''' </summary>
     Private Sub TextBoxDirectorio_TextChanged(ByVal sender As Object, ByVal e As TextChangedEventArgs) Handles TextBoxDirectorio.TextChanged
         'Se "publica" el cambio en UsrControls que deben enterarse del evento.
         OnZTextChanged(sender, e)
-
-        'Se dispara el evento del UsrControl: ValueChanged
-        OnValueChanged()
 
         'Se marca el evento como resuelto 
         e.Handled = True
@@ -324,7 +321,7 @@ Public Class UC_OpenFolder2021
 
             'Se arreglan los espacios intermedios.
             ' ....Ej: mydocument+limit+10
-            strConsultaBing = strConsultaBing.Replace(" "c, "+"c)
+            strConsultaBing = System.Net.WebUtility.UrlEncode(strConsultaBing)
 
             'Se agranda la query segun el patron adecuado del buscador.
             Dim stQuery As String = String.Format("https://www.bing.com/search?q={0}&form=NPCTXT", strConsultaBing)
@@ -480,9 +477,8 @@ Public Class UC_OpenFolder2021
         '....con algun elemento del filesystem
         Dim qyPathFicheroCadenaValidado As String
         qyPathFicheroCadenaValidado = Nothing
-        ' For any non-blank candidate this raises ZValueChanged, even when nothing exists at
-        ' that path. This function also runs from DragEnter and DragOver, so the event fires
-        ' repeatedly while a drag hovers, before any drop and even if none follows.
+        ' This function also runs from DragEnter and DragOver, so it raises no events; on a
+        ' drop, ZValueChanged comes from the change of the text.
         If Not String.IsNullOrWhiteSpace(directorioArrastrado) Then
             Dim diFilesystem As New DirectoryInfo(directorioArrastrado)
             diFilesystem.Refresh()
@@ -504,7 +500,6 @@ Public Class UC_OpenFolder2021
 
             '....Si se ha recuperado la ruta de un FICHERO, se devuelve su DIRECTORIO:
             '....un fichero con ruta <<c:\mydir\fichero.txt>> devolvera <<c:\mydir>>.
-            Me.OnValueChanged()
         End If
 
         ' Returns Nothing when neither a folder nor a file exists. Callers treat that as a
