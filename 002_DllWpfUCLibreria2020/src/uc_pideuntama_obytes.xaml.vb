@@ -202,9 +202,8 @@ Partial Friend Class UC_PideUnTamañoBytes
         If radioButtonBytes Is Nothing = True Then Exit Sub
 
         Dim valorEnBytes As Long = CalculoValorEnBytes()
-        If valorEnBytes = ZERO_LONG Then
-            ' A zero result falls back to Bytes. Only an exact zero does this, and a negative
-            ' product is stored as it is. Checking Bytes raises Checked only when it was not
+        If valorEnBytes <= ZERO_LONG Then
+            ' A zero or negative result falls back to Bytes and is stored as zero. Checking Bytes raises Checked only when it was not
             ' already checked, and that runs this calculation again.
             radioButtonBytes.IsChecked = True
             SetCampoValor = ZERO_LONG
