@@ -71,7 +71,7 @@ Public Class UC_Wpf_StatusBar2018
                                                  ByVal e As DependencyPropertyChangedEventArgs)
         Dim deliver As UC_Wpf_StatusBar2018 = TryCast(target, UC_Wpf_StatusBar2018)
         deliver.ZAñoCreacion = CInt(e.NewValue)
-        Call deliver.ResetTextoBarra()
+        Call deliver.Reset()
 
     End Sub
 
