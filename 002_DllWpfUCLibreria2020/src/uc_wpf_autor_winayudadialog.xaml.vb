@@ -70,7 +70,9 @@ Partial Friend Class Uc_Wpf_Autor_WinAyudaDialog
                 Me.Topmost = Oini.GetBoolean(NombreSeccion, "Topmost", False)
                 ' The state is stored as the enum's integer. A missing key gives 0, which is
                 ' Normal.
-                Me.WindowState = CType(Oini.GetInt32(NombreSeccion, "WindowState", 0), WindowState)
+                Dim EstadoGuardado As WindowState = CType(Oini.GetInt32(NombreSeccion, "WindowState", 0), WindowState)
+                If EstadoGuardado = WindowState.Minimized Then EstadoGuardado = WindowState.Normal
+                Me.WindowState = EstadoGuardado
             End Using
 
         Catch ex As Exception
