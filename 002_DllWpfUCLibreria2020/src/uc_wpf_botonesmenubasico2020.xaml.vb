@@ -136,7 +136,7 @@ Public Class Uc_Wpf_BotonesMenuBasico2020
     ''' disabled until the host sets its flag to True.
     ''' </summary>
     Public Shared ReadOnly ZbuttonNuevoDocumentoEnabledProperty As DependencyProperty =
-            DependencyProperty.Register("ZBotonAnteriorEnabled", GetType(Boolean),
+            DependencyProperty.Register("ZbuttonNuevoDocumentoEnabled", GetType(Boolean),
                                         GetType(Uc_Wpf_BotonesMenuBasico2020))
     Public Shared ReadOnly ZBotonLoadEnabledProperty As DependencyProperty =
             DependencyProperty.Register("ZBotonLoadEnabled", GetType(Boolean),
