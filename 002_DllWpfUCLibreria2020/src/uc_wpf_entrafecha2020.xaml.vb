@@ -77,7 +77,8 @@ Partial Public Class Uc_Wpf_EntraFecha2020 : Inherits UserControl
   End Sub
   Private Sub ButtonFechaAhora_Click(sender As Object, e As RoutedEventArgs)
 
-    ControlTxtBoxUnaLinea2019.ZText = String.Format(ZCadenaFormato, Date.Now.Year, Date.Now.Month, Date.Now.Day, Date.Now.Hour, Date.Now.Minute, Date.Now.Second)
+    Dim ahora As Date = Date.Now
+    ControlTxtBoxUnaLinea2019.ZText = String.Format(ZCadenaFormato, ahora.Year, ahora.Month, ahora.Day, ahora.Hour, ahora.Minute, ahora.Second)
   End Sub
   Private Sub ButtonAbreDialogo_Click(sender As Object, e As RoutedEventArgs)
     ' The dialog gets this control's format string, so its Text comes back in the same shape.
