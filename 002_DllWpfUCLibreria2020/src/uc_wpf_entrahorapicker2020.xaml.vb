@@ -16,9 +16,10 @@ Friend Class UC_Wpf_EntraHoraPicker2020
         InitializeComponent()
 
         ' La hora actual (coja la del sistema)
-        Me.campoHora = DateTime.Now.Hour
-        Me.campoMinuto = DateTime.Now.Minute
-        Me.campoSegundo = DateTime.Now.Second
+        Dim ahora As DateTime = DateTime.Now
+        Me.campoHora = ahora.Hour
+        Me.campoMinuto = ahora.Minute
+        Me.campoSegundo = ahora.Second
 
         ' This needs InitializeComponent first, because before that the boxes are Nothing and
         ' nothing would be shown.
@@ -44,21 +45,36 @@ Friend Class UC_Wpf_EntraHoraPicker2020
         ' box showing what was typed.
         Dim valor As Integer
         If Integer.TryParse(Me.TextBoxHora.Text, valor) Then
-            Me.ZHora = valor
+            If valor >= 0 AndAlso valor <= 23 Then
+                Me.campoHora = valor
+                Me.OnTextChanged()
+            Else
+                Me.ZHora = valor
+            End If
         End If
     End Sub
 
     Private Sub TextBoxMinuto_TextChanged(sender As Object, e As TextChangedEventArgs)
         Dim valor As Integer
         If Integer.TryParse(Me.TextBoxMinuto.Text, valor) Then
-            Me.ZMinuto = valor
+            If valor >= 0 AndAlso valor <= 59 Then
+                Me.campoMinuto = valor
+                Me.OnTextChanged()
+            Else
+                Me.ZMinuto = valor
+            End If
         End If
     End Sub
 
     Private Sub TextBoxSegundo_TextChanged(sender As Object, e As TextChangedEventArgs)
         Dim valor As Integer
         If Integer.TryParse(Me.TextBoxSegundo.Text, valor) Then
-            Me.ZSegundo = valor
+            If valor >= 0 AndAlso valor <= 59 Then
+                Me.campoSegundo = valor
+                Me.OnTextChanged()
+            Else
+                Me.ZSegundo = valor
+            End If
         End If
     End Sub
 
@@ -192,7 +208,8 @@ Friend Class UC_Wpf_EntraHoraPicker2020
     Public Property ZDateTime() As DateTime
         Get
             ' The date part is today at the moment of reading, and milliseconds are always 0.
-            Dim d As New DateTime(DateTime.Now.Year, DateTime.Now.Month, DateTime.Now.Day, Me.campoHora, Me.campoMinuto, Me.campoSegundo)
+            Dim hoy As DateTime = DateTime.Today
+            Dim d As New DateTime(hoy.Year, hoy.Month, hoy.Day, Me.campoHora, Me.campoMinuto, Me.campoSegundo)
             Return (d)
         End Get
         Set(ByVal value As DateTime)
