@@ -525,7 +525,7 @@ Partial Public Class Uc_Wpf_EntraUri2020
 
     Public ReadOnly Property ZHayErrores As Boolean
         Get
-            Return String.IsNullOrWhiteSpace(DescripcionDelError)
+            Return Not String.IsNullOrWhiteSpace(DescripcionDelError)
         End Get
     End Property
     Public Sub SetError(mensaje As String)
@@ -547,6 +547,11 @@ Partial Public Class Uc_Wpf_EntraUri2020
     ''' effect chosen in EventoPreviewDragEnter and the text set on drop are what the user gets.
     ''' </summary>
     Private Sub EventoPreviewDragOver(sender As Object, args As DragEventArgs)
+        If (Not (String.IsNullOrWhiteSpace(GetFicheroArrastrado(args)))) Then
+            args.Effects = DragDropEffects.Copy
+        Else
+            args.Effects = DragDropEffects.None
+        End If
         args.Handled = True
     End Sub
     Private Sub EventoPreviewDragEnter(sender As Object, args As DragEventArgs)
