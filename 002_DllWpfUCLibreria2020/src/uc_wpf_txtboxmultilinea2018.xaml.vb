@@ -643,6 +643,10 @@ System.Reflection.MethodInfo.GetCurrentMethod.Name)
         ObjVentanaBuscar = Nothing
     End Sub
 
+    Private Sub ObjVentanaBuscar_Closed(sender As Object, e As EventArgs) Handles ObjVentanaBuscar.Closed
+        ObjVentanaBuscar = Nothing
+    End Sub
+
     '-
     Friend Sub ZMenuEdicionBuscar()
 
@@ -885,9 +889,9 @@ System.Reflection.MethodInfo.GetCurrentMethod.Name)
                                                                    MessageBoxResult.OK,
                                                                    MessageBoxOptions.None)
 
-                ' After a miss the position moves to the last index, so the next press wraps round
+                ' After a miss the position moves past the last index, so the next press wraps round
                 ' and searches back from the end.
-                campoPosicionInicioPalabra = ControlLocalTextBox.Text.Length - 1
+                campoPosicionInicioPalabra = ControlLocalTextBox.Text.Length
 
             Else
 
@@ -967,13 +971,16 @@ System.Reflection.MethodInfo.GetCurrentMethod.Name)
 
     Friend Sub ZMenuEdicionReemplazarTodo()
 
-        ' Replace all reads the dialog's text boxes directly, untrimmed. String.Replace compares
-        ' ordinally and with case, whatever the case option says. The whole Text is rewritten and
-        ' the selection cleared.
+        ' Replace all reads the dialog's text boxes directly, untrimmed, and honours the case
+        ' option. The whole Text is rewritten and the selection cleared.
         If ObjVentanaBuscar Is Nothing Then Exit Sub
 
         '- REEMPLAZAR TODO
-        ControlLocalTextBox.Text = ControlLocalTextBox.Text.Replace(ObjVentanaBuscar.TextBoxBuscar.Text, ObjVentanaBuscar.TextBoxReemplazar.Text)
+        If ObjVentanaBuscar.ZCoincidirMayusculasYMinusculas = False Then
+            ControlLocalTextBox.Text = If(Microsoft.VisualBasic.Strings.Replace(ControlLocalTextBox.Text, ObjVentanaBuscar.TextBoxBuscar.Text, ObjVentanaBuscar.TextBoxReemplazar.Text, 1, -1, Microsoft.VisualBasic.CompareMethod.Text), String.Empty)
+        Else
+            ControlLocalTextBox.Text = ControlLocalTextBox.Text.Replace(ObjVentanaBuscar.TextBoxBuscar.Text, ObjVentanaBuscar.TextBoxReemplazar.Text)
+        End If
         ControlLocalTextBox.SelectionLength = 0
         ControlLocalTextBox.Focus()
 
