@@ -607,11 +607,12 @@ Public Class Uc_Wpf_TxtBoxMultiLinea2021
     End Sub
 
     Private Sub BotonCorrectorOrtograficoCmd_Executed(sender As Object, e As ExecutedRoutedEventArgs)
-        Me.MenuFormatoItemSpellChecker.IsChecked = Not Me.MenuFormatoItemSpellChecker.IsChecked
+        Me.MenuFormatoItemSpellChecker.IsChecked = Not ZSpellCheck
         Me.MenuItemSpellChecker.IsChecked = Me.MenuFormatoItemSpellChecker.IsChecked
-        ' This flips the inner control's state rather than assigning the check mark, so the two
-        ' agree only if they agreed before. The new state reaches the INI only on Unloaded.
-        ZSpellCheck = Not ZSpellCheck
+        ' The check marks follow the inner control's state, so the two always agree, also where a
+        ' checkable menu item has already flipped its own mark. The new state reaches the INI only
+        ' on Unloaded.
+        ZSpellCheck = Me.MenuFormatoItemSpellChecker.IsChecked
         e.Handled = True
     End Sub
 
