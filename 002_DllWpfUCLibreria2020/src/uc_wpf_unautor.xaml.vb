@@ -267,15 +267,15 @@ Public Class Uc_Wpf_UnAutor
 
             End If
 
-            If Me.TextBoxWebPersonal.IsValid = True Then
+            If Me.TextBoxWebPersonal.IsValid = False Then
 
                 sWriter.WriteLine("[Aviso] Falta la Web personal ")
 
             End If
 
-            If Me.TextBoxCorreoE.IsValid = True Then
+            If Me.TextBoxCorreoE.IsValid = False Then
 
-                sWriter.WriteLine("[Aviso] Falta la Web personal ")
+                sWriter.WriteLine("[Aviso] Falta el correo electrónico ")
 
             End If
 
