@@ -23,8 +23,8 @@ Partial Class VentanaOpcionesDeBusquedaDialog
             .PermitirFicherosOcultos = CheckBoxPermitirFicherosOcultos.IsChecked.Value
             ' Always False for the same reason. FromVO does not read either of these two flags.
             .PermitirFicherosQueNoExistenEnDisco = False
-            .TamañoMaximo = UCFiltroTamañoMinimo.ZValor
-            .TamañoMinimo = UCFiltroTamañoMaximo.ZValor
+            .TamañoMaximo = UCFiltroTamañoMaximo.ZValor
+            .TamañoMinimo = UCFiltroTamañoMinimo.ZValor
         End With
         Return RetVal
     End Function
@@ -41,8 +41,8 @@ Partial Class VentanaOpcionesDeBusquedaDialog
             CheckBoxPermitirFicherosVacios.IsChecked = .PermitirFicherosVacios
             CheckBoxPermitirFicherosReadOnly.IsChecked = .PermitirFicherosReadOnly
             CheckBoxPermitirFicherosOcultos.IsChecked = .PermitirFicherosOcultos
-            UCFiltroTamañoMinimo.ZValor = .TamañoMaximo
-            UCFiltroTamañoMaximo.ZValor = .TamañoMinimo
+            UCFiltroTamañoMinimo.ZValor = .TamañoMinimo
+            UCFiltroTamañoMaximo.ZValor = .TamañoMaximo
         End With
     End Sub
 
