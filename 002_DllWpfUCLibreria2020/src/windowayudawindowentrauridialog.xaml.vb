@@ -130,7 +130,7 @@ Public Class WindowAyudaWindowEntraUriDialog
                 End If
 
                 Fichero.WriteValue(NombreClase, NameOf(Me.Topmost), Me.Topmost)
-                Fichero.WriteValue(NombreClase, NameOf(Me.WindowState), Me.WindowState.ToString)
+                Fichero.WriteValue(NombreClase, NameOf(Me.WindowState), CInt(Me.WindowState).ToString)
                 Fichero.Flush()
             End Using
 
