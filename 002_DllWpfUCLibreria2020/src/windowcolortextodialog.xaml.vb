@@ -125,7 +125,7 @@ Public Class WindowColorTextoDialog
                     objIni.WriteValue(nombreClaseActual, "Height", Me.RestoreBounds.Height)
                 End If
                 objIni.WriteValue(nombreClaseActual, "Topmost", Me.Topmost)
-                objIni.WriteValue(nombreClaseActual, "WindowState", Me.WindowState.ToString)
+                objIni.WriteValue(nombreClaseActual, "WindowState", CInt(Me.WindowState).ToString)
 
                 ' Values are written out explicitly before the Using block disposes the file
                 ' object.
