@@ -122,7 +122,7 @@ Public Class WindowEspera
                 End If
 
                 MiIniFile.WriteValue(NombreDeclaringType, "Topmost", Me.Topmost)
-                MiIniFile.WriteValue(NombreDeclaringType, "WindowState", Me.WindowState.ToString())
+                MiIniFile.WriteValue(NombreDeclaringType, "WindowState", CInt(Me.WindowState).ToString())
                 MiIniFile.Flush()
             End Using
         Catch ex As Exception
