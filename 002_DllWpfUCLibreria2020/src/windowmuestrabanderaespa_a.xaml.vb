@@ -72,7 +72,7 @@ Public Class WindowMuestraBanderaEspaña
                     objIniFile.WriteValue(sNombreSeccion, "Height", Me.RestoreBounds.Height)
                 End If
                 objIniFile.WriteValue(sNombreSeccion, "Topmost", Me.Topmost)
-                objIniFile.WriteValue(sNombreSeccion, "WindowState", Me.WindowState.ToString)
+                objIniFile.WriteValue(sNombreSeccion, "WindowState", CInt(Me.WindowState).ToString)
                 objIniFile.Flush()
             End Using
 
@@ -107,7 +107,7 @@ Public Class WindowMuestraBanderaEspaña
     End Sub
     Private Sub Window_MouseDown(sender As Object, e As Input.MouseButtonEventArgs)
         ' DragMove returns only after the mouse button is released.
-        Me.DragMove()
+        If e.ChangedButton = Input.MouseButton.Left Then Me.DragMove()
         e.Handled = True
     End Sub
     Private Sub Window_MouseDoubleClick(sender As Object, e As Input.MouseButtonEventArgs)
