@@ -174,7 +174,7 @@ Public Class RenameFicherosSeleccionadosTask
                         'Suma uno al total de los ficheros no renamebles
                         ControlContadores.ZSumarUnoTotalRechazados()
                         'Creamos el mensaje descriptivo de Error
-                        mensaje = MyBase.ComponerMensajeParaErrorContent(isOk:=True, informacionFichero:=Nothing, metodoOrigen:=Nothing,
+                        mensaje = MyBase.ComponerMensajeParaErrorContent(isOk:=False, informacionFichero:=Nothing, metodoOrigen:=Nothing,
                                                                         lineaMetodoOigen:=Nothing,
                                                             mensajeError:=WorkFileRename.ResultadoValidacion.ErrorContent.ToString)
                     End If
