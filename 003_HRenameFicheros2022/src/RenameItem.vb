@@ -92,7 +92,8 @@ Public Class RenameItem
         Dim resultado As Boolean = False
 
         ' Names are compared in upper case, so letter case is ignored. Both the original and the
-        ' generated full names must match. Both arguments must be non-Nothing.
+        ' generated full names must match. Nothing is equal only to Nothing.
+        If item1 Is Nothing OrElse item2 Is Nothing Then Return item1 Is item2
         If String.Equals(item1.FicheroOriginalViejoNF.FullName.ToUpper, item2.FicheroOriginalViejoNF.FullName.ToUpper) AndAlso String.Equals(item1.FicheroGeneradoNuevoNF.FullName.ToUpper, item2.FicheroGeneradoNuevoNF.FullName.ToUpper) Then
             resultado = True
         End If
@@ -117,7 +118,7 @@ Public Class RenameItem
         Dim resultadoCompararTodo As Boolean
 
         ' The runtime types must match exactly, so a subclass instance never equals a RenameItem.
-        If Not obj.GetType Is Me.GetType Then Return False
+        If obj Is Nothing OrElse Not obj.GetType Is Me.GetType Then Return False
 
         'Pasamos de obj el valor a un RenameItem
         referencia = DirectCast(obj, RenameItem)
@@ -145,9 +146,9 @@ Public Class RenameItem
     Public Shared Operator <(item1 As RenameItem, item2 As RenameItem) As Boolean
         Dim resultado As Boolean = False
 
-        ' True only when both the original and the generated full names sort lower, compared in
-        ' upper case.
-        If (item1.FicheroOriginalViejoNF.FullName.ToUpper < item2.FicheroOriginalViejoNF.FullName.ToUpper) AndAlso (item1.FicheroGeneradoNuevoNF.FullName.ToUpper < item2.FicheroGeneradoNuevoNF.FullName.ToUpper) Then
+        ' True when the original full name sorts lower, or when the original names match and the
+        ' generated full name sorts lower, compared in upper case.
+        If (item1.FicheroOriginalViejoNF.FullName.ToUpper < item2.FicheroOriginalViejoNF.FullName.ToUpper) OrElse (item1.FicheroOriginalViejoNF.FullName.ToUpper = item2.FicheroOriginalViejoNF.FullName.ToUpper AndAlso item1.FicheroGeneradoNuevoNF.FullName.ToUpper < item2.FicheroGeneradoNuevoNF.FullName.ToUpper) Then
             resultado = True
         End If
 
@@ -302,12 +303,11 @@ Public Class RenameItem
                 If (x < y) Then
                     resultado = -1
                 End If
-                ' The order of these checks matters: each later true test overwrites the earlier
-                ' result, and > is true whenever < is false.
+                ' The order of these checks matters: > is true whenever < is false, so it is
+                ' only tested when the items are not equal.
                 If (x = y) Then
                     resultado = 0
-                End If
-                If (x > y) Then
+                ElseIf (x > y) Then
                     resultado = 1
                 End If
                 Return resultado
