@@ -35,8 +35,8 @@ Namespace Util.Menus
 #End Region
 
     ''' <summary>
-    ''' The name comes from the entry assembly's file, but the version comes from the assembly that
-    ''' contains this class, and the two differ when this class is built into a library.
+    ''' The name and the version both come from the entry assembly, also when this class is built
+    ''' into a library.
     ''' GetEntryAssembly returns Nothing when there is no managed entry point, so this needs one.
     ''' </summary>
     Private Sub CalculosNew(ByVal tituloVentana As String)
@@ -44,7 +44,7 @@ Namespace Util.Menus
         Dim miInfoActual As New IO.FileInfo(ensambladoActual.Location)
         _NombreEnsamblado = System.IO.Path.GetFileNameWithoutExtension(miInfoActual.Name)
 
-        Dim versionActual As System.Version = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version
+        Dim versionActual As System.Version = ensambladoActual.GetName().Version
 
         ' A Nothing, empty or whitespace title falls back to the assembly name.
         If String.IsNullOrWhiteSpace(tituloVentana) Then
