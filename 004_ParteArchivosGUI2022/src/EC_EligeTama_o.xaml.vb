@@ -94,7 +94,13 @@ Public Class UC_EligeTamaño
 
 
         Dim unidades = CType(Me.ComboBoxCapacidades.SelectedValue, LocalUnidadesCapacidadE)
-        Dim resultado = Me.ToBytesNumero(Me.TextBoxMegas.Text, unidades)
+        Dim resultado As Long
+        Try
+            resultado = Me.ToBytesNumero(Me.TextBoxMegas.Text, unidades)
+        Catch ex As ArgumentException
+            Me.TextBoxResultado.Text = "0"
+            Return
+        End Try
         ' The value is grouped per culture inside brackets. For example, 1.5 MiB becomes 1572864,
         ' shown as "[1.572.864]" in es-ES. ZValor strips the brackets and the dots.
         Me.TextBoxResultado.Text = String.Format(CultureInfo.CurrentCulture, "[{0:N0}]", resultado)
