@@ -92,8 +92,10 @@ Public Class TamañoPredefinido
                     salida = CLng(Cantidad * 1000 * 1000 * 1000)
                 Case LocalUnidadesCapacidadE.GiB
                     salida = CLng(Cantidad * 1024 * 1024 * 1024)
-                ' The Byte unit, which Parse returns for 1024 bytes or less, also reaches this
+                ' The Byte unit, which Parse returns for 1024 bytes or less, has its own
                 ' branch.
+                Case LocalUnidadesCapacidadE.Byte
+                    salida = CLng(Cantidad)
                 Case Else
                     Throw New System.ComponentModel.InvalidEnumArgumentException
             End Select
@@ -120,7 +122,6 @@ Public Class TamañoPredefinido
                 unidades = LocalUnidadesCapacidadE.MiB
                 If (paramNumeroBytes > 1024 * 1024 * 1024) Then
                     slida = paramNumeroBytes / (1024 * 1024 * 1024)
-                    slida += 1
                     unidades = LocalUnidadesCapacidadE.GiB
                 End If
             End If
