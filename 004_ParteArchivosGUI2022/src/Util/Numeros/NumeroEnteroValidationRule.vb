@@ -39,8 +39,7 @@ Namespace Util.Numeros
                     For Each c As Char In cantidadcadena
                         Select Case c
                             ' Both separators pass this loop. Decimal.Parse then decides which one
-                            ' is valid, using the thread culture rather than the cultureInfo
-                            ' argument.
+                            ' is valid, using the cultureInfo argument.
                             Case "."c
                             Case ","c
                                 ' Sin problemas
@@ -60,7 +59,10 @@ Namespace Util.Numeros
 
                     ' Overflow or a misplaced separator, such as "1.2.3" or ".", throws here and
                     ' is reported by the Catch below.
-                    Dim cantidaddecimal As Decimal = Decimal.Parse(cantidadcadena)
+                    Dim cantidaddecimal As Decimal = Decimal.Parse(cantidadcadena, cultureInfo)
+                    If (cantidadcadena.Contains(NumberFormatInfo.GetInstance(cultureInfo).NumberDecimalSeparator)) Then
+                        Return New ValidationResult(False, "La cantidad debe ser un número entero")
+                    End If
                     ' Sin Problemas
                 Catch unaExcepcion As Exception
                     Using strwriter As New StringWriter(formatProvider:=cultureInfo)
