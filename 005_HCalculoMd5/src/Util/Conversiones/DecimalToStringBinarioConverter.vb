@@ -55,12 +55,12 @@ Public Class DecimalToStringBinarioConverter
         retResultado = String.Empty
 
         ' The loop stops once the quotient drops below 2. That last quotient, held in deciBase2,
-        ' is prepended after the loop as the most significant bit.
+        ' is prepended after the loop as the most significant bit unless it is zero.
         Do
             Dim byteDevErr As Integer
             ' The remainder is the lowest remaining bit. Prepending it keeps the most significant
             ' bit on the left.
-            byteDevErr = System.Convert.ToInt32(Decimal.Remainder(deciBase, decidivisor))
+            byteDevErr = System.Convert.ToInt32(Decimal.Remainder(Decimal.Truncate(deciBase), decidivisor))
             ' Truncate drops the .5 left by halving an odd number, so 7 / 2 = 3.5 becomes 3.
             deciBase2 = Decimal.Truncate(Decimal.Divide(deciBase, decidivisor))
             retResultado = byteDevErr & retResultado
@@ -69,7 +69,7 @@ Public Class DecimalToStringBinarioConverter
         Loop Until deciBase < decidivisor
         'Aquí es cuando se acaba el proceso iterativo
 
-        retResultado = deciBase2 & retResultado
+        If deciBase2 > 0 Then retResultado = deciBase2 & retResultado
         'convertir a cadena y concatenar la parte decimal de la iteracion 
         If esNegativo Then
             retResultado = "-" & retResultado
@@ -136,9 +136,9 @@ Public Class DecimalToStringBinarioConverter
                             capicuaValor = 1
 
                         End If
-                        ' Math.Pow returns Double, and the product is converted to Decimal on
+                        ' The weight is computed as a Long, and the product is converted to Decimal on
                         ' assignment.
-                        paso2NumeroDecimal = capicuaValor * Math.Pow(2.0R, CType(k, Double))
+                        paso2NumeroDecimal = capicuaValor * (1L << k)
                         ' Realiza la multiplicación del digito actual
                         deciResultado += paso2NumeroDecimal
                         ' Lo aumenta al resultado
