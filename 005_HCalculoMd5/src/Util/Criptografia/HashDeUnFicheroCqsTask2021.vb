@@ -304,6 +304,8 @@ Public Class HashDeUnFicheroCqsTask2021
 	Private Sub ExecuteCalculoHash()
 		'Cuanto comienza inicializamos ese valor a NONE
 		Me.ValorHashCalculadoHexadecimal = "0x0000"
+		Me.ValorHashCalculadoBinario = String.Empty
+		Me.ValorHashCalculadoBase64 = String.Empty
 
 
 		' Status moves WaitingForActivation, then Running, then ends as RanToCompletion, Canceled
@@ -312,6 +314,8 @@ Public Class HashDeUnFicheroCqsTask2021
         Me.IsBusy = True
         'Controlamos que el nombre del fichero sea distinto de nula'
         If Me.NombreFicheroFI Is Nothing Then
+            Me.TaskStatus = Tasks.TaskStatus.Faulted
+            Me.IsBusy = False
             Throw New ArgumentNullException("Pues no, nombre fichero no puede ser null")
         End If
 
@@ -321,6 +325,9 @@ Public Class HashDeUnFicheroCqsTask2021
             Me.ValorHashCalculadoHexadecimal = "0x0000"
             ' CanExecute refuses a missing file, a 0-byte file or algorithm None. The hash then
             ' stays as the placeholder.
+            Me.ResultadoValidacion = New ValidationResult(False, "Fichero inexistente o vacío, o algoritmo no definido")
+            Me.TaskStatus = Tasks.TaskStatus.Faulted
+            Me.IsBusy = False
             Exit Sub
         End If
 
