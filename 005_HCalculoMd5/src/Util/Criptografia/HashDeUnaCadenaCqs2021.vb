@@ -156,14 +156,15 @@ Public Class HashDeUnaCadenaCqs2021
     Protected Friend Function ToInforme() As String
         Using mStringWriter As New StringWriter(CultureInfo.CurrentCulture)
             ' The parts are year/month/day, each padded to two digits, so 5 prints as "05" and the
-            ' year keeps four digits. DateTime.UtcNow is read separately for each part.
+            ' year keeps four digits. DateTime.UtcNow is read once and used for every part.
+            Dim ahoraUTC As DateTime = DateTime.UtcNow
             Dim fechaUTC As String = String.Format("{0,2:00}/{1,2:00}/{2,2:00} {3,2:00}:{4,2:00}:{5,2:00} Z",
-                                                   DateTime.UtcNow.Year,
-                                                   DateTime.UtcNow.Month,
-                                                   DateTime.UtcNow.Day,
-                                                   DateTime.UtcNow.Hour,
-                                                   DateTime.UtcNow.Minute,
-                                                   DateTime.UtcNow.Second
+                                                   ahoraUTC.Year,
+                                                   ahoraUTC.Month,
+                                                   ahoraUTC.Day,
+                                                   ahoraUTC.Hour,
+                                                   ahoraUTC.Minute,
+                                                   ahoraUTC.Second
             )
 
             '/ Escribe cabecera
