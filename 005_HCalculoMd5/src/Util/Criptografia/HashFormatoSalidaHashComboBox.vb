@@ -102,7 +102,7 @@ Public Class HashFormatoSalidaHashComboBox
 						End If
 					Next
 					If encontrado Then
-						Me.SelectedValue = paramValor
+						Me.SelectedValue = currentItemContainerGenerator
 					Else
 						' A name that is not in the list clears the selection instead of keeping
 						' the previous one.
