@@ -93,7 +93,7 @@ Public Class HashMetodosEComboBox
                         End If
                     Next
                     If encontrado Then
-                        Me.SelectedValue = paramValor
+                        Me.SelectedIndex = currentIndex
                     Else
                         ' An unknown name clears the selection, and the getter then reads None.
                         Me.SelectedIndex = -1
