@@ -104,6 +104,7 @@ Namespace Util.Criptografia
                 ' con poner esto en el Set del la propiedad ya debería ser suficiente
                 result = New ValidationResult(False, "Problemas con el nombre (FI) del fichero" & Environment.NewLine & "O bien, es NULL, o bien no existe, o bien esta vacío")
                 campoTextoHashRecuperado = "0x0000"
+                campoResultadoValidacion = result
                 Return result
             End If
 
