@@ -236,6 +236,11 @@ Public Class UC_CalculosHashPestañaString
 #Region "--------------------------------------------------------------------------------------------------CONTROLES"
 
     Private Sub TextBoxCadenaOriginal_TextChanged(ByVal sender As Object, ByVal e As System.Windows.Controls.TextChangedEventArgs) Handles TextBoxCadenaOriginal.TextChanged
+        If Me.ObjDatosDeLaCadenaParaTask IsNot Nothing Then
+            Me.ObjDatosDeLaCadenaParaTask.ValorHashCalculadoBinario = String.Empty
+            Me.ObjDatosDeLaCadenaParaTask.ValorHashCalculadoBase64 = String.Empty
+            Me.ObjDatosDeLaCadenaParaTask.ValorHashCalculadoHexadecimal = String.Empty
+        End If
         ValidarDatosEntrada()
         e.Handled = True
     End Sub
@@ -269,7 +274,7 @@ Public Class UC_CalculosHashPestañaString
     Private Sub ControlComboBoxFormatoSalida_SelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Controls.SelectionChangedEventArgs) Handles ControlComboBoxFormatoSalida.SelectionChanged
 
         ' An empty hexadecimal value means there is no current result, either because nothing has
-        ' run or because the algorithm changed.
+        ' run or because the algorithm or the text changed.
         If Me.ObjDatosDeLaCadenaParaTask IsNot Nothing AndAlso String.IsNullOrWhiteSpace(Me.ObjDatosDeLaCadenaParaTask.ValorHashCalculadoHexadecimal) = False Then
 
             Select Case Me.ControlComboBoxFormatoSalida.ZValorToCampoEnumerado
