@@ -21,8 +21,8 @@ Namespace LayerAccesoDatos
         End Property
         Public Const UN_COMENTARIO_Vb As Char = "'"c
         Public Const UN_COMENTARIO_Vb_XML As String = "'''"
-        Public Const UN_COMENTARIO_C As Char = "'"c
-        Public Const UN_COMENTARIO_C_XML As String = "'''"
+        Public Const UN_COMENTARIO_C As Char = "/"c
+        Public Const UN_COMENTARIO_C_XML As String = "///"
         Public Const UN_PUNTO As Char = ChrW(46)
         Public Const UNA_COMA As Char = ChrW(44)
 
