@@ -79,7 +79,7 @@ Namespace LayerAccesoDatos
             Me.ListaEtiquetasHtml.Add("main")
             Me.ListaEtiquetasHtml.Add("map")
             Me.ListaEtiquetasHtml.Add("mark")
-            Me.ListaEtiquetasHtml.Add("mathMLMath")
+            Me.ListaEtiquetasHtml.Add("math")
             Me.ListaEtiquetasHtml.Add("meta")
             Me.ListaEtiquetasHtml.Add("nav")
             Me.ListaEtiquetasHtml.Add("noscript")
