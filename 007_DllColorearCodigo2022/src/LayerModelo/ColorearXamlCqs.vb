@@ -408,7 +408,7 @@ Namespace LayerModelo
                         Else
                             sw.WriteLine("GetType: [{0}]", ex.GetType().ToString())
                         End If
-                        sw.WriteLine("Message: [{0}]", ex.Message)
+                        sw.WriteLine("Message: [{0}]", System.Net.WebUtility.HtmlEncode(ex.Message))
                     End If
                     sw.WriteLine("----")
                     sw.WriteLine("Datos del error")
@@ -416,7 +416,7 @@ Namespace LayerModelo
                     sw.WriteLine("Texto pasado para colorear")
                     sw.WriteLine("Inicio Texto ----")
                     sw.WriteLine("------------------------------")
-                    sw.WriteLine(paramTextoOriginal)
+                    sw.WriteLine(System.Net.WebUtility.HtmlEncode(paramTextoOriginal))
                     sw.WriteLine("------------------------------")
                     sw.WriteLine("/Eof texto ----")
 
