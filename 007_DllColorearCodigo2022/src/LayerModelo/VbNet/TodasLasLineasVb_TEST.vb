@@ -7,10 +7,12 @@ Namespace LayerModelo.VbNet
 
             Dim cadena As String = "   Public Overloads Sub SaveFile(ByVal paramNombreFicheroFileInfo As System.IO.FileInfo) Implements ISaveFileTextos2020.SaveFile"
 
-            ' This pauses in an attached debugger. The sample is returned without colouring.
-            Diagnostics.Debugger.Break()
+            ' This pauses in an attached debugger. The sample is returned coloured.
+            If Diagnostics.Debugger.IsAttached Then Diagnostics.Debugger.Break()
 
-            Return cadena
+            Dim linea As New UnaLineaVb_Cqs(cadena)
+            linea.ExecuteOperacion()
+            Return linea.TextoColoreado
 
         End Function
 
