@@ -224,11 +224,11 @@ Namespace LayerModelo.VbNet
                             End If
                         '' Si son Verde pero no los quiero cambiar.
                         Case TipoPalabrasE.ComentarioNormal
-                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
+                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra.Replace("=", "&#61;"))
 
                         '' Si son Verde pero no los quiero cambiar.
                         Case TipoPalabrasE.ComentarioXml
-                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
+                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra.Replace("=", "&#61;"))
 
                         '' Si son color negro
                         Case TipoPalabrasE.ParentesisApertura
@@ -246,7 +246,7 @@ Namespace LayerModelo.VbNet
                             End If
                         '' Si son color HexAzul
                         Case TipoPalabrasE.TextoEntreComillas
-                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
+                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra.Replace("=", "&#61;"))
 
                         '' Si son color negro
                         Case TipoPalabrasE.TextoNormal
