@@ -251,16 +251,15 @@ Public Class Una_01LocalizarPrimeraEtiquetaEnTexto
                 ' ¿Es una etiqueta [XML] tipo comentario?
                 If Texto_2_EtiquetaConAngulitos.IndexOf("<!--") = 0 Then
                   ' Localizamos si posee un cierre de comentario XML
-                  If Not cadAFuerzas.IndexOf("-->") < 0 Then
+                  If Not cadAFuerzas.IndexOf("-->", Me.Etiqueta_PosicionAngulito_Inicio + 4) < 0 Then
                     ' Es un etiqueta que posee DOS CARACTERES [-] guión (hypen) antes del carácter mayor [>].
                     '   <!-- Comentario -->
                     '         ^^
                     ' Procedemos a acotar la posición de la etiqueta
-                    Dim laPosicionInicialDelComentarioXML As Integer = Me.TextoOriginal.IndexOf("<!--")
-                    ' Both comment positions are searched from the start of the line, not from the
-                    ' candidate. They are the first "<!--" and the first "-->" in the line. If a
-                    ' "-->" comes before that "<!--", CaracteresAExtraer throws.
-                    Dim laPosicionFinalDelComentarioXML As Integer = Me.TextoOriginal.IndexOf("-->")
+                    Dim laPosicionInicialDelComentarioXML As Integer = Me.TextoOriginal.IndexOf("<!--", Me.Etiqueta_PosicionAngulito_Inicio)
+                    ' Both comment positions are searched from the candidate, not from the start of
+                    ' the line. The "-->" is the first one after the "<!--" of the candidate.
+                    Dim laPosicionFinalDelComentarioXML As Integer = Me.TextoOriginal.IndexOf("-->", laPosicionInicialDelComentarioXML + 4)
 
                     ' Abreviatura de las propiedades
                     Me.Etiqueta_PosicionAngulito_Inicio = laPosicionInicialDelComentarioXML
@@ -685,10 +684,10 @@ Public Class Una_01LocalizarPrimeraEtiquetaEnTexto
             sw.WriteLine("Error indeterminado localizando los datos de una etiqueta")
             sw.WriteLine("Texto de la etiqueta: [{0}]", cadAFuerzas)
             sw.WriteLine("Error ")
-            sw.WriteLine(ex.InnerException)
+            sw.WriteLine(ex.ToString)
             sw.WriteLine("/ Eof")
             sw.Flush()
-            Throw New Exception(sw.ToString)
+            Throw New Exception(sw.ToString, ex)
           End Using
         End Try
       End If
