@@ -103,7 +103,7 @@ Public Class Uc_UnLineaOpcionColor
         Dim myTarget = TryCast(target, Uc_UnLineaOpcionColor)
 
         ' Writing the text fires TextChanged, which raises ZValueChanged.
-        myTarget.TextBoxColor.Text = (e.NewValue.ToString())
+        myTarget.TextBoxColor.Text = (Convert.ToString(e.NewValue))
     End Sub
 #End Region
 
