@@ -514,6 +514,8 @@ Public Class PartirArchivosCQS
             End Using
             ResultadoValidacion = New ValidationResult(False, InformeFase1)
             LogProceso.WriteEntryInfo(InformeFase1)
+            LogProceso.Close()
+            LogProceso.Dispose()
 
             TaskStatus = TaskStatus.Faulted
             IsBusy = False
@@ -542,6 +544,8 @@ Public Class PartirArchivosCQS
             End Using
             ResultadoValidacion = New ValidationResult(False, InformeFase2)
             LogProceso.WriteEntryInfo(InformeFase2)
+            LogProceso.Close()
+            LogProceso.Dispose()
             TaskStatus = TaskStatus.Faulted
             IsBusy = False
             Return
@@ -563,6 +567,8 @@ Public Class PartirArchivosCQS
             End Using
             ResultadoValidacion = New ValidationResult(False, InformeFase3)
             LogProceso.WriteEntryInfo(InformeFase3)
+            LogProceso.Close()
+            LogProceso.Dispose()
             TaskStatus = TaskStatus.Faulted
             IsBusy = False
             Return
@@ -586,6 +592,8 @@ Public Class PartirArchivosCQS
             End Using
             ResultadoValidacion = New ValidationResult(False, InformeFase4)
             LogProceso.WriteEntryInfo(InformeFase4)
+            LogProceso.Close()
+            LogProceso.Dispose()
             TaskStatus = TaskStatus.Faulted
             IsBusy = False
             Return
@@ -609,6 +617,8 @@ Public Class PartirArchivosCQS
             End Using
             ResultadoValidacion = New ValidationResult(False, InformeFase5)
             LogProceso.WriteEntryInfo(InformeFase5)
+            LogProceso.Close()
+            LogProceso.Dispose()
             TaskStatus = TaskStatus.Faulted
             IsBusy = False
             Return
@@ -652,9 +662,9 @@ Public Class PartirArchivosCQS
 
             '================================================================= Calculo Codigo Hash "==========================================================================================================================
             Msg = ComponerMensajeParaErrorContent(True, Nothing, "Partiendo archivo", Nothing, String.Format("Calculo valor Hash - Inicio - el proceso puede ser un poco largo"))
-            ' Before the loop, 50 is reported as the partial value against the part count as
+            ' Before the loop, 0 is reported as the partial value against the part count as
             ' total. Inside the loop the partial value is the part index.
-            Me.campoPorcentajeTareaRealizada = 50
+            Me.campoPorcentajeTareaRealizada = 0
             Me.campoPorcentajeValor100x100Trabajo = ReadOnly_NumeroDePartesEnQueSeDivideElFichero
             If Progress IsNot Nothing Then
                 ' The same ProcentajeEvent object is passed on every report. A receiver that
@@ -676,7 +686,7 @@ Public Class PartirArchivosCQS
                     campoHashMd5FicheroOriginal = ValorHash.Result()
 
                     Msg = ComponerMensajeParaErrorContent(True, Nothing, "Partiendo archivo", Nothing, String.Format("Calculo valor Hash - Terminado OK "))
-                    Me.campoPorcentajeTareaRealizada = 50
+                    Me.campoPorcentajeTareaRealizada = 0
                     Me.campoPorcentajeValor100x100Trabajo = ReadOnly_NumeroDePartesEnQueSeDivideElFichero
                     If Progress IsNot Nothing Then
                         ProcentajeEvent.Valor100Por100 = Me.campoPorcentajeValor100x100Trabajo
@@ -690,7 +700,7 @@ Public Class PartirArchivosCQS
                     campoHashMd5FicheroOriginal = String.Empty
 
                     Msg = ComponerMensajeParaErrorContent(True, Nothing, "Partiendo archivo", Nothing, String.Format("Calculo valor Hash - No se calcula por estar opción de calculo con valor = False - Elegida por el cliente "))
-                    Me.campoPorcentajeTareaRealizada = 50
+                    Me.campoPorcentajeTareaRealizada = 0
                     Me.campoPorcentajeValor100x100Trabajo = ReadOnly_NumeroDePartesEnQueSeDivideElFichero
                     If Progress IsNot Nothing Then
                         ProcentajeEvent.Valor100Por100 = Me.campoPorcentajeValor100x100Trabajo
@@ -705,6 +715,7 @@ Public Class PartirArchivosCQS
             Catch ex As Exception
                 ' A hash failure is logged but does not fail the task. ResultadoValidacion
                 ' stays valid, so the split goes on and the memento is still saved.
+                campoHashMd5FicheroOriginal = String.Empty
                 Dim InformeFase6 As String
                 Using ISW As New StringWriter(formatProvider:=CultureInfo.CurrentCulture)
                     ISW.WriteLine("----")
