@@ -113,7 +113,11 @@ Public Class PartirArchivosEntidadDatosProcesoTask
 				sw.WriteLine(sDato, "Fichero original ".PadRight(cMaxLet, CType("."c, Char)), "Problema - tiene un valor NULL")
 			Else
 				sw.WriteLine(sDato, "Fichero original ".PadRight(cMaxLet, CType("."c, Char)), Me.NombreFicheroOriginalFI.FullName)
-				sw.WriteLine(sDato, "Fichero original (Bytes) ".PadRight(cMaxLet, CType("."c, Char)), Me.NombreFicheroOriginalFI.Length)
+				If (Me.NombreFicheroOriginalFI.Exists) Then
+					sw.WriteLine(sDato, "Fichero original (Bytes) ".PadRight(cMaxLet, CType("."c, Char)), Me.NombreFicheroOriginalFI.Length)
+				Else
+					sw.WriteLine(sDato, "Fichero original (Bytes) ".PadRight(cMaxLet, CType("."c, Char)), "Problema - el fichero no existe")
+				End If
 			End If
 
 			If (Me.TamañoDeUnaParteSolicitadoPorElClienteEnBytes <= 0) Then
