@@ -513,6 +513,8 @@ Public Class UnirArchivosCQS
 
                 TaskStatus = TaskStatus.Faulted
                 IsBusy = False
+                LogProceso.Close()
+                LogProceso.Dispose()
                 Exit Sub
 
             End Using
@@ -557,6 +559,8 @@ Public Class UnirArchivosCQS
 
                 TaskStatus = TaskStatus.Faulted
                 IsBusy = False
+                LogProceso.Close()
+                LogProceso.Dispose()
                 Exit Sub
 
             End Using
@@ -590,6 +594,8 @@ Public Class UnirArchivosCQS
 
                 TaskStatus = TaskStatus.Faulted
                 IsBusy = False
+                LogProceso.Close()
+                LogProceso.Dispose()
                 Exit Sub
 
             End Using
@@ -624,6 +630,8 @@ Public Class UnirArchivosCQS
 
                 TaskStatus = TaskStatus.Faulted
                 IsBusy = False
+                LogProceso.Close()
+                LogProceso.Dispose()
                 Exit Sub
 
             End Using
@@ -817,10 +825,10 @@ Public Class UnirArchivosCQS
 
                         ' Assigning through the property, not the field, is what computes the MD5
                         ' of the file just written. It must come before LoadMementoProcesoPartir,
-                        ' because that method builds the INI name from this property. The setter
-                        ' only hashes when the path differs, ignoring case, from the one already
-                        ' held. A second run on the same instance with the same output path
-                        ' therefore keeps the hash from the earlier run.
+                        ' because that method builds the INI name from this property. The field
+                        ' is cleared first so the setter hashes again even when the path equals
+                        ' the one from an earlier run on the same instance.
+                        campoFicheroOriginalRecuperadoFI = Nothing
                         NombreFicheroOriginalRecuperadoFI = NombreFicheroOriginalFIEntrada
 
                         '''' Cargo el Memento
@@ -949,10 +957,9 @@ Public Class UnirArchivosCQS
 
                     Using sw As New StringWriter(CultureInfo.CurrentCulture)
 
-                        ' ResultadoComprobacion only records whether the comparison could be made.
-                        ' It turns False when checking is off or a hash is missing. When both
-                        ' hashes exist but differ it stays True, and the mismatch shows only in
-                        ' the text of ResultadoComprobacionFicheroRecuperadoValidacion.
+                        ' ResultadoComprobacion records whether the comparison could be made and
+                        ' the hashes matched. It turns False when checking is off, a hash is
+                        ' missing, or both hashes exist but differ.
                         ResultadoComprobacion = True
 
                         sw.WriteLine(" ")
@@ -1025,6 +1032,7 @@ Public Class UnirArchivosCQS
                                 Else
                                     '''' boom, problemas graves
                                     sw.WriteLine("PROBLEMA GORDO - Los valores MD5 NO coinciden. Los ficheros no son iguales ")
+                                    ResultadoComprobacion = False
                                 End If
                             End If
                         End If
