@@ -100,8 +100,8 @@ Public Class WindowMenuSencillo
             Using ficheroIni As IniFile = New IniFile(nombreFichero)
 
                 ' A missing key reads as 0, so on the first run the XAML size and CenterScreen
-                ' stay. Saved bounds apply only when the stored Left is above zero.
-                If ficheroIni.GetDouble(nombreCabecera, CLAVE_LEFT, 0) > 0 Then
+                ' stay. Saved bounds apply only when the stored Width is above zero.
+                If ficheroIni.GetDouble(nombreCabecera, CLAVE_WIDTH, 0) > 0 Then
                     ' With CenterOwner the owner decides the position, so only the size is
                     ' restored.
                     If WindowStartupLocation <> WindowStartupLocation.CenterOwner Then

@@ -44,9 +44,9 @@ Public Class WindowAddNewFolderDialog
             Dim zIniFilename = Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
             Dim zIniSection = MethodBase.GetCurrentMethod().DeclaringType.Name
             Using ini As New Util.Ini.IniFile(zIniFilename)
-                ' Position and size are restored only when the saved Left is positive, so a window
-                ' saved at Left 0 or at a negative coordinate keeps its XAML size too.
-                If ini.GetDouble(zIniSection, CLAVE_LEFT, 0) > 0 Then
+                ' Position and size are restored only when the saved Width is positive, so a first
+                ' run keeps its XAML size.
+                If ini.GetDouble(zIniSection, CLAVE_WIDTH, 0) > 0 Then
                     ' With CenterOwner the saved position is ignored so the owner keeps centering
                     ' it, but the saved size still applies.
                     If Not WindowStartupLocation = Windows.WindowStartupLocation.CenterOwner Then

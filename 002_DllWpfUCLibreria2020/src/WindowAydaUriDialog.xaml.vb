@@ -33,10 +33,9 @@ Class WindowAydaUriDialog
             Dim seccion_nombre As String = MethodBase.GetCurrentMethod().DeclaringType.Name
 
             Using _IniFile As New Dll_Wpf_UC_Libreria_2020.Util.Ini.IniFile(fichero_nombre)
-                ' Size is applied only when the stored Left is above zero. A missing key reads as
-                ' 0, so on first use the window keeps its XAML size, and a window last placed at
-                ' Left 0 or less also loses its saved Width and Height.
-                If _IniFile.GetDouble(seccion_nombre, "Left", 0) > 0 Then
+                ' Size is applied only when the stored Width is above zero. A missing key reads as
+                ' 0, so on first use the window keeps its XAML size.
+                If _IniFile.GetDouble(seccion_nombre, "Width", 0) > 0 Then
                     'No es necesario mantener la posición y dimensiones de la ventana, porque
                     'aparecerá en el centro de la ventana que lo invoca
                     If Me.WindowStartupLocation = WindowStartupLocation.CenterOwner Then

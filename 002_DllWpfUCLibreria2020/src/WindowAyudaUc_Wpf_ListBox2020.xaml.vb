@@ -54,7 +54,7 @@ Public Class WindowAyudaUc_Wpf_ListBox2020
                 '#### LO HE CREADO PARA COMPROBAR QUE ES ESTABLE ##########################
                 '########################################################################
 
-                If ImagenArchivoIniContext.GetDouble(NombreClase, "Left", CDbl(0)) > 0 Then
+                If ImagenArchivoIniContext.GetDouble(NombreClase, "Width", CDbl(0)) > 0 Then
                     '####################################################################
                     '####### No ejecutar cuando la ventana ha aparecido centrado_a_la_pantalla
                     '###################################################################
@@ -88,7 +88,7 @@ Public Class WindowAyudaUc_Wpf_ListBox2020
 
                     End If
 
-                    ' Width and Height are restored only when the stored Left is above 0. When
+                    ' Width and Height are restored only when the stored Width is above 0. When
                     ' there is no stored value, the default 0 fails that test and the 800x600 from
                     ' the XAML is kept.
                     Me.Width = ImagenArchivoIniContext.GetDouble(NombreClase, "Width", CDbl(0))

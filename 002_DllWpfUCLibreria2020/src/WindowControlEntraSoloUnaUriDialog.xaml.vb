@@ -49,7 +49,7 @@ Public Class WindowControlEntraSoloUnaUriDialog
             '-----------------------------
             Using objFileIni As New Util.Ini.IniFile(itemNombreFichero)
                 '-------------------------------       
-                If objFileIni.GetDouble(itemNombreSeccion, "Left", 0) > 0 Then
+                If objFileIni.GetDouble(itemNombreSeccion, "Width", 0) > 0 Then
                     '----------------------
                     ' si WindowStartupLocation valdria 2 (CenterOwner) 
                     ' no colocaria en el centro y seria una pelma el dato,
@@ -64,10 +64,9 @@ Public Class WindowControlEntraSoloUnaUriDialog
                     End If
                     '-----------------
                     Me.Width = objFileIni.GetDouble(itemNombreSeccion, "Width", 0)
-                    ' Position and size are restored only when the stored Left is above 0. A
-                    ' window last closed at Left 0, or on a screen to the left of the primary,
-                    ' keeps the XAML size. With CenterOwner only Left and Top are skipped, so
-                    ' centring still works.
+                    ' Position and size are restored only when the stored Width is above 0, so a
+                    ' first run keeps the XAML size. With CenterOwner only Left and Top are
+                    ' skipped, so centring still works.
                     Me.Height = objFileIni.GetDouble(itemNombreSeccion, "Height", 0)
                     '--------------
                 End If

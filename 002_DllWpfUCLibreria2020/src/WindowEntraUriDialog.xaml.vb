@@ -50,9 +50,9 @@ Public Class WindowEntraUriDialog
             Dim seccion As String = MethodBase.GetCurrentMethod().DeclaringType.Name
 
             Using ini As New IniFile(nombreFichero)
-                ' A saved Left above 0 is the only sign that bounds exist; a window saved at Left
-                ' 0 or less gets no size restored.
-                If ini.GetDouble(seccion, "Left", 0.0) > 0.0 Then
+                ' A saved Width above 0 is the only sign that bounds exist, wherever the window
+                ' was placed.
+                If ini.GetDouble(seccion, "Width", 0.0) > 0.0 Then
                     ' When centred on its owner, the saved position is skipped so the centring
                     ' wins; the saved size is still applied.
                     If Not (Me.WindowStartupLocation = System.Windows.WindowStartupLocation.CenterOwner) Then

@@ -94,9 +94,9 @@ Public Class WindowFuentesDialog
             Dim nombreClave As String = MethodBase.GetCurrentMethod().DeclaringType.Name
             Using objIniFile As New IniFile(nombreSeccion)
 
-                ' A saved Left greater than 0 is the only sign that data exists. A window last
-                ' saved at Left 0 or less also keeps its XAML size.
-                If objIniFile.GetDouble(nombreClave, "Left", 0.0) > 0 Then
+                ' A saved Width greater than 0 is the only sign that data exists, wherever the
+                ' window was last saved.
+                If objIniFile.GetDouble(nombreClave, "Width", 0.0) > 0 Then
                     ' The XAML sets CenterOwner, so saved Left and Top are not applied here; only
                     ' the size is.
                     If Not (WindowStartupLocation = Windows.WindowStartupLocation.CenterOwner) Then

@@ -53,10 +53,9 @@ Public Class WindowMenuEdicionBuscarDialog
             Dim miSeccion As String = MethodBase.GetCurrentMethod().DeclaringType.Name
 
             Using ini As New Util.Ini.IniFile(miAplicacion)
-                ' A stored Left of zero or less, or none at all, counts as "nothing saved", so
-                ' neither position nor size is restored and the XAML defaults (480 x 220)
-                ' stay.
-                If ini.GetDouble(miSeccion, NameOf(Me.Left), 0) > 0 Then
+                ' A stored Width of zero, or none at all, counts as "nothing saved", so neither
+                ' position nor size is restored and the XAML defaults (480 x 220) stay.
+                If ini.GetDouble(miSeccion, NameOf(Me.Width), 0) > 0 Then
                     ' When the window is centred on its owner, WPF places it, so only the size
                     ' is taken from the file.
                     If Me.WindowStartupLocation <> Windows.WindowStartupLocation.CenterOwner Then

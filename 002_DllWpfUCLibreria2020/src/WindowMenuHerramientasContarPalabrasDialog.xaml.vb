@@ -39,9 +39,9 @@ Public Class WindowMenuHerramientasContarPalabrasDialog
             Dim NombrePrograma As String = IO.Path.GetFileNameWithoutExtension(MethodBase.GetCurrentMethod().Module.Name)
             Dim NombreGrupoReferenciado As String = MethodBase.GetCurrentMethod().DeclaringType.Name
             Using archivoINI As New IniFile(NombrePrograma)
-                ' A saved Left above zero is the sign that data exists. A window saved at x = 0 or
-                ' on a monitor to the left gets its XAML size and position.
-                If archivoINI.GetDouble(NombreGrupoReferenciado, "Left", 0) > 0 Then
+                ' A saved Width above zero is the sign that data exists, wherever the window was
+                ' placed. A first run keeps its XAML size and position.
+                If archivoINI.GetDouble(NombreGrupoReferenciado, "Width", 0) > 0 Then
                     ' Saved Left and Top are applied only when the window is not centred on its
                     ' owner. With the XAML's CenterOwner setting, the saved size is restored but
                     ' not the position.

@@ -37,9 +37,9 @@ Public Class WindowMenuHerramientasOpciones
             Dim NombreSeccion As String = MethodBase.GetCurrentMethod().DeclaringType.Name
 
             Using Oini As New IniFile(NombreFichero)
-                ' A missing key or a saved Left of 0 or less counts as no saved data, so the XAML
-                ' size of 450 by 300 is kept.
-                If Oini.GetDouble(NombreSeccion, "Left", 0) > 0 Then
+                ' A missing key or a saved Width of 0 counts as no saved data, so the XAML size of
+                ' 450 by 300 is kept.
+                If Oini.GetDouble(NombreSeccion, "Width", 0) > 0 Then
                     ' With CenterOwner, WPF still centres the window and only the size is restored
                     ' from the file.
                     If Not Me.WindowStartupLocation = Windows.WindowStartupLocation.CenterOwner Then

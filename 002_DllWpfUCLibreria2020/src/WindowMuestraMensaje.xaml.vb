@@ -67,10 +67,9 @@ Public Class WindowMuestraMensaje
             Dim iniFileName As String = IO.Path.GetFileNameWithoutExtension(System.Reflection.MethodBase.GetCurrentMethod().Module.Name)
             Dim iniSectionName As String = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
             Using ficheroIni As IniFile = New IniFile(iniFileName)
-                ' Saved geometry is applied only when Left is above zero, so a first run without
-                ' the key keeps the 500 x 300 XAML size, and a window saved at Left 0 or further
-                ' left is not restored either.
-                If ficheroIni.GetDouble(iniSectionName, "Left", 0.0) > 0.0 Then
+                ' Saved geometry is applied only when Width is above zero, so a first run without
+                ' the key keeps the 500 x 300 XAML size.
+                If ficheroIni.GetDouble(iniSectionName, "Width", 0.0) > 0.0 Then
                     ' With CenterOwner the owner keeps deciding the position; only the size is
                     ' taken from the file.
                     If Not WindowStartupLocation = WindowStartupLocation.CenterOwner Then

@@ -103,9 +103,9 @@ Public Class WindowOpenFolderDialogAyudaAcercaDe
             ini_Section_Name = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name  ' Nombre de la sección '
 
             Using ini_file_handler As IniFile = New IniFile(ini_File_Name)
-                ' A Left value above zero is taken as proof that bounds were saved before; a
-                ' window saved at Left 0 or less restores neither position nor size.
-                If (ini_file_handler.GetDouble(ini_Section_Name, "Left", 0) > 0) Then   ' Conprobación de que el fichero existe
+                ' A Width value above zero is taken as proof that bounds were saved before,
+                ' wherever the window was placed.
+                If (ini_file_handler.GetDouble(ini_Section_Name, "Width", 0) > 0) Then   ' Conprobación de que el fichero existe
                     ' With CenterOwner the window keeps its centred position, but the saved size
                     ' is still applied.
                     If Not (WindowStartupLocation = WindowStartupLocation.CenterOwner) Then ' Desactivado en algunos casos

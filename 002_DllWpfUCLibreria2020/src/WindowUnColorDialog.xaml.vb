@@ -42,10 +42,9 @@ Public Class WindowUnColorDialog
             Dim file As String = System.IO.Path.GetFileNameWithoutExtension(System.Reflection.MethodBase.GetCurrentMethod().Module.Name)
             Dim section As String = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
             Using iniFile = New IniFile(file)
-                ' Saved geometry is applied only when a positive Left was stored, so a window last
-                ' closed at Left 0 or on a monitor with negative coordinates also keeps its
-                ' default size.
-                If iniFile.GetDouble(section, "Left", 0) > 0 Then
+                ' Saved geometry is applied only when a positive Width was stored, wherever the
+                ' window was last closed.
+                If iniFile.GetDouble(section, "Width", 0) > 0 Then
                     ' Verifica que no sea el formulario principal de la aplicación
                     If WindowStartupLocation <> WindowStartupLocation.CenterOwner Then
                         Left = iniFile.GetDouble(section, "Left", 0)

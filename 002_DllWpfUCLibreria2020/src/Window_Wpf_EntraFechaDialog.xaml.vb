@@ -56,8 +56,8 @@ Friend Class Window_Wpf_EntraFechaDialog
             '" Section_00_VariablesLocales"
             Using Datos_ini As New Util.Ini.IniFile(zayc_name_method_module)
                 '" Section_01_LeerPropiedadesFormularioDeIniFile"
-                If Datos_ini.GetDouble(zayc_name_method_class, "Left", 0) > 0 Then
-                    ' This runs only when a stored Left is above 0. A missing key reads as 0, so
+                If Datos_ini.GetDouble(zayc_name_method_class, "Width", 0) > 0 Then
+                    ' This runs only when a stored Width is above 0. A missing key reads as 0, so
                     ' on first use the XAML sizing is kept. Under CenterOwner, WPF keeps the
                     ' position and only the size is restored.
                     If WindowStartupLocation <> WindowStartupLocation.CenterOwner Then

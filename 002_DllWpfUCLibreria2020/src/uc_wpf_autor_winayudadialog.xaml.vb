@@ -54,10 +54,9 @@ Partial Friend Class Uc_Wpf_Autor_WinAyudaDialog
             Dim NombreSeccion As String = MethodBase.GetCurrentMethod().DeclaringType.Name
 
             Using Oini As New IniFile(NombreFichero)
-                ' A missing or non-positive Left skips both position and size. A window saved at
-                ' the left screen edge, or on a monitor to the left, reopens at the XAML default
-                ' of 600 by 450.
-                If Oini.GetDouble(NombreSeccion, "Left", 0) > 0 Then
+                ' A missing Width skips both position and size, so a first run opens at the XAML
+                ' default of 600 by 450.
+                If Oini.GetDouble(NombreSeccion, "Width", 0) > 0 Then
                     ' With CenterOwner, WPF keeps its centring and only the size comes from the
                     ' file.
                     If Not Me.WindowStartupLocation = Windows.WindowStartupLocation.CenterOwner Then

@@ -57,9 +57,8 @@ Public Class WindowAyudaWindowEntraUriDialog
             Using Fichero As New IniFile(prefijoClave)
 
                 ' A missing key reads as 0.0, so position and size are restored only when the
-                ' saved Left is above zero. A window saved at Left 0 or on a monitor to the left
-                ' keeps the XAML size of 500x450.
-                If Fichero.GetDouble(NombreClase, NameOf(Me.Left), 0.0) > 0 Then
+                ' saved Width is above zero. A first run keeps the XAML size of 500x450.
+                If Fichero.GetDouble(NombreClase, NameOf(Me.Width), 0.0) > 0 Then
                     ' When centred on the owner, only the size is restored and WPF places the
                     ' window.
                     If Me.WindowStartupLocation = WindowStartupLocation.CenterOwner Then

@@ -45,12 +45,12 @@ Public Class WindowColorTextoDialog
             Dim nombreModuloActual As String = System.IO.Path.GetFileNameWithoutExtension(System.Reflection.MethodBase.GetCurrentMethod().Module.Name)
             Dim nombreClaseActual As String = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
 
-            ' A stored Left of zero or less counts as no saved data, so neither position nor size
-            ' is restored. Left and Top are also skipped when centring on the owner.
+            ' A missing stored Width counts as no saved data, so neither position nor size is
+            ' restored. Left and Top are also skipped when centring on the owner.
             Using objIni As New Util.Ini.IniFile(nombreModuloActual)
                 'READ: Ventana (posición, tamaño, estado)
                 'SECTION - ventana
-                If objIni.GetDouble(nombreClaseActual, "Left", 0) > 0 Then
+                If objIni.GetDouble(nombreClaseActual, "Width", 0) > 0 Then
                     'si es distinto de cero, es que tiene que haber los cuatro valores
                     If (Not Me.WindowStartupLocation = WindowStartupLocation.CenterOwner) Then
                         'opcionalmente, comprobará si la posición de la ventana 

@@ -76,7 +76,7 @@ Public Class WindowEspera
             Dim NombreDeclaringType As String = MethodBase.GetCurrentMethod().DeclaringType.Name
             Using MiIniFile As New IniFile(NombreModuloActual)
                 'leo los parametros.
-                If MiIniFile.GetDouble(NombreDeclaringType, "Left", 0) > 0.0 Then
+                If MiIniFile.GetDouble(NombreDeclaringType, "Width", 0) > 0.0 Then
                     ' With CenterOwner, WPF places the window, so only the size is restored.
                     If Not WindowStartupLocation = WindowStartupLocation.CenterOwner Then
                         Me.Left = MiIniFile.GetDouble(NombreDeclaringType, "Left", 0)

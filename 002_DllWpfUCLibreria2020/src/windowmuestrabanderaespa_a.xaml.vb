@@ -20,9 +20,9 @@ Public Class WindowMuestraBanderaEspaña
 
             Using objIniFile As New Util.Ini.IniFile(sNombreFicheroSinExtension)
 
-                ' A missing Left key reads as 0 and skips restoring geometry; a window saved at
-                ' Left 0 or at a negative Left keeps its XAML size too.
-                If objIniFile.GetDouble(sNombreSeccion, "Left", 0) > 0 Then
+                ' A missing Width key reads as 0 and skips restoring geometry, so a first run keeps
+                ' its XAML size.
+                If objIniFile.GetDouble(sNombreSeccion, "Width", 0) > 0 Then
                     ' With CenterOwner, WPF positions the window over its owner, so only the size
                     ' is restored.
                     If WindowStartupLocation <> Windows.WindowStartupLocation.CenterOwner Then

@@ -42,9 +42,9 @@ Public Class WindowMostarEnNavegador
             Dim section As String = System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.Name
 
             Using ini As Util.Ini.IniFile = New Util.Ini.IniFile(destFile)
-                ' Position and size are restored only when the saved Left is greater than 0, so a
-                ' window saved at Left 0 or at a negative Left keeps its XAML size of 800 by 450.
-                If ini.GetDouble(section, "Left", 0) > 0 Then
+                ' Position and size are restored only when the saved Width is greater than 0, so a
+                ' first run keeps its XAML size of 800 by 450.
+                If ini.GetDouble(section, "Width", 0) > 0 Then
                     ' A window centred on its owner keeps that placement; only its size comes from
                     ' the file.
                     If Not (WindowStartupLocation = Windows.WindowStartupLocation.CenterOwner) Then

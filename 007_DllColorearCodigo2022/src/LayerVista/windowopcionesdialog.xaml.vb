@@ -81,10 +81,9 @@ Public Class WindowOpcionesDialog
             Dim objNombreSeccion As String = MethodBase.GetCurrentMethod().DeclaringType.Name
 
             Using myIni = New Util.Ini.IniFile(objNombreFichero)
-                ' A Left of 0 or less, which includes a missing key read with default 0, counts as
-                ' no saved layout, so the XAML size of 800 by 450 is kept. A window saved at Left
-                ' 0, or at a negative Left, is therefore not repositioned or resized.
-                If (myIni.GetDouble(objNombreSeccion, CLAVE_LEFT, 0)) > 0 Then
+                ' A Width of 0, which includes a missing key read with default 0, counts as no
+                ' saved layout, so the XAML size of 800 by 450 is kept.
+                If (myIni.GetDouble(objNombreSeccion, CLAVE_WIDTH, 0)) > 0 Then
                     ' With CenterOwner the owner decides where the window goes, so only the saved
                     ' size is applied.
                     If Me.WindowStartupLocation <> WindowStartupLocation.CenterOwner Then
