@@ -87,6 +87,7 @@ Friend Class Uc_Wpf_Autor_WinEntradaDatosDialog
                 Me.Topmost = inifile.GetBoolean(clase_Nombre_Actual, "Topmost", False)
                 ' A value of 0 is WindowState.Normal.
                 Me.WindowState = inifile.GetInt32(clase_Nombre_Actual, "WindowState", 0)
+                If Me.WindowState = WindowState.Minimized Then Me.WindowState = WindowState.Normal
 
             End Using
 

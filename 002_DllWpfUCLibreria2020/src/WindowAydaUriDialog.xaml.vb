@@ -48,6 +48,7 @@ Class WindowAydaUriDialog
                 End If
                 Me.Topmost = _IniFile.GetBoolean(seccion_nombre, "Topmost", False)
                 Me.WindowState = CType(_IniFile.GetInt32(seccion_nombre, "WindowState", 0), WindowState)
+                If Me.WindowState = WindowState.Minimized Then Me.WindowState = WindowState.Normal
             End Using
 
         Catch ex As Exception

@@ -100,6 +100,7 @@ Public Class WindowAyudaUc_Wpf_ListBox2020
 
                 ' The stored number is cast to WindowState, and the default 0 is Normal.
                 Me.WindowState = CType(ImagenArchivoIniContext.GetInt32(NombreClase, "WindowState", 0), System.Windows.WindowState)
+                If Me.WindowState = System.Windows.WindowState.Minimized Then Me.WindowState = System.Windows.WindowState.Normal
 
             End Using
 

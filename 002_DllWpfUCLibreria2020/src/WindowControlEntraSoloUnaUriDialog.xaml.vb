@@ -74,6 +74,7 @@ Public Class WindowControlEntraSoloUnaUriDialog
                 Topmost = objFileIni.GetBoolean(itemNombreSeccion, "Topmost", False)
                 '-----------------
                 WindowState = CType(objFileIni.GetInt32(itemNombreSeccion, "WindowState", 0), WindowState)
+                If WindowState = WindowState.Minimized Then WindowState = WindowState.Normal
 
                 '-------------
                 '-------------

@@ -64,6 +64,7 @@ Public Class WindowEntraUriDialog
                 End If
                 Me.Topmost = ini.GetBoolean(seccion, "Topmost", False)
                 Me.WindowState = CType(ini.GetInt32(seccion, "WindowState", 0), System.Windows.WindowState)
+                If Me.WindowState = System.Windows.WindowState.Minimized Then Me.WindowState = System.Windows.WindowState.Normal
             End Using
         Catch ex As Exception
             Dim titulo As String = "Error"

@@ -112,6 +112,7 @@ Public Class WindowFuentesDialog
                 ' Runs before the window is shown, so the first display already uses the saved
                 ' state.
                 Me.WindowState = CType(objIniFile.GetInt32(nombreClave, "WindowState", 0), WindowState)
+                If Me.WindowState = WindowState.Minimized Then Me.WindowState = WindowState.Normal
 
             End Using
         Catch ex As Exception

@@ -55,6 +55,7 @@ Public Class WindowMenuHerramientasContarPalabrasDialog
 
                 Topmost = archivoINI.GetBoolean(NombreGrupoReferenciado, "Topmost", False)
                 WindowState = archivoINI.GetInt32(NombreGrupoReferenciado, "WindowState", 0)
+                If WindowState = WindowState.Minimized Then WindowState = WindowState.Normal
             End Using
 
         Catch ex As Exception

@@ -53,6 +53,7 @@ Public Class WindowMenuHerramientasOpciones
                 ' The value is the enum's integer, with 0 meaning Normal, and it is cast without a
                 ' range check.
                 Me.WindowState = CType(Oini.GetInt32(NombreSeccion, "WindowState", 0), WindowState)
+                If Me.WindowState = WindowState.Minimized Then Me.WindowState = WindowState.Normal
 
             End Using
 

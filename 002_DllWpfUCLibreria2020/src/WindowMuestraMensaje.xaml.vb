@@ -82,6 +82,7 @@ Public Class WindowMuestraMensaje
                 Me.Topmost = ficheroIni.GetBoolean(iniSectionName, "Topmost", False)
                 ' A missing key gives 0, which is WindowState.Normal.
                 Me.WindowState = CType(ficheroIni.GetInt32(iniSectionName, "WindowState", 0), WindowState)
+                If Me.WindowState = WindowState.Minimized Then Me.WindowState = WindowState.Normal
             End Using
         Catch ex As System.Exception
             Using sw As StringWriter = New StringWriter

@@ -156,6 +156,7 @@ Partial Public Class WindowOpenFolderDialog
 
                 Me.Topmost = ficheroIni.GetBoolean(section, NameOf(Me.Topmost), False)
                 Me.WindowState = DirectCast(ficheroIni.GetInt32(section, NameOf(Me.WindowState), 0), WindowState)
+                If Me.WindowState = WindowState.Minimized Then Me.WindowState = WindowState.Normal
             End Using
         Catch ex As Exception
             Using sw As StringWriter = New StringWriter
@@ -192,7 +193,7 @@ Partial Public Class WindowOpenFolderDialog
                 End If
 
                 ficheroIni.WriteValue(section, NameOf(Me.Topmost), Me.Topmost)
-                ficheroIni.WriteValue(section, NameOf(Me.WindowState), CType(Me.WindowState, WindowState).ToString)
+                ficheroIni.WriteValue(section, NameOf(Me.WindowState), CInt(Me.WindowState))
 
                 ficheroIni.Flush()
             End Using

@@ -118,6 +118,7 @@ Public Class WindowOpenFolderDialogAyudaAcercaDe
                 Me.Topmost = ini_file_handler.GetBoolean(ini_Section_Name, "Topmost", False)
                 ' A missing key gives 0, which is WindowState.Normal.
                 Me.WindowState = ini_file_handler.GetInt32(ini_Section_Name, "WindowState", 0)
+                If Me.WindowState = WindowState.Minimized Then Me.WindowState = WindowState.Normal
                 '
             End Using
             '

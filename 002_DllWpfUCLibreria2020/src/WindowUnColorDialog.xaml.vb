@@ -55,6 +55,7 @@ Public Class WindowUnColorDialog
                 End If
                 Topmost = iniFile.GetBoolean(section, "Topmost", False)
                 WindowState = iniFile.GetInt32(section, "WindowState", 0)
+                If WindowState = WindowState.Minimized Then WindowState = WindowState.Normal
             End Using
         Catch ex As Exception
             Dim sCaption = "Error"

@@ -71,6 +71,7 @@ Friend Class Window_Wpf_EntraFechaDialog
                 Me.Topmost = Datos_ini.GetBoolean(zayc_name_method_class, "Topmost", False)
                 ' The default 0 is WindowState.Normal.
                 Me.WindowState = CType(CType(Datos_ini.GetInt32(zayc_name_method_class, "WindowState", 0), Integer), WindowState)
+                If Me.WindowState = WindowState.Minimized Then Me.WindowState = WindowState.Normal
             End Using
         Catch ex As Exception
 

@@ -70,6 +70,7 @@ Partial Public Class WindowsVisorDeUnTextoDialog
                 Me.Topmost = inif.GetBoolean(nombreSeccionIni, WIN_TOP_MOST, False)
 
                 Me.WindowState = CType(inif.GetInt32(nombreSeccionIni, WIN_WINDOW_STATE, 0), WindowState)
+                If Me.WindowState = WindowState.Minimized Then Me.WindowState = WindowState.Normal
 
             End Using
         Catch ex As Exception

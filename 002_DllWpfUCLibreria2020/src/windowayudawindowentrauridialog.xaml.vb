@@ -76,6 +76,7 @@ Public Class WindowAyudaWindowEntraUriDialog
                 ' Topmost defaults to False when the key is absent.
                 Me.Topmost = Fichero.GetBoolean(NombreClase, NameOf(Me.Topmost), False)
                 Me.WindowState = Fichero.GetInt32(NombreClase, NameOf(Me.WindowState), WindowState.Normal)
+                If Me.WindowState = WindowState.Minimized Then Me.WindowState = WindowState.Normal
 
             End Using
 

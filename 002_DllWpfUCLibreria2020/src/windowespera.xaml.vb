@@ -88,6 +88,7 @@ Public Class WindowEspera
 
                 Me.Topmost = MiIniFile.GetBoolean(NombreDeclaringType, "Topmost", False)
                 Me.WindowState = MiIniFile.GetInt32(NombreDeclaringType, "WindowState", 0)
+                If Me.WindowState = WindowState.Minimized Then Me.WindowState = WindowState.Normal
             End Using
         Catch ex As Exception
             ' The original exception is kept as InnerException.

@@ -34,6 +34,7 @@ Public Class WindowMuestraBanderaEspaña
                 End If
                 Me.Topmost = objIniFile.GetBoolean(sNombreSeccion, "Topmost", False)
                 Me.WindowState = CType(objIniFile.GetInt32(sNombreSeccion, "WindowState", 0), WindowState)
+                If Me.WindowState = WindowState.Minimized Then Me.WindowState = WindowState.Normal
             End Using
 
         Catch ex As Exception

@@ -56,6 +56,7 @@ Public Class WindowMostarEnNavegador
                 End If
                 Me.Topmost = ini.GetBoolean(section, "Topmost", False)
                 Me.WindowState = CType(ini.GetInt32(section, "WindowState", 0), WindowState)
+                If Me.WindowState = WindowState.Minimized Then Me.WindowState = WindowState.Normal
             End Using 'ini
         Catch ex As Exception
             ' The original exception is kept as InnerException. This handler runs from Initialized

@@ -96,6 +96,7 @@ Public Class WindowOpcionesDialog
                 ' TopMost and WindowState are read even when no position was saved.
                 Me.Topmost = myIni.GetBoolean(objNombreSeccion, CLAVE_TOP_MOST, False)
                 Me.WindowState = myIni.GetInt32(objNombreSeccion, CLAVE_WINDOW_STATE, 0)
+                If Me.WindowState = WindowState.Minimized Then Me.WindowState = WindowState.Normal
             End Using
         Catch ex As System.Exception
             ' Rethrows with a header naming the INI read phase and keeps the original exception as
