@@ -198,7 +198,7 @@ Public Class TextoToTextoPonerEnMayusculasCadaPalabraConverter
     Public Function Convert(value As Object, targetType As Type, parameter As Object, culture As CultureInfo) As Object Implements IValueConverter.Convert
 
         If value Is Nothing Then
-            Throw New ArgumentNullException("value", "El valor de entrada no debe de ser nulo")
+            Return String.Empty
         End If
         ' The target must be exactly String; an Object target throws here, outside the Try.
         If targetType IsNot GetType(String) Then

@@ -324,9 +324,8 @@ Namespace Util.Converter
 
             ' Entrada del valor
             If value Is Nothing Then
-                ' Nothing throws instead of returning UnsetValue; an empty string gives
-                ' String.Empty.
-                Throw New ArgumentNullException("value", "El valor de entrada no debe de ser nulo")
+                ' Nothing, like an empty string, gives String.Empty.
+                Return String.Empty
             End If
 
             ' El tipo de salida tiene que ser String
