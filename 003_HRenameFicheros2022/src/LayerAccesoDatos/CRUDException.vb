@@ -19,12 +19,12 @@ Public Class CRUDException
     Public Sub New(message As String)
         MyBase.New(message)
 
-        If String.IsNullOrWhiteSpace(message) Then Throw New ArgumentException("Falta un mensaje describiendo el error", message)
+        If String.IsNullOrWhiteSpace(message) Then Throw New ArgumentException("Falta un mensaje describiendo el error", NameOf(message))
 
     End Sub
 
     Public Sub New(innerException As Exception)
-        MyBase.New(innerException.Message, innerException)
+        MyBase.New(If(innerException IsNot Nothing, innerException.Message, Nothing), innerException)
 
         If innerException Is Nothing Then Throw New ArgumentException("Falta el objeto 'Exception' que contiene el error", innerException)
 
@@ -36,7 +36,7 @@ Public Class CRUDException
     Public Sub New(message As String, innerException As Exception)
         MyBase.New(message, innerException)
 
-        If String.IsNullOrWhiteSpace(message) Then Throw New ArgumentException("Falta un mensaje describiendo el error", message)
+        If String.IsNullOrWhiteSpace(message) Then Throw New ArgumentException("Falta un mensaje describiendo el error", NameOf(message))
         If innerException Is Nothing Then Throw New ArgumentException("Falta el objeto 'Exception' que contiene el error", innerException)
 
     End Sub

@@ -8,7 +8,7 @@ Public Class LoadSaveException
     Public Sub New(message As String)
         MyBase.New(message)
         If String.IsNullOrWhiteSpace(message) Then
-            Throw New ArgumentException("Falta un mensaje describiendo el error", message)
+            Throw New ArgumentException("Falta un mensaje describiendo el error", NameOf(message))
         End If
     End Sub
     Public Sub New(innerException As Exception)
@@ -20,7 +20,7 @@ Public Class LoadSaveException
     Public Sub New(message As String, innerException As Exception)
         MyBase.New(message, innerException)
         If String.IsNullOrWhiteSpace(message) Then
-            Throw New ArgumentException("Falta un mensaje describiendo el error", message)
+            Throw New ArgumentException("Falta un mensaje describiendo el error", NameOf(message))
         End If
 
         If innerException Is Nothing Then
