@@ -82,7 +82,7 @@ Public Class DeserializaSoap
                 Directory.CreateDirectory(direc)
             End If 'If
             Using fsFile As New FileStream(paramNombreFicheroFileInfo.FullName,
-                                           FileMode.Open)
+                                           FileMode.Open, FileAccess.Read)
                 Dim formatoSoap As New SoapFormatter
                 Return formatoSoap.Deserialize(fsFile)
 

@@ -36,7 +36,7 @@ Public Class DialogDeserializaSoapCqs
                 unStringWriterMsg.Flush()
                 msg = unStringWriterMsg.ToString()
             End Using
-            Throw New ArgumentNullException(msg)
+            Throw New ArgumentNullException(NameOf(ObjetoQueSeDeserializa), msg)
         End If
 
         Using nombreFicheroDialog As New NombreDeFicheroOpenFileDialog2021

@@ -25,7 +25,7 @@ Public Class DialogSerializaSoapCqs
                 unStringWriterMsg.Flush()
                 msg = unStringWriterMsg.ToString()
             End Using
-            Throw New ArgumentNullException(msg)
+            Throw New ArgumentNullException(NameOf(ObjetoQueSeSerializa), msg)
         End If
         Using nombreFicheroDialog As New NombreDeFicheroSaveFileDialog2021
             If String.IsNullOrWhiteSpace(Me.DefaultTituloVentanaFileDialog) Then

@@ -369,7 +369,9 @@ Namespace Util.IO.Soap
                 ' out the system error section.
                 textoAmpliadoErrores = AuxMontarTextoExcepcion(paramNombreFicheroFileInfo, paramObjetoQueSeSerializa, paramCodificacion, Nothing, textoError)
                 '--- lanzar la excepción
-                Throw New ArgumentNullException(textoAmpliadoErrores)
+                Throw New ArgumentNullException(If(paramNombreFicheroFileInfo Is Nothing, NameOf(paramNombreFicheroFileInfo),
+                                                If(paramObjetoQueSeSerializa Is Nothing, NameOf(paramObjetoQueSeSerializa), NameOf(paramCodificacion))),
+                                                textoAmpliadoErrores)
             End If
         End Sub
 

@@ -168,7 +168,7 @@ Namespace Util.IO.Xml
         Private Shared Sub AuxArgumentNullException(paramObjetoQueSeSerializa As Object)
             If paramObjetoQueSeSerializa Is Nothing Then
                 Dim CadenaB As String = AuxMontarTextoExcepcion(Nothing, Nothing, Nothing)
-                Throw New ArgumentNullException(CadenaB)
+                Throw New ArgumentNullException(NameOf(paramObjetoQueSeSerializa), CadenaB)
             End If
         End Sub
 
