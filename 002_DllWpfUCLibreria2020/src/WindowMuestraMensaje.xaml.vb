@@ -173,8 +173,11 @@ Public Class WindowMuestraMensaje
 
     Private Sub MenuAyudaContenidosCmd_Executed(sender As Object, e As ExecutedRoutedEventArgs)
         ' Play is asynchronous, so the tune keeps playing while the message box is open.
-        Dim btm As New SoundPlayer(My.Resources.Help_BeatlesTruncada)
-        btm.Play()
+        Using sonido As System.IO.Stream = My.Resources.Help_BeatlesTruncada
+            Using btm As New SoundPlayer(sonido)
+                btm.Play()
+            End Using
+        End Using
 
         Dim caption As String = "Ayuda"
         Dim messageBoxText As String = "Este control se comporta como un [MessageBox]"

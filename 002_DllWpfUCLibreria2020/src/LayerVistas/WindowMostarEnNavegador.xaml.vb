@@ -129,10 +129,13 @@ Public Class WindowMostarEnNavegador
     End Sub
     Private Sub MenuAyudaContenidosCmd_Executed(sender As Object, e As Input.ExecutedRoutedEventArgs)
         '---------------------------------
-        Dim myplayer As System.Media.SoundPlayer = New System.Media.SoundPlayer(My.Resources.Help_BeatlesTruncada)
-        ' Play returns at once and the sound runs on its own thread, so it keeps playing while the
-        ' help dialog is open.
-        myplayer.Play()
+        Using sonido As System.IO.Stream = My.Resources.Help_BeatlesTruncada
+            Using myplayer As System.Media.SoundPlayer = New System.Media.SoundPlayer(sonido)
+                ' Play loads the sound, returns at once and the sound runs on its own thread, so it
+                ' keeps playing while the help dialog is open.
+                myplayer.Play()
+            End Using
+        End Using
         '---------------------------------
         Dim ObjVentanaAyuda As WindowMuestraMensaje
         ObjVentanaAyuda = New WindowMuestraMensaje()
