@@ -156,7 +156,7 @@ Public Class LanzarLinkProcessStartCqs
     ''' <summary>
     ''' Returns at once if already disposed; with False nothing is released here.
     ''' </summary>
-    Protected Overloads Sub Dispose(ByVal paramQuienMeLLama As Boolean)
+    Protected Overrides Sub Dispose(ByVal paramQuienMeLLama As Boolean)
         If Me.IsDisposed Then
             Exit Sub
         End If

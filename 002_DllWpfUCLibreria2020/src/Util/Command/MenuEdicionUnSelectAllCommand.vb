@@ -17,8 +17,8 @@ Public NotInheritable Class MenuEdicionUnSelectAllCommand
         Me._canExecuteAction = AddressOf CmdCanExecute
         Me.ComandoNombre = System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
         Me.ComandoDescripcion = " De selecciona TODO el contenido del Cuadro de texto"
-        ' The gesture holds Key.None with no modifiers; "Ctrl+Shift+E" is only its display text.
-        Me.KeyGesture = New KeyGesture(Key.None, ModifierKeys.None, "Ctrl+Shift+E")
+        ' The gesture binds Ctrl+Shift+E, which is also its display text.
+        Me.KeyGesture = New KeyGesture(Key.E, ModifierKeys.Control Or ModifierKeys.Shift, "Ctrl+Shift+E")
         Me.DispararEventosExecuterStartCompleted = False
         Me.TextoParaInterfazUsuario = "UnSelectAll"
     End Sub
