@@ -20,10 +20,11 @@ Friend Class Window_Wpf_EntraFechaDialog
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        ControlCalendario.DisplayDate = DateTime.Now
-        ControlCalendario.SelectedDate = DateTime.Now
+        Dim ahora As DateTime = DateTime.Now
+        ControlCalendario.DisplayDate = ahora
+        ControlCalendario.SelectedDate = ahora
 
-        ControlTimePicker2020.ZDateTime = DateTime.Now
+        ControlTimePicker2020.ZDateTime = ahora
     End Sub
 #Region "Window - Events"
     Private Sub MainWindow_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
@@ -253,9 +254,10 @@ Friend Class Window_Wpf_EntraFechaDialog
 
     Private Sub ButtonFechaAhora_Click(sender As Object, e As RoutedEventArgs)
         ' DisplayDate moves the visible month so the selected day can be seen.
-        ControlCalendario.DisplayDate = DateTime.Now
-        ControlCalendario.SelectedDate = DateTime.Now
-        ControlTimePicker2020.ZDateTime = DateTime.Now
+        Dim ahora As DateTime = DateTime.Now
+        ControlCalendario.DisplayDate = ahora
+        ControlCalendario.SelectedDate = ahora
+        ControlTimePicker2020.ZDateTime = ahora
     End Sub
 
 #End Region
