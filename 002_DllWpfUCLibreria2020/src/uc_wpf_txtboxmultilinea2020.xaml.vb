@@ -486,12 +486,13 @@ Public Class Uc_Wpf_TxtBoxMultiLinea2020
     Private Sub EdicionInsertarFechaCommandBinding_Executed(sender As Object, e As ExecutedRoutedEventArgs)
         ' Four-digit year, then month, day, hour and minute as two digits each on a 24-hour clock,
         ' with a space on both sides. Hour 9 and minute 5 give "09:05".
+        Dim ahora As DateTime = DateTime.Now
         Dim s0 As String = String.Format(" {0,4:0000}/{1,2:00}/{2,2:00} {3,2:00}:{4,2:00} ",
-                                         DateTime.Now.Year,
-                                         DateTime.Now.Month,
-                                         DateTime.Now.Day,
-                                         DateTime.Now.Hour,
-                                         DateTime.Now.Minute)
+                                         ahora.Year,
+                                         ahora.Month,
+                                         ahora.Day,
+                                         ahora.Hour,
+                                         ahora.Minute)
         ' This replaces the selection, or inserts at the caret when nothing is selected.
         Me.ControlLocalTextBox.ZSelectedText = s0
         e.Handled = True

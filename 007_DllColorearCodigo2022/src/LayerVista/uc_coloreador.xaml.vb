@@ -293,7 +293,8 @@ Partial Public Class Uc_Coloreador
             aStringWriter.WriteLine("   <p Class={0}text-center{0}>  &#169; 1997 - {1} - Sitio de Ejemplo</p> ", aComilla, Date.Now.Year)
             ' The generation time is in UTC, with each part zero-padded, e.g. month 3 prints as
             ' "03" and the year as four digits.
-            aStringWriter.WriteLine("   <p Class={0}text-center{0}>  Generado {1:0000}/{2:00}/{3:00} T {4:00}:{5:00}:{6:00} Z</p> ", aComilla, Date.UtcNow.Year, Date.UtcNow.Month, Date.UtcNow.Day, Date.UtcNow.Hour, Date.UtcNow.Minute, Date.UtcNow.Second)
+            Dim ahoraUTC As Date = Date.UtcNow
+            aStringWriter.WriteLine("   <p Class={0}text-center{0}>  Generado {1:0000}/{2:00}/{3:00} T {4:00}:{5:00}:{6:00} Z</p> ", aComilla, ahoraUTC.Year, ahoraUTC.Month, ahoraUTC.Day, ahoraUTC.Hour, ahoraUTC.Minute, ahoraUTC.Second)
             aStringWriter.WriteLine("</footer>")
             aStringWriter.WriteLine("</body>")
             aStringWriter.WriteLine("</html>")

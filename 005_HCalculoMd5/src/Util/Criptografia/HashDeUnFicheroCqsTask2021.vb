@@ -241,7 +241,8 @@ Public Class HashDeUnFicheroCqsTask2021
 			Dim informe As String
 			' UTC stamp with the year in full and the other fields padded to two digits. For
 			' example, month 3, hour 7 and second 9 print as "03", "07" and "09".
-			informe = String.Format("{0,2:00}/{1,2:00}/{2,2:00} {3,2:00}:{4,2:00}:{5,2:00} Z", System.DateTime.UtcNow.Year, System.DateTime.UtcNow.Month, System.DateTime.UtcNow.Day, System.DateTime.UtcNow.Hour, System.DateTime.UtcNow.Minute, System.DateTime.UtcNow.Second)
+			Dim ahoraUTC As DateTime = System.DateTime.UtcNow
+			informe = String.Format("{0,2:00}/{1,2:00}/{2,2:00} {3,2:00}:{4,2:00}:{5,2:00} Z", ahoraUTC.Year, ahoraUTC.Month, ahoraUTC.Day, ahoraUTC.Hour, ahoraUTC.Minute, ahoraUTC.Second)
 
 			miSwriter.WriteLine()
 			miSwriter.WriteLine("------------------------------------------")
