@@ -298,6 +298,11 @@ End Sub)
     Private Sub ControlOpenFileDialog_ZTextChanged(sender As Object, e As RoutedEventArgs) Handles ControlOpenFileDialog.ZTextChanged
 
         ' -- Todos mis datos grabados con estos nuevos datos de entrada ya no son válidos.
+        If ObjDatosParaTask IsNot Nothing Then
+            ObjDatosParaTask.ValorHashCalculadoBinario = String.Empty
+            ObjDatosParaTask.ValorHashCalculadoBase64 = String.Empty
+            ObjDatosParaTask.ValorHashCalculadoHexadecimal = String.Empty
+        End If
         ValidarDatosEntrada()
 
         e.Handled = True
