@@ -271,6 +271,12 @@ Public Class CargaFicherosDelDirectorioCQSTask
                     ' The search writes no report of its own; its results are logged here instead.
                     buscadorFicheros.SeEscribeElLog = False
                     buscadorFicheros.ExecuteTrabajo()
+                    ' A cancelled search ends the load as cancelled, with the search's own result.
+                    If buscadorFicheros.TaskStatus = TaskStatus.Canceled Then
+                        MyBase.TaskStatus = TaskStatus.Canceled
+                        MyBase.ResultadoValidacion = buscadorFicheros.ResultadoValidacion
+                        Exit Sub
+                    End If
 
                     Log.WriteEntry("Búsqueda")
                     Log.WriteEntry("Se han encontrado [{0}] ficheros en el directorio", buscadorFicheros.ListaFicherosOfFileInfo.Count)
