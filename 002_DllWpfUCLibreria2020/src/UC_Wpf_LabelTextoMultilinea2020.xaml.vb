@@ -142,8 +142,9 @@ Public Class UC_Wpf_LabelTextoMultilinea2020
     End Function
 
     Private Sub EventoPreviewDragOver(sender As Object, args As DragEventArgs)
-        ' Marking the drag as handled keeps the TextBox's own drag handling from replacing the
-        ' effect set on enter.
+        ' The effect is chosen again as on enter, and marking the drag as handled keeps the
+        ' TextBox's own drag handling from replacing it.
+        args.Effects = If(String.IsNullOrWhiteSpace(GetFicheroArrastrado(args)), DragDropEffects.None, DragDropEffects.Copy)
         args.Handled = True
     End Sub
 

@@ -674,6 +674,7 @@ Public Class WindowPruebaMontajeMenuContextual
 
         ' Handling the preview keeps the TextBox's built-in drag logic from running, which would
         ' otherwise refuse file drops.
+        args.Effects = If(String.IsNullOrWhiteSpace(GetFicheroArrastrado(args)), DragDropEffects.None, DragDropEffects.Copy)
         args.Handled = True
 
     End Sub

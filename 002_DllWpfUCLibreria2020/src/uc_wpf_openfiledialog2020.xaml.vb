@@ -498,6 +498,7 @@ Public Class Uc_Wpf_OpenFileDialog2020
         'https://msdn.microsoft.com/en-us/library/windows/desktop/ms648021(v=vs.85).aspx
 
         'Informamos que hemos tratado el evento
+        args.Effects = If(String.IsNullOrWhiteSpace(GetFicheroArrastrado(args)), DragDropEffects.None, DragDropEffects.Copy)
         args.Handled = True
     End Sub
 

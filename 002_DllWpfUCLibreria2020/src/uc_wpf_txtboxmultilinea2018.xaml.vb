@@ -1039,6 +1039,7 @@ System.Reflection.MethodInfo.GetCurrentMethod.Name)
 
     '- Para evitar que aparezca el cursor de prohibido, cuando comienza el DragAndDrop
     Private Sub EventoPreviewDragOver(sender As Object, args As DragEventArgs)
+        args.Effects = If(String.IsNullOrWhiteSpace(GetFicheroArrastrado(args)), DragDropEffects.None, DragDropEffects.Copy)
         args.Handled = True
     End Sub
 

@@ -601,7 +601,8 @@ Public Class Uc_Wpf_TxtBoxMultiLinea2020
     ' Using the DragEnter event to determine the data object has been dragged into the boundary of the control.
     ' This event is used to give feedback to the user as to if the drop is allowed.
     Private Sub EventoPreviewDragOver(ByVal sender As Object, ByVal args As DragEventArgs)
-        ' Do Nothing. Just Indicates that a drop is allowed at this location.
+        ' Indicates whether a drop is allowed at this location, as on enter.
+        args.Effects = If(String.IsNullOrWhiteSpace(GetFicheroArrastrado(args)), DragDropEffects.None, DragDropEffects.Copy)
         args.Handled = True
     End Sub
     ''' <summary>

@@ -320,8 +320,9 @@ Partial Public Class Uc_Wpf_SaveFileDialog2022Solo
         Return resultado_parcial
     End Function
     Private Sub EventoPreviewDragOver(ByVal sender As Object, ByVal args As DragEventArgs)
-        ' Marked handled so the text box's own drag handling does not change the effect chosen on
-        ' DragEnter.
+        ' The effect is chosen again on every DragOver, as on DragEnter, and marked handled so the
+        ' text box's own drag handling does not change it.
+        args.Effects = If(String.IsNullOrWhiteSpace(GetFicheroArrastrado(args)), DragDropEffects.None, DragDropEffects.Copy)
         args.Handled = True
     End Sub
     Private Sub EventoPreviewDragEnter(ByVal sender As Object, ByVal args As DragEventArgs)

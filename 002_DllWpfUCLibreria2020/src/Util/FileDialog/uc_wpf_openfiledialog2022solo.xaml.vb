@@ -268,6 +268,7 @@ Namespace Util.FileDialog
         ''' the file drag.
         ''' </summary>
         Private Sub EventoPreviewDragOver(ByVal sender As Object, ByVal args As DragEventArgs)
+            args.Effects = If(String.IsNullOrWhiteSpace(GetFicheroArrastrado(args)), DragDropEffects.None, DragDropEffects.Copy)
             args.Handled = True
         End Sub
 
