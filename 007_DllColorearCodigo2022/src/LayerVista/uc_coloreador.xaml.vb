@@ -229,6 +229,8 @@ Partial Public Class Uc_Coloreador
             aDirectorioCreado = True
         End If
 
+        ' Only the name of the temporary file is needed; the empty file itself is removed.
+        File.Delete(aDirHtml)
         ' Any file already at that name is removed so the page holds only this run's content.
         If aFileInfo.Exists Then
             aFileInfo.Delete()
