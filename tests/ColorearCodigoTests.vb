@@ -34,6 +34,7 @@ Public Class ColorearCodigoTests
         Dim colores = GlobalAccesoColores.GlobalColoresDisponibles
         Assert.Contains(Span(colores.ColorVbNetComentarioNormal, "' un comentario"), ColorearVb("    ' un comentario"))
         Assert.Contains(Span(colores.ColorVbNetTextoEntreComillas, """hola"""), ColorearVb("Dim s = ""hola"""))
+        Assert.Contains(Span(colores.ColorVbNetTextoEntreComillas, """a&#61;b"""), ColorearVb("Dim s = ""a=b"""))
     End Sub
 
     <Fact>
@@ -55,12 +56,29 @@ Public Class ColorearCodigoTests
     End Sub
 
     <Fact>
+    Public Sub ColorearXaml_ErrorMuestraElTextoEscapado()
+        Using cqs As New ColorearXamlCqs("<Grid Width='10'/>")
+            cqs.ExecuteOperacion()
+            Assert.Contains("ERROR", cqs.TextoColoreado)
+            Assert.DoesNotContain("<Grid", cqs.TextoColoreado)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LocalizarPrimeraEtiqueta_SeparaTextoEtiquetaYResto()
         Dim cqs As New Una_01LocalizarPrimeraEtiquetaEnTexto("antes <Grid Width=""10""/> <Label/>")
         cqs.ExecuteOperacion()
         Assert.Equal("antes ", cqs.Texto_1_AntesDeLaEtiqueta)
         Assert.Equal("<Grid Width=""10""/>", cqs.Texto_2_EtiquetaConAngulitos)
         Assert.Equal(" <Label/>", cqs.Texto_3_DespuesDeLaEtiqueta)
+    End Sub
+
+    <Fact>
+    Public Sub LocalizarPrimeraEtiqueta_ComentarioTrasUnCierreSuelto()
+        Dim cqs As New Una_01LocalizarPrimeraEtiquetaEnTexto("a --> b <!-- c -->")
+        cqs.ExecuteOperacion()
+        Assert.Equal("a --> b ", cqs.Texto_1_AntesDeLaEtiqueta)
+        Assert.Equal("<!-- c -->", cqs.Texto_2_EtiquetaConAngulitos)
     End Sub
 
     <Fact>

@@ -35,6 +35,14 @@ Public Class ParteArchivosTests
     End Sub
 
     <Fact>
+    Public Sub InformeDeLosDatosDePartir_ConFicheroQueNoExiste()
+        Dim Falta As New FileInfo(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName()))
+        Using Datos As New PartirArchivosEntidadDatosProcesoTask(Falta.Directory, Falta, 1000)
+            Assert.Contains("el fichero no existe", Datos.ToInforme())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CalculoHasAsync_DaElMd5DelFichero()
         Dim Fichero = Path.GetTempFileName()
         Try

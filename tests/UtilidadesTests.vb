@@ -10,6 +10,7 @@ Public Class UtilidadesTests
         Assert.Equal(33.33D, tercio.ProcentajeRealizado)
         Assert.Equal(33, tercio.ProcentajeRealizadoValorInt32)
         Assert.Equal(100D, New PorcentajeRealizadoEventArgs(5, 4).ProcentajeRealizado)
+        Assert.Equal(0L, New PorcentajeRealizadoEventArgs(5, 4).ValorParcialNoRealizado)
         Assert.Equal(0D, New PorcentajeRealizadoEventArgs(5, 0).ProcentajeRealizado)
     End Sub
 
