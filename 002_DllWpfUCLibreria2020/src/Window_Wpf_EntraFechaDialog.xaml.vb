@@ -52,31 +52,31 @@ Friend Class Window_Wpf_EntraFechaDialog
         Try
             ' The INI file is named after the module without its extension. The section is the
             ' class name.
-            Dim zayc_name_method_module As String = IO.Path.GetFileNameWithoutExtension(Reflection.MethodBase.GetCurrentMethod().Module.Name)
-            Dim zayc_name_method_class As String = Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
+            Dim nombreFicheroIni As String = IO.Path.GetFileNameWithoutExtension(Reflection.MethodBase.GetCurrentMethod().Module.Name)
+            Dim nombreSeccionIni As String = Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
             '" Section_00_VariablesLocales"
-            Using Datos_ini As New Util.Ini.IniFile(zayc_name_method_module)
+            Using Datos_ini As New Util.Ini.IniFile(nombreFicheroIni)
                 '" Section_01_LeerPropiedadesFormularioDeIniFile"
-                If Datos_ini.GetDouble(zayc_name_method_class, "Width", 0) > 0 Then
+                If Datos_ini.GetDouble(nombreSeccionIni, "Width", 0) > 0 Then
                     ' This runs only when a stored Width is above 0. A missing key reads as 0, so
                     ' on first use the XAML sizing is kept. Under CenterOwner, WPF keeps the
                     ' position and only the size is restored.
                     If WindowStartupLocation <> WindowStartupLocation.CenterOwner Then
-                        Me.Left = Datos_ini.GetDouble(zayc_name_method_class, "Left", 0)
-                        Me.Top = Datos_ini.GetDouble(zayc_name_method_class, "Top", 0)
+                        Me.Left = Datos_ini.GetDouble(nombreSeccionIni, "Left", 0)
+                        Me.Top = Datos_ini.GetDouble(nombreSeccionIni, "Top", 0)
                     End If
-                    Me.Width = Datos_ini.GetDouble(zayc_name_method_class, "Width", 0)
-                    Me.Height = Datos_ini.GetDouble(zayc_name_method_class, "Height", 0)
+                    Me.Width = Datos_ini.GetDouble(nombreSeccionIni, "Width", 0)
+                    Me.Height = Datos_ini.GetDouble(nombreSeccionIni, "Height", 0)
                 End If
 
-                Me.Topmost = Datos_ini.GetBoolean(zayc_name_method_class, "Topmost", False)
+                Me.Topmost = Datos_ini.GetBoolean(nombreSeccionIni, "Topmost", False)
                 ' The default 0 is WindowState.Normal.
-                Me.WindowState = CType(CType(Datos_ini.GetInt32(zayc_name_method_class, "WindowState", 0), Integer), WindowState)
+                Me.WindowState = CType(Datos_ini.GetInt32(nombreSeccionIni, "WindowState", 0), WindowState)
                 If Me.WindowState = WindowState.Minimized Then Me.WindowState = WindowState.Normal
             End Using
         Catch ex As Exception
 
-            Dim zaycMessageInformativo As String
+            Dim mensajeError As String
             Using writerMessage = New IO.StringWriter()
                 writerMessage.WriteLine("ERROR EN: >{0}>{1}>{2}", Reflection.MethodBase.GetCurrentMethod().Module.Name, Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, Reflection.MethodBase.GetCurrentMethod().Name)
                 writerMessage.WriteLine(" Fecha (UTC) : {0}", Now.ToUniversalTime)
@@ -87,40 +87,40 @@ Friend Class Window_Wpf_EntraFechaDialog
                 writerMessage.WriteLine("[{0}]", ex.Message)
                 writerMessage.WriteLine("/Eof")
                 writerMessage.Flush()
-                zaycMessageInformativo = writerMessage.ToString
+                mensajeError = writerMessage.ToString
             End Using
             ' The error is only shown, not rethrown, so the dialog still opens or closes normally.
-            Dim rslt = MessageBox.Show(zaycMessageInformativo, "Error", MessageBoxButton.OK, MessageBoxImage.Error, MessageBoxResult.OK, MessageBoxOptions.None)
+            Dim rslt = MessageBox.Show(mensajeError, "Error", MessageBoxButton.OK, MessageBoxImage.Error, MessageBoxResult.OK, MessageBoxOptions.None)
         End Try
     End Sub
 
     Private Sub GuardarDatosVentanaEnIni()
         Try
-            Dim zayc_name_method_module As String = IO.Path.GetFileNameWithoutExtension(Reflection.MethodBase.GetCurrentMethod().Module.Name)
-            Dim zayc_name_method_class As String = Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
+            Dim nombreFicheroIni As String = IO.Path.GetFileNameWithoutExtension(Reflection.MethodBase.GetCurrentMethod().Module.Name)
+            Dim nombreSeccionIni As String = Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name
             '" Section_00_VariablesLocales"
-            Using Datos_INI_GUARDAR As New Util.Ini.IniFile(zayc_name_method_module)
+            Using Datos_INI_GUARDAR As New Util.Ini.IniFile(nombreFicheroIni)
                 ' Section_01_EscribirPropiedades"
                 If Me.WindowState = WindowState.Normal Then
-                    Datos_INI_GUARDAR.WriteValue(zayc_name_method_class, "Left", Me.Left)
-                    Datos_INI_GUARDAR.WriteValue(zayc_name_method_class, "Top", Me.Top)
-                    Datos_INI_GUARDAR.WriteValue(zayc_name_method_class, "Width", Me.Width)
-                    Datos_INI_GUARDAR.WriteValue(zayc_name_method_class, "Height", Me.Height)
+                    Datos_INI_GUARDAR.WriteValue(nombreSeccionIni, "Left", Me.Left)
+                    Datos_INI_GUARDAR.WriteValue(nombreSeccionIni, "Top", Me.Top)
+                    Datos_INI_GUARDAR.WriteValue(nombreSeccionIni, "Width", Me.Width)
+                    Datos_INI_GUARDAR.WriteValue(nombreSeccionIni, "Height", Me.Height)
                 Else
                     ' When minimized or maximized, the normal-size placement is saved rather than
                     ' the current screen-filling bounds.
-                    Datos_INI_GUARDAR.WriteValue(zayc_name_method_class, "Left", Me.RestoreBounds.Left)
-                    Datos_INI_GUARDAR.WriteValue(zayc_name_method_class, "Top", Me.RestoreBounds.Top)
-                    Datos_INI_GUARDAR.WriteValue(zayc_name_method_class, "Width", Me.RestoreBounds.Width)
-                    Datos_INI_GUARDAR.WriteValue(zayc_name_method_class, "Height", Me.RestoreBounds.Height)
+                    Datos_INI_GUARDAR.WriteValue(nombreSeccionIni, "Left", Me.RestoreBounds.Left)
+                    Datos_INI_GUARDAR.WriteValue(nombreSeccionIni, "Top", Me.RestoreBounds.Top)
+                    Datos_INI_GUARDAR.WriteValue(nombreSeccionIni, "Width", Me.RestoreBounds.Width)
+                    Datos_INI_GUARDAR.WriteValue(nombreSeccionIni, "Height", Me.RestoreBounds.Height)
                 End If
-                Datos_INI_GUARDAR.WriteValue(zayc_name_method_class, "Topmost", Me.Topmost)
-                Datos_INI_GUARDAR.WriteValue(zayc_name_method_class, "WindowState", CInt(Me.WindowState).ToString)
+                Datos_INI_GUARDAR.WriteValue(nombreSeccionIni, "Topmost", Me.Topmost)
+                Datos_INI_GUARDAR.WriteValue(nombreSeccionIni, "WindowState", CInt(Me.WindowState).ToString)
                 Datos_INI_GUARDAR.Flush()
             End Using
         Catch ex As Exception
 
-            Dim zaycMessageInformativo As String
+            Dim mensajeError As String
             Using writerMessage = New IO.StringWriter()
                 writerMessage.WriteLine("ERROR EN: >{0}>{1}>{2}", Reflection.MethodBase.GetCurrentMethod().Module.Name, Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name, Reflection.MethodBase.GetCurrentMethod().Name)
                 writerMessage.WriteLine(" Fecha (UTC) : {0}", Now.ToUniversalTime)
@@ -131,10 +131,10 @@ Friend Class Window_Wpf_EntraFechaDialog
                 writerMessage.WriteLine("[{0}]", ex.Message)
                 writerMessage.WriteLine("/Eof")
                 writerMessage.Flush()
-                zaycMessageInformativo = writerMessage.ToString
+                mensajeError = writerMessage.ToString
             End Using
             ' The error is only shown, not rethrown, so closing goes on.
-            Dim rslt = MessageBox.Show(zaycMessageInformativo, "Error", MessageBoxButton.OK, MessageBoxImage.Error, MessageBoxResult.OK, MessageBoxOptions.None)
+            Dim rslt = MessageBox.Show(mensajeError, "Error", MessageBoxButton.OK, MessageBoxImage.Error, MessageBoxResult.OK, MessageBoxOptions.None)
         End Try
     End Sub
 #End Region
