@@ -338,8 +338,8 @@ Partial Public Class WindowOpenFolderDialog
         'Se genera la nueva carpeta y se añade al árbol
         Dim nuevaCarpetas As WindowAddNewFolderDialog = New WindowAddNewFolderDialog With {.ZCarpetaPadre = cadenaSelectedPath}
         Try
-            Dim resultadoPropertiHacha As Boolean? = nuevaCarpetas.ShowDialog()
-            If (resultadoPropertiHacha = True) Then
+            Dim resultadoDialogo As Boolean? = nuevaCarpetas.ShowDialog()
+            If (resultadoDialogo = True) Then
                 Dim nombreNuevaCarpeta As String = nuevaCarpetas.ZNuevaCarpetaHija
                 Dim rutaNuevaCarpeta As String = UtilDirectorios.RutaCombine(cadenaSelectedPath, nombreNuevaCarpeta)
                 Dim nuevaCarpeta As DirectoryInfo = New DirectoryInfo(rutaNuevaCarpeta)
@@ -581,7 +581,6 @@ Partial Public Class WindowOpenFolderDialog
 
     Private Function CreateTreeItem(paramDirectorio As Object) As TreeViewItem
         Dim nuevoTreeViewItem As TreeViewItem = New TreeViewItem()
-        Dim JUNKIt As Integer
         If (TypeOf paramDirectorio Is DirectoryInfo) Then
             Dim instanciaDirectoryInfo As DirectoryInfo = CType(paramDirectorio, DirectoryInfo)
             nuevoTreeViewItem.Header = instanciaDirectoryInfo.Name
@@ -593,7 +592,7 @@ Partial Public Class WindowOpenFolderDialog
         nuevoTreeViewItem.Items.Clear()
         ' The placeholder child makes the node expandable without touching the disk;
         ' TRVItem_Expanded swaps it for the real subfolders on first expansion.
-        JUNKIt = nuevoTreeViewItem.Items.Add(Me.CampoNodoNothing)
+        nuevoTreeViewItem.Items.Add(Me.CampoNodoNothing)
         Return nuevoTreeViewItem
     End Function
 

@@ -111,14 +111,14 @@ Public Class UC_Wpf_StatusBar2021
     Private Sub StatusBarImagen_MouseDown(sender As Object, e As Input.MouseButtonEventArgs)
 
         ' A new flag window is created on each click and shown modally, centred and on top.
-        Dim Window23 As WindowMuestraBanderaEspaña = New WindowMuestraBanderaEspaña
+        Dim ventanaBandera As WindowMuestraBanderaEspaña = New WindowMuestraBanderaEspaña
 
-        Window23.WindowStartupLocation = WindowStartupLocation.CenterScreen
-        Window23.Topmost = True
+        ventanaBandera.WindowStartupLocation = WindowStartupLocation.CenterScreen
+        ventanaBandera.Topmost = True
 
-        Call Window23.ShowDialog()
+        Call ventanaBandera.ShowDialog()
 
-        Call Window23.Close()
+        Call ventanaBandera.Close()
 
     End Sub
 

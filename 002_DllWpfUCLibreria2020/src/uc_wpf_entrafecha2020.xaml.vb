@@ -82,7 +82,7 @@ Partial Public Class Uc_Wpf_EntraFecha2020 : Inherits UserControl
   End Sub
   Private Sub ButtonAbreDialogo_Click(sender As Object, e As RoutedEventArgs)
     ' The dialog gets this control's format string, so its Text comes back in the same shape.
-    Dim pdlEnfra As New Window_Wpf_EntraFechaDialog With
+    Dim dialogoFecha As New Window_Wpf_EntraFechaDialog With
       {
         .WindowStartupLocation = WindowStartupLocation.Manual,
         .ZCadenaFormato = ZCadenaFormato
@@ -98,20 +98,20 @@ Partial Public Class Uc_Wpf_EntraFecha2020 : Inherits UserControl
     ' Writing back rewrites the text in ZCadenaFormato, so the field and the dialog start from the
     ' same value.
     Me.ZDateTime = fecha
-    pdlEnfra.ZDateTime = fecha
+    dialogoFecha.ZDateTime = fecha
     Dim resultadoDialog As Boolean? = Nothing
-    resultadoDialog = pdlEnfra.ShowDialog
+    resultadoDialog = dialogoFecha.ShowDialog
     ' A cancelled or closed dialog gives False or Nothing; only True copies the dialog text,
     ' otherwise the field keeps the value written above.
     If resultadoDialog = True Then
       'Si coje el valor de la fecha de "dentro" del formulario, ya que borro o fecha actual ponia su Text
-      ControlTxtBoxUnaLinea2019.ZText = pdlEnfra.Text
+      ControlTxtBoxUnaLinea2019.ZText = dialogoFecha.Text
     Else
       'No hace nada, se cancela el formulario, se asume el Text, es decir no hace nada con setear '
       '.Text = ...... ó .ZDateTime = cualquier tipo Date']
       'Pero si devolvera otro tipo de cosa, Nothing, null....etc, si  '
     End If
-    pdlEnfra.Close()
+    dialogoFecha.Close()
   End Sub
 
 

@@ -319,12 +319,10 @@ Partial Public Class Uc_Wpf_EntraUri2020
             ' The dialog works on a copy, so the control's state changes only when the dialog
             ' returns True.
             objViewLocal.ZFromUnaUriVO(ZToUnaUriVO())
-            Dim lRdbo As New Nullable(Of Boolean)(False)
-            lRdbo = objViewLocal.ShowDialog()
-            Dim lRdbo2 As Nullable(Of Boolean) = lRdbo
+            Dim resultadoDialogo As Nullable(Of Boolean) = objViewLocal.ShowDialog()
             ' ShowDialog returns Nothing or False when closed without accepting, and
             ' GetValueOrDefault turns Nothing into False.
-            If (lRdbo2.GetValueOrDefault) Then
+            If (resultadoDialogo.GetValueOrDefault) Then
                 ZFromUnaUriVO(objViewLocal.ZToUnaUriVO)
                 TextBoxEntraFichero.Text = objContenidoUnaUri.ZUriGenerada
             End If
@@ -362,11 +360,9 @@ Partial Public Class Uc_Wpf_EntraUri2020
             If (Not String.IsNullOrWhiteSpace(TextBoxEntraFichero.Text)) Then
                 objDialog.FileName = TextBoxEntraFichero.Text
             End If
-            Dim lRdbo As New Nullable(Of Boolean)(False)
-            lRdbo = objDialog.ShowDialog()
+            Dim resultadoDialogo As Nullable(Of Boolean) = objDialog.ShowDialog()
 
-            Dim lRdbo2 As Nullable(Of Boolean) = lRdbo
-            If (lRdbo2.GetValueOrDefault) Then
+            If (resultadoDialogo.GetValueOrDefault) Then
                 'IMPORTANTE Asignamos ?
                 objContenidoUnaUri.ZTipoDireccionQueSeGenera = ETipoDireccion.Absoluta
                 objContenidoUnaUri.ZDireccionSalida = String.Empty
@@ -493,13 +489,13 @@ Partial Public Class Uc_Wpf_EntraUri2020
         e.Handled = True
     End Sub
     Private Function AuxValidacionElTextBoxTieneTexto() As Boolean
-        Dim lRdbo = False
+        Dim tieneTexto = False
         If (Not TextBoxEntraFichero Is Nothing) Then
             If (TextBoxEntraFichero.Text.Length > 0) Then
-                lRdbo = True
+                tieneTexto = True
             End If
         End If
-        Return lRdbo
+        Return tieneTexto
     End Function
 #End Region
 #Region "Operaciones Generales"

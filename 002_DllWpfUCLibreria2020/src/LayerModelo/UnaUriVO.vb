@@ -991,8 +991,8 @@ Public Class UnaUriVO
                                 Dim miCadena As String = miReader.ReadElementString()
                                 ' Enum.Parse is case-sensitive here and accepts a member name or a
                                 ' numeric string; the text must match what ToString wrote.
-                                Dim miTDQSG As ETipoDireccion = CType(System.Enum.Parse(GetType(ETipoDireccion), miCadena), ETipoDireccion)
-                                ZTipoDireccionQueSeGenera = miTDQSG
+                                Dim tipoDireccion As ETipoDireccion = CType(System.Enum.Parse(GetType(ETipoDireccion), miCadena), ETipoDireccion)
+                                ZTipoDireccionQueSeGenera = tipoDireccion
                             End If
 
                             If (miReader.Name.Equals(XML_Nodo_Direccion_Salida) = True) Then ZDireccionSalida = miReader.ReadElementString()

@@ -57,7 +57,7 @@ Namespace Util.Menus
                     VarStringwriter.Flush()
                     VarMensaje = VarStringwriter.ToString()
                 End Using
-                Dim VarControl_00002 As MessageBoxResult = MessageBox.Show(VarMensaje, VarTitulo, MessageBoxButton.OK, MessageBoxImage.Information, MessageBoxResult.OK, MessageBoxOptions.None)
+                MessageBox.Show(VarMensaje, VarTitulo, MessageBoxButton.OK, MessageBoxImage.Information, MessageBoxResult.OK, MessageBoxOptions.None)
             Else
                 Dim VarVentanaDeContar As New WindowMenuHerramientasContarPalabrasDialog
                 ' CenterOwner needs the owner to be set before ShowDialog, otherwise there is
@@ -91,7 +91,7 @@ Namespace Util.Menus
                     VarStringwriter.Flush()
                     VarMensaje = VarStringwriter.ToString()
                 End Using
-                Dim VarControl_00002 As MessageBoxResult = MessageBox.Show(VarMensaje, VarTitulo, MessageBoxButton.OK, MessageBoxImage.Information, MessageBoxResult.OK, MessageBoxOptions.None)
+                MessageBox.Show(VarMensaje, VarTitulo, MessageBoxButton.OK, MessageBoxImage.Information, MessageBoxResult.OK, MessageBoxOptions.None)
             Else
                 Dim VarVentanaDeContar As New WindowMenuHerramientasContarPalabrasDialog
                 VarVentanaDeContar.ZAccionMenuHerramientasContarPalabras(paramTextoParaAnalizar)
