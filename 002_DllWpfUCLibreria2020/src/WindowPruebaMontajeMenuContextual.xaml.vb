@@ -471,17 +471,17 @@ Public Class WindowPruebaMontajeMenuContextual
     ''' on it.
     ''' </summary>
     Private Function AuxiliarSeEjecutaBuscarSiguiente() As Boolean
-        Dim pretension As Boolean = True
+        Dim sePuedeEjecutar As Boolean = True
 
         If ObjVentanaBuscar Is Nothing Then
-            pretension = False
+            sePuedeEjecutar = False
         ElseIf ObjVentanaBuscar.ZTextoABuscar Is Nothing Then
-            pretension = False
+            sePuedeEjecutar = False
         ElseIf ObjVentanaBuscar.ZTextoABuscar.Length = 0 Then
-            pretension = False
+            sePuedeEjecutar = False
         End If
 
-        Return pretension
+        Return sePuedeEjecutar
     End Function
 
 #Region "MENÚ BUSCAR AMTERIOR"
@@ -582,17 +582,17 @@ Public Class WindowPruebaMontajeMenuContextual
     ''' call the actions directly and do not go through this check.
     ''' </summary>
     Private Function AuxiliarSeEjecutaReemplazar() As Boolean
-        Dim pretension As Boolean = AuxiliarSeEjecutaBuscarSiguiente()
+        Dim sePuedeEjecutar As Boolean = AuxiliarSeEjecutaBuscarSiguiente()
 
-        If pretension Then
+        If sePuedeEjecutar Then
 
             If ObjVentanaBuscar.ZTextoAReemplazar Is Nothing Then
-                pretension = False
+                sePuedeEjecutar = False
             ElseIf ObjVentanaBuscar.ZTextoAReemplazar.Length = 0 Then
-                pretension = False
+                sePuedeEjecutar = False
             End If
         End If
-        Return pretension
+        Return sePuedeEjecutar
     End Function
 
 

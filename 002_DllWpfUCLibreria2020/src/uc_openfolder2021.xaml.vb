@@ -475,8 +475,8 @@ Public Class UC_OpenFolder2021
 
         'Se valida si el Path_Directorio o Path_Fichero_String guarda correspondencia
         '....con algun elemento del filesystem
-        Dim qyPathFicheroCadenaValidado As String
-        qyPathFicheroCadenaValidado = Nothing
+        Dim directorioValidado As String
+        directorioValidado = Nothing
         ' This function also runs from DragEnter and DragOver, so it raises no events; on a
         ' drop, ZValueChanged comes from the change of the text.
         If Not String.IsNullOrWhiteSpace(directorioArrastrado) Then
@@ -489,12 +489,12 @@ Public Class UC_OpenFolder2021
                 ' FullName turns a relative path into an absolute one, resolved against the
                 ' process's current directory. For example, "docs" becomes that directory plus
                 ' "\docs".
-                qyPathFicheroCadenaValidado = diFilesystem.FullName
+                directorioValidado = diFilesystem.FullName
             Else
                 Dim fiFilesystem As New FileInfo(directorioArrastrado)
                 fiFilesystem.Refresh()
                 If fiFilesystem.Exists Then
-                    qyPathFicheroCadenaValidado = fiFilesystem.DirectoryName
+                    directorioValidado = fiFilesystem.DirectoryName
                 End If
             End If
 
@@ -504,7 +504,7 @@ Public Class UC_OpenFolder2021
 
         ' Returns Nothing when neither a folder nor a file exists. Callers treat that as a
         ' rejection: the effect is DragDropEffects.None and the drop is ignored.
-        Return qyPathFicheroCadenaValidado
+        Return directorioValidado
     End Function
 #End Region
 

@@ -57,13 +57,13 @@ Public Class DecimalToStringBinarioConverter
         ' The loop stops once the quotient drops below 2. That last quotient, held in deciBase2,
         ' is prepended after the loop as the most significant bit unless it is zero.
         Do
-            Dim byteDevErr As Integer
+            Dim bitResto As Integer
             ' The remainder is the lowest remaining bit. Prepending it keeps the most significant
             ' bit on the left.
-            byteDevErr = System.Convert.ToInt32(Decimal.Remainder(Decimal.Truncate(deciBase), decidivisor))
+            bitResto = System.Convert.ToInt32(Decimal.Remainder(Decimal.Truncate(deciBase), decidivisor))
             ' Truncate drops the .5 left by halving an odd number, so 7 / 2 = 3.5 becomes 3.
             deciBase2 = Decimal.Truncate(Decimal.Divide(deciBase, decidivisor))
-            retResultado = byteDevErr & retResultado
+            retResultado = bitResto & retResultado
             deciBase = deciBase2
 
         Loop Until deciBase < decidivisor
@@ -118,7 +118,7 @@ Public Class DecimalToStringBinarioConverter
                         End If
                     End If
                     ' El último caracter se halla en [cantidadCarac - 1]
-                    Dim capicuaValor As Integer
+                    Dim valorDigito As Integer
                     ' Guarda el multiplicador binario usado
                     Dim paso2NumeroDecimal As Decimal
                     ' Almacena el resultado a aumentar
@@ -131,14 +131,14 @@ Public Class DecimalToStringBinarioConverter
                         If Not (caracterActual = "0" Or caracterActual = "1") Then
                             Throw New ArgumentException
                         ElseIf caracterActual = "0" Then
-                            capicuaValor = 0
+                            valorDigito = 0
                         Else
-                            capicuaValor = 1
+                            valorDigito = 1
 
                         End If
                         ' The weight is computed as a Long, and the product is converted to Decimal on
                         ' assignment.
-                        paso2NumeroDecimal = capicuaValor * (1L << k)
+                        paso2NumeroDecimal = valorDigito * (1L << k)
                         ' Realiza la multiplicación del digito actual
                         deciResultado += paso2NumeroDecimal
                         ' Lo aumenta al resultado

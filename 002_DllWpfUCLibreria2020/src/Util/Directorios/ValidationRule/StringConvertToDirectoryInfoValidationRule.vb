@@ -87,13 +87,13 @@ Namespace Util.Directorios.ValidationRule
             End If
 
             'Comprobacion (3)... conversión pasado restrictivamente
-            Dim tmpFiathTexto As DirectoryInfo = Nothing
+            Dim directorioInfo As DirectoryInfo = Nothing
             If correcto = True Then
                 Try
                     ' The DirectoryInfo constructor throws on illegal path characters. Refresh
                     ' reads the disk now, so Exists reflects the current state.
-                    tmpFiathTexto = New DirectoryInfo(tmpCadena)
-                    tmpFiathTexto.Refresh()
+                    directorioInfo = New DirectoryInfo(tmpCadena)
+                    directorioInfo.Refresh()
                 Catch exConversion As Exception
                     errores.Add("La cadena que contiene un Nombre de directorio completo, no ha podido ser convertida en un objeto FileInfo.")
                     correcto = False
@@ -103,8 +103,8 @@ Namespace Util.Directorios.ValidationRule
             'Comprobacion (4)... existencia en disco del directorio
             If correcto = True Then
                 ' Exists is also False when the path names a file or cannot be read.
-                If Not tmpFiathTexto.Exists Then
-                    errores.Add($"El directorio No existe en el disco. [{tmpFiathTexto.FullName}]")
+                If Not directorioInfo.Exists Then
+                    errores.Add($"El directorio No existe en el disco. [{directorioInfo.FullName}]")
                     correcto = False
                 End If
             End If
@@ -122,7 +122,7 @@ Namespace Util.Directorios.ValidationRule
                     mensaje = "Hay un error, pero no hay un texto asociado - es un problema de programación"
                 End If
             Else
-                mensaje = $"La cadena con el directorio completo es CORRECTA. [{tmpFiathTexto.FullName}]."
+                mensaje = $"La cadena con el directorio completo es CORRECTA. [{directorioInfo.FullName}]."
             End If
 
             Return New ValidationResult(correcto, mensaje)
