@@ -152,8 +152,8 @@ Public Class WindowMenuSencillo
                 If WindowState = WindowState.Normal Then
                     ficheroIni.WriteValue(nombreCabecera, CLAVE_LEFT, Left)
                     ficheroIni.WriteValue(nombreCabecera, CLAVE_TOP, Top)
-                    ficheroIni.WriteValue(nombreCabecera, CLAVE_WIDTH, CDbl(Width))
-                    ficheroIni.WriteValue(nombreCabecera, CLAVE_HEIGHT, CDbl(Height))
+                    ficheroIni.WriteValue(nombreCabecera, CLAVE_WIDTH, Width)
+                    ficheroIni.WriteValue(nombreCabecera, CLAVE_HEIGHT, Height)
                 Else
                     ficheroIni.WriteValue(nombreCabecera, CLAVE_LEFT, RestoreBounds.Left)
                     ficheroIni.WriteValue(nombreCabecera, CLAVE_TOP, RestoreBounds.Top)

@@ -60,7 +60,7 @@ Public Class WindowAddNewFolderDialog
                 Me.Topmost = ini.GetBoolean(zIniSection, CLAVE_TOP_MOST, False)
                 ' The state is stored as its integer value by GuardarDatosVentanaEnIni, and a
                 ' missing key or a saved Minimized gives Normal.
-                Dim estadoGuardado = CType(ini.GetInt32(zIniSection, CLAVE_WINDOW_STATE, CType(WindowState.Normal, Int32)), WindowState)
+                Dim estadoGuardado = CType(ini.GetInt32(zIniSection, CLAVE_WINDOW_STATE, WindowState.Normal), WindowState)
                 Me.WindowState = If(estadoGuardado = WindowState.Minimized, WindowState.Normal, estadoGuardado)
 
             End Using

@@ -54,7 +54,7 @@ Public Class WindowAyudaUc_Wpf_ListBox2020
                 '#### LO HE CREADO PARA COMPROBAR QUE ES ESTABLE ##########################
                 '########################################################################
 
-                If ImagenArchivoIniContext.GetDouble(NombreClase, "Width", CDbl(0)) > 0 Then
+                If ImagenArchivoIniContext.GetDouble(NombreClase, "Width", 0) > 0 Then
                     '####################################################################
                     '####### No ejecutar cuando la ventana ha aparecido centrado_a_la_pantalla
                     '###################################################################
@@ -83,16 +83,16 @@ Public Class WindowAyudaUc_Wpf_ListBox2020
                         'de 'Left' y 'Top' son mayores que '0'
 
 
-                        Me.Left = ImagenArchivoIniContext.GetDouble(NombreClase, "Left", CDbl(0))
-                        Me.Top = ImagenArchivoIniContext.GetDouble(NombreClase, "Top", CDbl(0))
+                        Me.Left = ImagenArchivoIniContext.GetDouble(NombreClase, "Left", 0)
+                        Me.Top = ImagenArchivoIniContext.GetDouble(NombreClase, "Top", 0)
 
                     End If
 
                     ' Width and Height are restored only when the stored Width is above 0. When
                     ' there is no stored value, the default 0 fails that test and the 800x600 from
                     ' the XAML is kept.
-                    Me.Width = ImagenArchivoIniContext.GetDouble(NombreClase, "Width", CDbl(0))
-                    Me.Height = ImagenArchivoIniContext.GetDouble(NombreClase, "Height", CDbl(0))
+                    Me.Width = ImagenArchivoIniContext.GetDouble(NombreClase, "Width", 0)
+                    Me.Height = ImagenArchivoIniContext.GetDouble(NombreClase, "Height", 0)
                 End If
 
                 ' With no stored key the window is not topmost.

@@ -105,13 +105,13 @@ Public Class UC_Wpf_StatusBar2018
             If Date.Now.Year <= ZAñoCreacion Then
                 elformato = " © Pedro 'pgr01' Gomez Ruiz {0} "
                 resultado.Write(elformato,
-                               CStr(ZAñoCreacion.ToString(usaCultura))
+                               ZAñoCreacion.ToString(usaCultura)
                                )
             Else
                 elformato = " © Pedro 'pgr01' Gomez Ruiz {0} - {1} "
                 resultado.Write(elformato,
-                               CStr(ZAñoCreacion.ToString(usaCultura)),
-                               CStr(Date.Now.Year.ToString(usaCultura))
+                               ZAñoCreacion.ToString(usaCultura),
+                               Date.Now.Year.ToString(usaCultura)
                                )
             End If
 

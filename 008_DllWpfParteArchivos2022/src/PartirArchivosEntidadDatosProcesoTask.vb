@@ -104,42 +104,42 @@ Public Class PartirArchivosEntidadDatosProcesoTask
 
 			sw.WriteLine(" - ---- Datos Básicos")
 			If (Me.DirectorioConLosFicherosMultipartDI Is Nothing) Then
-				sw.WriteLine(sDato, "Ruta de salida ".PadRight(cMaxLet, CType("."c, Char)), "Problema - tiene un valor NULL")
+				sw.WriteLine(sDato, "Ruta de salida ".PadRight(cMaxLet, "."c), "Problema - tiene un valor NULL")
 			Else
-				sw.WriteLine(sDato, "Ruta de salida ".PadRight(cMaxLet, CType("."c, Char)), Me.DirectorioConLosFicherosMultipartDI.FullName)
+				sw.WriteLine(sDato, "Ruta de salida ".PadRight(cMaxLet, "."c), Me.DirectorioConLosFicherosMultipartDI.FullName)
 			End If
 
 			If (Me.NombreFicheroOriginalFI Is Nothing) Then
-				sw.WriteLine(sDato, "Fichero original ".PadRight(cMaxLet, CType("."c, Char)), "Problema - tiene un valor NULL")
+				sw.WriteLine(sDato, "Fichero original ".PadRight(cMaxLet, "."c), "Problema - tiene un valor NULL")
 			Else
-				sw.WriteLine(sDato, "Fichero original ".PadRight(cMaxLet, CType("."c, Char)), Me.NombreFicheroOriginalFI.FullName)
+				sw.WriteLine(sDato, "Fichero original ".PadRight(cMaxLet, "."c), Me.NombreFicheroOriginalFI.FullName)
 				If (Me.NombreFicheroOriginalFI.Exists) Then
-					sw.WriteLine(sDato, "Fichero original (Bytes) ".PadRight(cMaxLet, CType("."c, Char)), Me.NombreFicheroOriginalFI.Length)
+					sw.WriteLine(sDato, "Fichero original (Bytes) ".PadRight(cMaxLet, "."c), Me.NombreFicheroOriginalFI.Length)
 				Else
-					sw.WriteLine(sDato, "Fichero original (Bytes) ".PadRight(cMaxLet, CType("."c, Char)), "Problema - el fichero no existe")
+					sw.WriteLine(sDato, "Fichero original (Bytes) ".PadRight(cMaxLet, "."c), "Problema - el fichero no existe")
 				End If
 			End If
 
 			If (Me.TamañoDeUnaParteSolicitadoPorElClienteEnBytes <= 0) Then
 				sw.WriteLine(sDato, "Problema - Tamaño de cada parte solicitado por el cliente - Tiene un valor CERO ", 0)
 			Else
-				sw.WriteLine(sDato, "Tamaño de cada parte ".PadRight(cMaxLet, CType("."c, Char)), Me.TamañoDeUnaParteSolicitadoPorElClienteEnBytes)
+				sw.WriteLine(sDato, "Tamaño de cada parte ".PadRight(cMaxLet, "."c), Me.TamañoDeUnaParteSolicitadoPorElClienteEnBytes)
 			End If
 
 			sw.WriteLine(" - ---- Datos opcionales")
-			sw.WriteLine(sDato, "Se escribe el Log ".PadRight(cMaxLet, CType("."c, Char)), Me.SeEscribeElLog)
-			sw.WriteLine(sDato, "Se calcula Hash MD5 ".PadRight(cMaxLet, CType("."c, Char)), Me.SeCalculaElValorHashFicheroOriginal)
+			sw.WriteLine(sDato, "Se escribe el Log ".PadRight(cMaxLet, "."c), Me.SeEscribeElLog)
+			sw.WriteLine(sDato, "Se calcula Hash MD5 ".PadRight(cMaxLet, "."c), Me.SeCalculaElValorHashFicheroOriginal)
 
 			If (Me.Progress Is Nothing) Then
-				sw.WriteLine(sDato, "Progress ".PadRight(cMaxLet, CType("."c, Char)), "No esta definido. Se permiten valores NULL. (Tiene un valor NULL)")
+				sw.WriteLine(sDato, "Progress ".PadRight(cMaxLet, "."c), "No esta definido. Se permiten valores NULL. (Tiene un valor NULL)")
 			Else
-				sw.WriteLine(sDato, "Progress ".PadRight(cMaxLet, CType("."c, Char)), "Tiene valor. Posiblemente se use con un TASK")
+				sw.WriteLine(sDato, "Progress ".PadRight(cMaxLet, "."c), "Tiene valor. Posiblemente se use con un TASK")
 			End If
 			' CancellationToken.None compares equal to Nothing, so it is reported as not defined.
 			If (Me.TokenCancelacion = Nothing) Then
-				sw.WriteLine(sDato, "TokenCancelacion ".PadRight(cMaxLet, CType("."c, Char)), "No esta definido. Se permiten valores NULL. (Tiene un valor NULL)")
+				sw.WriteLine(sDato, "TokenCancelacion ".PadRight(cMaxLet, "."c), "No esta definido. Se permiten valores NULL. (Tiene un valor NULL)")
 			Else
-				sw.WriteLine(sDato, "TokenCancelacion ".PadRight(cMaxLet, CType("."c, Char)), "Tiene valor. Posiblemente se use con un TASK")
+				sw.WriteLine(sDato, "TokenCancelacion ".PadRight(cMaxLet, "."c), "Tiene valor. Posiblemente se use con un TASK")
 			End If
 
 			sw.Flush()
@@ -153,7 +153,7 @@ Public Class PartirArchivosEntidadDatosProcesoTask
 		Dim oResultadoModelRule As New System.Windows.Controls.ValidationResult(True, Nothing)
 
 		Using oTaskRule As New PartirArchivosEntidadTaskRule
-			oResultadoModelRule = oTaskRule.Validate(CType(Me, System.Object), CultureInfo.CurrentCulture)
+			oResultadoModelRule = oTaskRule.Validate(Me, CultureInfo.CurrentCulture)
 		End Using
 
 		Return oResultadoModelRule

@@ -65,7 +65,7 @@ Public NotInheritable Class MenuArchivoLoadNombreFicheroCommand
                         'Tiene los valores para realizar el guardado del archivo.
                         If miDialogo.FicheroSalidaValorElegido IsNot Nothing Then
                             ' Paso por perfecto
-                            txtBox.Tag = CType(miDialogo.FicheroSalidaValorElegido.FullName, String)
+                            txtBox.Tag = miDialogo.FicheroSalidaValorElegido.FullName
                             ' Tag and Text get the same full path, so the next run opens the
                             ' dialog on this file. When the dialog gives no file, both stay as
                             ' they were.

@@ -87,7 +87,7 @@ Public Class MenuArchivoLoadTextoFicheroCommand
                                 miLeerTxt.ExecuteTrabajo()
                                 txtBox.Text = miLeerTxt.TextoLeidoDelDisco
                             End Using
-                            txtBox.Tag = CType(miDialogo.FicheroSalidaValorElegido.FullName, String)
+                            txtBox.Tag = miDialogo.FicheroSalidaValorElegido.FullName
 
                         End If
                     End Using

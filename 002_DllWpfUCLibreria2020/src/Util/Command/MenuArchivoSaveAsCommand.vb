@@ -86,7 +86,7 @@ Public Class MenuArchivoSaveAsCommand
                                         miGrabarEnDisco.ExecuteTrabajo()
 
                                         ' Paso bueno -> Enemos que actualizar donde se dejo grabado para el próximo uso.
-                                        txtBox.Tag = CType(miDialogo.FicheroSalidaValorElegido.FullName, String)
+                                        txtBox.Tag = miDialogo.FicheroSalidaValorElegido.FullName
                                     End If
                                 End Using
 

@@ -108,7 +108,7 @@ Public Class MenuArchivoSaveCommand
                                     miGrabarEnDisco.ExecuteTrabajo()
 
                                     ' Paso bueno -> Enemos que actualizar donde se dejo grabado para el próximo uso.
-                                    txtBox.Tag = CType(miGrabarEnDisco.NombreFicheroFileInfo.FullName, String)
+                                    txtBox.Tag = miGrabarEnDisco.NombreFicheroFileInfo.FullName
                                 End If
                             End Using
                         End If

@@ -360,7 +360,7 @@ Public Class PorcentajeRealizado2021
 
         If ValorParcial < NUM_UNO Then
             ' With nothing done, the whole elapsed time stands in for one unit's time.
-            auxMediaTranscurrida = Convert.ToInt64(objStopWatch.Elapsed.Ticks)
+            auxMediaTranscurrida = objStopWatch.Elapsed.Ticks
         Else
             Try
                 ' Average ticks per finished unit. Example: 60 s elapsed (600,000,000 ticks) with
@@ -369,7 +369,7 @@ Public Class PorcentajeRealizado2021
                 auxMediaTranscurrida = Convert.ToInt64(Math.Floor(CDbl(objStopWatch.Elapsed.Ticks) / CDbl(ValorParcial)))
             Catch ex As OverflowException
                 ' If the average can't convert to Int64, the whole elapsed time is used instead.
-                auxMediaTranscurrida = Convert.ToInt64(objStopWatch.Elapsed.Ticks)
+                auxMediaTranscurrida = objStopWatch.Elapsed.Ticks
             Catch ex As Exception
                 Throw
             End Try
@@ -402,7 +402,7 @@ Public Class PorcentajeRealizado2021
 
         Dim auxMediaTranscurrida As Int64
         If ValorParcial < NUM_UNO Then
-            auxMediaTranscurrida = Convert.ToInt64(objStopWatch.Elapsed.Ticks)
+            auxMediaTranscurrida = objStopWatch.Elapsed.Ticks
         Else
             ' Here the division is Double and Convert.ToInt64 rounds to nearest, while the
             ' remaining-time method floors. The two estimates can therefore differ by a tick.
