@@ -27,12 +27,8 @@ Namespace LayerAccesoDatos
         Public Const UNA_COMA As Char = ChrW(44)
 
         Public Shared Function CrLf() As String
-            Dim ReturnValue As String
-
-            ' Builds the two-character carriage return plus line feed pair, 13 then 10, as a
-            ' String.
-            ReturnValue = CChar(ChrW(13)) & CChar(ChrW(10))
-            Return ReturnValue
+            ' The two-character carriage return plus line feed pair, 13 then 10, as a String.
+            Return ControlChars.CrLf
 
         End Function
         Public Shared Function NULL_CHAR() As Char

@@ -443,7 +443,7 @@ Namespace LayerModelo
         ''' </summary>
         Private Shared Function AuxColorearXml(paramColorTexto As TipoPalabrasE, paramTexto As String) As String
             Dim colorLocal = GlobalAccesoColores.GlobalColoresDisponibles
-            Dim salida As String = String.Format("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(paramColorTexto), paramTexto)
+            Dim salida As String = String.Format("<span style = {0}color:#{1}{0}>{2}</span>", Constantes.COMILLAS_DOBLES, colorLocal.FabricaColores(paramColorTexto), paramTexto)
             Return salida
         End Function
 

@@ -238,9 +238,8 @@ Partial Public Class Uc_Coloreador
 
         Dim aContenido As String
 
-        ' Character code 34 is the double quote, used to wrap every attribute value in the {0}
-        ' placeholders.
-        Dim aComilla As String = CChar(System.Char.ConvertFromUtf32(34))
+        ' The double quote wraps every attribute value in the {0} placeholders.
+        Dim aComilla As String = LayerAccesoDatos.Constantes.COMILLAS_DOBLES
 
         Using aStringWriter As New StringWriter(CultureInfo.CurrentCulture)
 

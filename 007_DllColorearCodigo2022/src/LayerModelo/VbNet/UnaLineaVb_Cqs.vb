@@ -132,7 +132,7 @@ Namespace LayerModelo.VbNet
             ' text. That is why the XML comment check below accepts both "<!--" and "&#60;!--".
             paramTextoUnaLinea = ConvertEntidades.CaracterToEntidad(paramTextoUnaLinea, EConvertir.Automatico, EEntidades.CS)
             '' Busco un comentario en XML (estandar microsoft)
-            If paramTextoUnaLinea.StartsWith("'''") OrElse paramTextoUnaLinea.StartsWith("'''") Then
+            If paramTextoUnaLinea.StartsWith(Constantes.UN_COMENTARIO_Vb_XML) Then
                 Dim info As New UnaPalabraInfoVb With {.TipoPalabrasEnum = TipoPalabrasE.ComentarioXml, .Palabra = paramTextoUnaLinea}
                 'Agrego la entidad devuelta
                 salida.Add(info)
@@ -207,11 +207,11 @@ Namespace LayerModelo.VbNet
                         Case TipoPalabrasE.PalabraClave
                             ' The span format is shared with AuxColorearXml in ColorearXamlCqs.
                             ' The replacements below depend on the text "style = " it contains.
-                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
+                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Constantes.COMILLAS_DOBLES, colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
 
                         '' Si son color azul pero que tengo que controlar su color por si lo quiero cambiar a negro.
                         Case TipoPalabrasE.PalabraClaveDeControl
-                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
+                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Constantes.COMILLAS_DOBLES, colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
 
                         '' Si son color negro
                         Case TipoPalabrasE.PalabraClaveOperador
@@ -220,47 +220,47 @@ Namespace LayerModelo.VbNet
                             If colorLocal.ColorVbNetPalabraClaveOperador = colorLocal.ColorNegro Then
                                 sw.Write(unaPalabra.WriteUnaPalabra())
                             Else
-                                sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
+                                sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Constantes.COMILLAS_DOBLES, colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
                             End If
                         '' Si son Verde pero no los quiero cambiar.
                         Case TipoPalabrasE.ComentarioNormal
-                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra.Replace("=", "&#61;"))
+                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Constantes.COMILLAS_DOBLES, colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra.Replace("=", "&#61;"))
 
                         '' Si son Verde pero no los quiero cambiar.
                         Case TipoPalabrasE.ComentarioXml
-                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra.Replace("=", "&#61;"))
+                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Constantes.COMILLAS_DOBLES, colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra.Replace("=", "&#61;"))
 
                         '' Si son color negro
                         Case TipoPalabrasE.ParentesisApertura
                             If colorLocal.ColorVbNetParentesisApertura = colorLocal.ColorNegro Then
                                 sw.Write(unaPalabra.WriteUnaPalabra())
                             Else
-                                sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
+                                sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Constantes.COMILLAS_DOBLES, colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
                             End If
                         '' Si son color negro
                         Case TipoPalabrasE.ParentesisCierre
                             If colorLocal.ColorVbNetParentesisCierre = colorLocal.ColorNegro Then
                                 sw.Write(unaPalabra.WriteUnaPalabra())
                             Else
-                                sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
+                                sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Constantes.COMILLAS_DOBLES, colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
                             End If
                         '' Si son color HexAzul
                         Case TipoPalabrasE.TextoEntreComillas
-                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra.Replace("=", "&#61;"))
+                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Constantes.COMILLAS_DOBLES, colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra.Replace("=", "&#61;"))
 
                         '' Si son color negro
                         Case TipoPalabrasE.TextoNormal
                             If colorLocal.ColorVbNetTextoNormal = colorLocal.ColorNegro Then
                                 sw.Write(unaPalabra.WriteUnaPalabra())
                             Else
-                                sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
+                                sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Constantes.COMILLAS_DOBLES, colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
                             End If
                         '' Si son color negro
                         Case TipoPalabrasE.UnaComillaDoble
                             If colorLocal.ColorVbNetUnaComillaDoble = colorLocal.ColorNegro Then
                                 sw.Write(unaPalabra.WriteUnaPalabra())
                             Else
-                                sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
+                                sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Constantes.COMILLAS_DOBLES, colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
                             End If
                         ' Punctuation, spaces and entities are always written bare. Their trailing
                         ' space was already left out by WriteUnaPalabra.
@@ -277,16 +277,16 @@ Namespace LayerModelo.VbNet
                             sw.Write(unaPalabra.WriteUnaPalabra())
 
                         Case TipoPalabrasE.Html5Etiqueta
-                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
+                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Constantes.COMILLAS_DOBLES, colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
 
                         Case TipoPalabrasE.Html5Atributo
-                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
+                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Constantes.COMILLAS_DOBLES, colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
 
                         Case TipoPalabrasE.Html5Evento
-                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
+                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Constantes.COMILLAS_DOBLES, colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
 
                         Case TipoPalabrasE.JavastriptEtiqueta
-                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Chr(34), colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
+                            sw.Write("<span style = {0}color:#{1}{0}>{2}</span>", Constantes.COMILLAS_DOBLES, colorLocal.FabricaColores(unaPalabra.TipoPalabrasEnum), unaPalabra.WriteUnaPalabra)
 
                         Case Else
                             ' Reached by any kind not listed above, such as the Xaml kinds.
