@@ -105,13 +105,8 @@ Public Class RenameItem
     Public Overrides Function GetHashCode() As Integer
         'Dificil crear un hashcode que no de problemas de desbordamiento
         'Así que por si las moscas
-        Dim hash As Double = 0
-        ' The Xor of two Integer hashes is itself an Integer, so converting it through Double back
-        ' to Integer cannot overflow.
-        hash = Me.FicheroOriginalViejoNF.GetHashCode Xor Me.FicheroGeneradoNuevoNF.GetHashCode
-        Dim resultadoInt As Integer = Convert.ToInt32(hash)
-
-        Return resultadoInt
+        ' The Xor of two Integer hashes is itself an Integer, so it cannot overflow.
+        Return Me.FicheroOriginalViejoNF.GetHashCode Xor Me.FicheroGeneradoNuevoNF.GetHashCode
     End Function
     Public Overrides Function Equals(obj As Object) As Boolean
         Dim referencia As RenameItem

@@ -9,14 +9,11 @@ Public Class TamañosPredefinidosLandavel
     Inherits System.Collections.ObjectModel.ObservableCollection(Of TamañoPredefinido)
 
     Public Sub New()
-        Dim prueba As String = Char.ConvertFromUtf32(34)
-        Dim prueba2 As Char = CChar(prueba)
-
 
         Me.Add(New TamañoPredefinido(pcantidad:=0.0, punidad:=LocalUnidadesCapacidadE.KB, pcomentario:="-- None --"))
 
-        Me.Add(New TamañoPredefinido(pcantidad:=750, punidad:=LocalUnidadesCapacidadE.KB, pcomentario:="3,5" & prueba2 & " Floppy Disk"))
-        Me.Add(New TamañoPredefinido(pcantidad:=1.44, punidad:=LocalUnidadesCapacidadE.MB, pcomentario:="3,5" & prueba2 & " Floppy Disk"))
+        Me.Add(New TamañoPredefinido(pcantidad:=750, punidad:=LocalUnidadesCapacidadE.KB, pcomentario:="3,5" & ControlChars.Quote & " Floppy Disk"))
+        Me.Add(New TamañoPredefinido(pcantidad:=1.44, punidad:=LocalUnidadesCapacidadE.MB, pcomentario:="3,5" & ControlChars.Quote & " Floppy Disk"))
         Me.Add(New TamañoPredefinido(pcantidad:=5.0, punidad:=LocalUnidadesCapacidadE.MB, pcomentario:="E-Mail"))
         Me.Add(New TamañoPredefinido(pcantidad:=50.0, punidad:=LocalUnidadesCapacidadE.MB, pcomentario:=""))
         Me.Add(New TamañoPredefinido(pcantidad:=200.0, punidad:=LocalUnidadesCapacidadE.MB, pcomentario:="Sky drive"))

@@ -105,14 +105,13 @@ Friend Class PartirGenerarInformesCQS
         nombreFicheroComandosPartidos = nombreFicheroComandosPartidos.Replace(PatronDeCeros, PatronInterrogacion)
 
         ' Creamos el comando para unir las partes
-        Dim Comillas = Convert.ToChar(34)
         ' /b copies raw bytes without text-mode end-of-file handling, /y overwrites the target
         ' without asking and /v verifies what was written. Both names are quoted so names with
         ' spaces stay one argument.
         Dim resultadoUnir = String.Format(
             Globalization.CultureInfo.CurrentCulture,
             "copy /b/y {0}{1}{0} {0}{2}{0} /v",
-            Comillas,
+            COMILLAS_DOBLES,
             nombreFicheroComandosPartidos,
             paramNombreFicheroOriginal.Name
         )
@@ -446,7 +445,6 @@ Friend Class PartirGenerarInformesCQS
           paramObjetoContenidoParteArchivos.NombreFicheroOriginalFI,
           BAT_LEEME,
           ".txt")
-        Dim vpc As Char = Convert.ToChar(34)
         Dim TotalDePartes = paramObjetoContenidoParteArchivos.ListaFicherosMultipart.Count
 
         ' Minimo - No debe de ser ubicado sobre el directorio destino ???
