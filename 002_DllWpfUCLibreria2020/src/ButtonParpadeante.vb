@@ -158,10 +158,10 @@ Public Class ButtonParpadeante
 
         ' A fresh source for each start, so an earlier stop does not end the new run at once.
         ' Any run still going on the previous source is ended first.
-        Try
+        If Not sourceCancellationToken.IsCancellationRequested Then
             sourceCancellationToken.Cancel()
-        Catch ex As ObjectDisposedException
-        End Try
+            sourceCancellationToken.Dispose()
+        End If
         sourceCancellationToken = New System.Threading.CancellationTokenSource()
 
         'Creamos el token

@@ -516,13 +516,9 @@ Public Class WindowPruebaMontajeMenuContextual
             Return
         End If
 
-        ' A cursor past the end of the text is brought back to its length.
-        If campoPosicionInicioPalabra > LocalTextBox.Text.Length Then
-            campoPosicionInicioPalabra = LocalTextBox.Text.Length
-        End If
-        ' A cursor of 0 or below has no match before it, so the search starts from the last
-        ' character.
-        If campoPosicionInicioPalabra <= 0 Then
+        ' A cursor of 0 or below has no match before it, and one past the end of the text has no
+        ' text there, so in both cases the search starts from the last character.
+        If campoPosicionInicioPalabra <= 0 OrElse campoPosicionInicioPalabra > LocalTextBox.Text.Length Then
             campoPosicionInicioPalabra = LocalTextBox.Text.Length
         End If
         ' Searches backward and only matches lying within the first cursor characters. For

@@ -1,6 +1,5 @@
 Imports Dll_Wpf_UC_Libreria_2020.Util.UtilConverter
 Imports Dll_Wpf_UC_Libreria_2020.Util.Command
-Imports System
 Imports System.Windows
 
 Namespace Util.Lanzar

@@ -347,8 +347,8 @@ Public Class DeserializaSoap
                                            mensajeAuxiliar
                                            )
             Throw New ArgumentNullException(If(paramNombreFicheroFileInfo Is Nothing,
-                                               "paramNombreFicheroFileInfo",
-                                               "paramCodificacion"),
+                                               NameOf(paramNombreFicheroFileInfo),
+                                               NameOf(paramCodificacion)),
                                             mensaje)
         End If
     End Sub 'AuxArgumentNullException
