@@ -28,19 +28,26 @@ Public Class UtilidadesTests
 
     ''' <summary>
     ''' Guardar (SOAP) y Abrir (SOAP) de los paneles de texto: el texto vuelve tal cual se guardó.
+    ''' La lista de direcciones también vuelve; un fichero con otro tipo no se lee.
     ''' </summary>
     <Fact>
     Public Sub TextoGuardadoEnSoapSeLeeIgual()
         Dim Fichero As New System.IO.FileInfo(System.IO.Path.GetTempFileName())
+        Dim GuardarYLeer = Function(objeto As Object) As Object
+                               Using Serializa As New SerializaSoap(Fichero)
+                                   Serializa.ObjetoQueSeSerializa = objeto
+                                   Serializa.ExecuteTrabajo()
+                               End Using
+                               Using Deserializa As New DeserializaSoap(Fichero)
+                                   Deserializa.ExecuteTrabajo()
+                                   Return Deserializa.ObjetoQueSeDeserializa
+                               End Using
+                           End Function
         Try
-            Using Serializa As New SerializaSoap(Fichero)
-                Serializa.ObjetoQueSeSerializa = "Línea 1" & vbCrLf & "<b>&amp;</b>"
-                Serializa.ExecuteTrabajo()
-            End Using
-            Using Deserializa As New DeserializaSoap(Fichero)
-                Deserializa.ExecuteTrabajo()
-                Assert.Equal("Línea 1" & vbCrLf & "<b>&amp;</b>", Deserializa.ObjetoQueSeDeserializa)
-            End Using
+            Assert.Equal("Línea 1" & vbCrLf & "<b>&amp;</b>", GuardarYLeer("Línea 1" & vbCrLf & "<b>&amp;</b>"))
+            Dim lista = CType(GuardarYLeer(New ArrayList From {Dll_Wpf_UC_Libreria_2020.LayerModelo.UnaUriVO.Create("https://a.es")}), ArrayList)
+            Assert.Equal("https://a.es", CType(lista(0), Dll_Wpf_UC_Libreria_2020.LayerModelo.UnaUriVO).ZUriGenerada)
+            Assert.Throws(Of Runtime.Serialization.SerializationException)(Function() GuardarYLeer(New Specialized.StringCollection From {"a"}))
         Finally
             Fichero.Delete()
         End Try

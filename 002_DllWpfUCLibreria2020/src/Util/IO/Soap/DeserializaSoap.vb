@@ -83,7 +83,7 @@ Public Class DeserializaSoap
             End If 'If
             Using fsFile As New FileStream(paramNombreFicheroFileInfo.FullName,
                                            FileMode.Open, FileAccess.Read)
-                Dim formatoSoap As New SoapFormatter
+                Dim formatoSoap As New SoapFormatter With {.Binder = New SoapTiposPermitidosBinder}
                 Return formatoSoap.Deserialize(fsFile)
 
             End Using

@@ -80,7 +80,7 @@ Namespace Util.IO.Soap
                 If MiOpenFileDialog.ShowDialog() = True Then
                     Me._NombreFicheroOpenFileDialog = MiOpenFileDialog.FileName
                     Using fs As New FileStream(MiOpenFileDialog.FileName, FileMode.Open, FileAccess.Read)
-                        Dim sf As New SoapFormatter
+                        Dim sf As New SoapFormatter With {.Binder = New SoapTiposPermitidosBinder}
                         Me._ObjetoQueSeDeserializa = sf.Deserialize(fs)
                     End Using
                 Else
