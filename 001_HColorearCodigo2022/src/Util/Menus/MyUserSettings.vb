@@ -85,13 +85,13 @@ Namespace Util.Menus
         End Property
 
         <Global.System.Configuration.UserScopedSetting(),
-         Global.System.Configuration.DefaultSettingValueAttribute("System.Windows.Media.Colors"),
+         Global.System.Configuration.DefaultSettingValueAttribute("White"),
          Global.System.Configuration.SettingsDescription("Valor de la propiedad [Background] del formulario ")>
-        Public Property WindowBackgroundColor() As Windows.Media.Colors
+        Public Property WindowBackgroundColor() As Windows.Media.Color
             Get
-                Return CType(Me("WindowBackgroundColor"), Colors)
+                Return CType(Me("WindowBackgroundColor"), Color)
             End Get
-            Set(value As Colors)
+            Set(value As Color)
                 Me("WindowBackgroundColor") = value
             End Set
         End Property

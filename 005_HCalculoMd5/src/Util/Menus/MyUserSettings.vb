@@ -74,13 +74,13 @@ Public Class MyUserSettings
     End Property
 
     <Global.System.Configuration.UserScopedSetting()>
-    <Global.System.Configuration.DefaultSettingValue("System.Windows.Media.Colors")>
+    <Global.System.Configuration.DefaultSettingValue("White")>
     <Global.System.Configuration.SettingsDescription("Valor de la propiedad [Background] del formulario ")>
-    Public Property WindowBackgroundColor() As System.Windows.Media.Colors
+    Public Property WindowBackgroundColor() As System.Windows.Media.Color
         Get
-            Return CType(Me("WindowBackgroundColor"), System.Windows.Media.Colors)
+            Return CType(Me("WindowBackgroundColor"), System.Windows.Media.Color)
         End Get
-        Set(ByVal value As System.Windows.Media.Colors)
+        Set(ByVal value As System.Windows.Media.Color)
             Me("WindowBackgroundColor") = value
         End Set
     End Property
