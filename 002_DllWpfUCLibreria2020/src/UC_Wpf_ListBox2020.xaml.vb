@@ -109,7 +109,7 @@ Partial Public Class Uc_Wpf_ListBox2020
         Try
             ZSoapOpenFileDialog()
         Catch ex As Exception
-            RaiseEvent ZEventoSaveFileSoap(Me, New System.EventArgs)
+            RaiseEvent ZEventoLoadFileSoap(Me, New System.EventArgs)
         End Try
         e.Handled = True
     End Sub
@@ -137,7 +137,7 @@ Partial Public Class Uc_Wpf_ListBox2020
                                    )
             End If
         Catch ex As Exception
-            RaiseEvent ZEventoLoadFileSoap(Me, New System.EventArgs)
+            RaiseEvent ZEventoSaveFileSoap(Me, New System.EventArgs)
         End Try
         e.Handled = True
     End Sub
