@@ -36,11 +36,11 @@ Public Class UC_Wpf_UpDown2020
 
         '-- van sumando o restando según "e" valga positivo o negativo
         If (e.Delta > 0) Then
-            Me.RestarUnaUnidad()
+            Me.SumarUnaUnidad()
         End If
 
         If (e.Delta < 0) Then
-            Me.SumarUnaUnidad()
+            Me.RestarUnaUnidad()
         End If
 
         ' Marking it handled keeps an enclosing scroll viewer from also scrolling.
