@@ -196,12 +196,11 @@ Public Class Uc_Wpf_MuchosAutores
     ''' <param name="paramMuchosAutoresVO"></param>
     Public Sub ZFromVO(ByVal paramMuchosAutoresVO As MuchosAutoresVO)
         Try
-            ' Nothing or an empty collection leaves the current list untouched. Only a non-empty
-            ' one clears the list and replaces its contents.
+            ' The list is cleared first, so Nothing or an empty collection leaves it empty.
+            ' limpiamos la lista taget
+            Me.UcListBoxDatos.ZClear()
             If Not paramMuchosAutoresVO Is Nothing Then
                 If paramMuchosAutoresVO.Count > 0 Then
-                    ' limpiamos la lista taget
-                    Me.UcListBoxDatos.ZClear()
                     Dim index As Integer = 0
                     For index = 0 To (paramMuchosAutoresVO.Count - 1)
                         UcListBoxDatos.ZAdd(paramMuchosAutoresVO(index))
