@@ -48,8 +48,7 @@ Public NotInheritable Class MenuEdicionDeshacerCommand
         Try
             tmpTextBox = TryCast(parameter, TextBox)
             If tmpTextBox Is Nothing Then Return
-            ' Does nothing on empty text or when there is nothing left to undo.
-            If tmpTextBox.Text.Length = 0 Then Return
+            ' Does nothing when there is nothing left to undo. Empty text can still be undone.
             If tmpTextBox.CanUndo = False Then Return
             tmpTextBox.Undo()
         Catch ex As Exception
@@ -58,8 +57,8 @@ Public NotInheritable Class MenuEdicionDeshacerCommand
         End Try
     End Sub
     ''' <summary>
-    ''' Only a TextBox parameter can enable the command, and then CanUndo alone decides; empty text
-    ''' is not checked here.
+    ''' Only a TextBox parameter can enable the command, and then CanUndo alone decides, as it does
+    ''' in CmdExecute.
     ''' </summary>
     Private Function CmdCanExecute(ByVal parameter As Object) As Boolean
         Dim blnRetorno As Boolean = False

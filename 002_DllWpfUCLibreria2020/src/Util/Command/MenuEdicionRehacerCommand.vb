@@ -48,8 +48,7 @@ Public NotInheritable Class MenuEdicionRehacerCommand
         Try
             tmpTextBox = TryCast(parameter, TextBox)
             If tmpTextBox Is Nothing Then Return
-            ' Does nothing on empty text or when there is nothing left to redo.
-            If tmpTextBox.Text.Length = 0 Then Return
+            ' Does nothing when there is nothing left to redo. Empty text can still be redone.
             If tmpTextBox.CanRedo = False Then Return
             tmpTextBox.Redo()
         Catch ex As Exception
@@ -59,8 +58,8 @@ Public NotInheritable Class MenuEdicionRehacerCommand
     End Sub
 
     ''' <summary>
-    ''' Only a TextBox parameter can enable the command, and then CanRedo alone decides; empty text
-    ''' is not checked here.
+    ''' Only a TextBox parameter can enable the command, and then CanRedo alone decides, as it does
+    ''' in CmdExecute.
     ''' </summary>
     Private Function CmdCanExecute(ByVal parameter As Object) As Boolean
         Dim blnRetorno As Boolean = False
