@@ -529,12 +529,18 @@ Public Class Uc_Wpf_SaveFileDialog2020
             'No hay nada que hacer
         Else
             ' Refresh reloads the file state from disk before Exists is read. FullName turns a
-            ' relative name into an absolute path based on the current directory.
-            Dim pointerFic As New FileInfo(textorecibido)
-            pointerFic.Refresh()
-            If pointerFic.Exists Then
-                resultado = pointerFic.FullName
-            End If
+            ' relative name into an absolute path based on the current directory. Text that is no
+            ' valid path gives an empty result.
+            Try
+                Dim pointerFic As New FileInfo(textorecibido)
+                pointerFic.Refresh()
+                If pointerFic.Exists Then
+                    resultado = pointerFic.FullName
+                End If
+            Catch ex As ArgumentException
+            Catch ex As NotSupportedException
+            Catch ex As PathTooLongException
+            End Try
         End If
 
         Return resultado

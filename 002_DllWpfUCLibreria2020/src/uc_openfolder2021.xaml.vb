@@ -479,24 +479,30 @@ Public Class UC_OpenFolder2021
         directorioValidado = Nothing
         ' This function also runs from DragEnter and DragOver, so it raises no events; on a
         ' drop, ZValueChanged comes from the change of the text.
+        ' Text that is no valid path is rejected like a path that does not exist.
         If Not String.IsNullOrWhiteSpace(directorioArrastrado) Then
-            Dim diFilesystem As New DirectoryInfo(directorioArrastrado)
-            diFilesystem.Refresh()
+            Try
+                Dim diFilesystem As New DirectoryInfo(directorioArrastrado)
+                diFilesystem.Refresh()
 
-            ' A folder is tested first, so an existing directory is kept as it is. Only when
-            ' no folder exists is the path tried as a file and replaced by its parent folder.
-            If diFilesystem.Exists Then
-                ' FullName turns a relative path into an absolute one, resolved against the
-                ' process's current directory. For example, "docs" becomes that directory plus
-                ' "\docs".
-                directorioValidado = diFilesystem.FullName
-            Else
-                Dim fiFilesystem As New FileInfo(directorioArrastrado)
-                fiFilesystem.Refresh()
-                If fiFilesystem.Exists Then
-                    directorioValidado = fiFilesystem.DirectoryName
+                ' A folder is tested first, so an existing directory is kept as it is. Only when
+                ' no folder exists is the path tried as a file and replaced by its parent folder.
+                If diFilesystem.Exists Then
+                    ' FullName turns a relative path into an absolute one, resolved against the
+                    ' process's current directory. For example, "docs" becomes that directory plus
+                    ' "\docs".
+                    directorioValidado = diFilesystem.FullName
+                Else
+                    Dim fiFilesystem As New FileInfo(directorioArrastrado)
+                    fiFilesystem.Refresh()
+                    If fiFilesystem.Exists Then
+                        directorioValidado = fiFilesystem.DirectoryName
+                    End If
                 End If
-            End If
+            Catch ex As ArgumentException
+            Catch ex As NotSupportedException
+            Catch ex As PathTooLongException
+            End Try
 
             '....Si se ha recuperado la ruta de un FICHERO, se devuelve su DIRECTORIO:
             '....un fichero con ruta <<c:\mydir\fichero.txt>> devolvera <<c:\mydir>>.

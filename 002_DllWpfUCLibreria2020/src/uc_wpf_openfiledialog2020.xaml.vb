@@ -596,14 +596,19 @@ Public Class Uc_Wpf_OpenFileDialog2020
 
         ' FileInfo.Exists is False for a directory, so a dropped folder yields an empty result.
         ' FullName resolves relative text against the current directory: "a.txt" with current
-        ' directory C:\w gives C:\w\a.txt.
-        Dim FicheroInfo As New FileInfo(textorecibido)
-        ' Refresh makes Exists reflect the disk at this moment rather than earlier cached
-        ' attributes.
-        FicheroInfo.Refresh()
-        If FicheroInfo.Exists = True Then
-            Resultado = FicheroInfo.FullName
-        End If
+        ' directory C:\w gives C:\w\a.txt. Text that is no valid path yields an empty result.
+        Try
+            Dim FicheroInfo As New FileInfo(textorecibido)
+            ' Refresh makes Exists reflect the disk at this moment rather than earlier cached
+            ' attributes.
+            FicheroInfo.Refresh()
+            If FicheroInfo.Exists = True Then
+                Resultado = FicheroInfo.FullName
+            End If
+        Catch ex As ArgumentException
+        Catch ex As NotSupportedException
+        Catch ex As PathTooLongException
+        End Try
 
         Return Resultado
     End Function

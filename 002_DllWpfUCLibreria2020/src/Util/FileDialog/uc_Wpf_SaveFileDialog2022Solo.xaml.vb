@@ -363,13 +363,19 @@ Partial Public Class Uc_Wpf_SaveFileDialog2022Solo
     Private Function AuxExtraerNombreFichero(ByVal textorecibido As String) As String
         Dim resultado As String = String.Empty
         If String.IsNullOrWhiteSpace(textorecibido) = True Then Return resultado
-        ' Refresh reloads the state from disk before Exists is read.
-        Dim datos As New FileInfo(textorecibido)
-        datos.Refresh()
-        ' Only existing files pass. Exists is False for a directory.
-        If datos.Exists = False Then Return resultado
-        ' FullName turns a relative path into an absolute one.
-        resultado = datos.FullName
+        ' Refresh reloads the state from disk before Exists is read. Text that is no valid path
+        ' gives an empty result.
+        Try
+            Dim datos As New FileInfo(textorecibido)
+            datos.Refresh()
+            ' Only existing files pass. Exists is False for a directory.
+            If datos.Exists = False Then Return resultado
+            ' FullName turns a relative path into an absolute one.
+            resultado = datos.FullName
+        Catch ex As ArgumentException
+        Catch ex As NotSupportedException
+        Catch ex As PathTooLongException
+        End Try
         Return resultado
     End Function
 

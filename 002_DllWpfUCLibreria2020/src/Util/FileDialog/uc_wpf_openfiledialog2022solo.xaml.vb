@@ -323,14 +323,19 @@ Namespace Util.FileDialog
             If Not String.IsNullOrWhiteSpace(textorecibido) Then
                 ' A relative name is resolved against the current directory, so FullName returns
                 ' an absolute path. For example, "a.txt" with a current directory of C:\w gives
-                ' C:\w\a.txt.
-                Dim InfoFicheroRecibido As New FileInfo(textorecibido)
-                InfoFicheroRecibido.Refresh()
-                ' Exists is False for directories and missing files, so either one yields an empty
-                ' string and is ignored by the callers.
-                If InfoFicheroRecibido.Exists = True Then
-                    ficherodevuelto = InfoFicheroRecibido.FullName
-                End If
+                ' C:\w\a.txt. Text that is no valid path yields an empty string too.
+                Try
+                    Dim InfoFicheroRecibido As New FileInfo(textorecibido)
+                    InfoFicheroRecibido.Refresh()
+                    ' Exists is False for directories and missing files, so either one yields an
+                    ' empty string and is ignored by the callers.
+                    If InfoFicheroRecibido.Exists = True Then
+                        ficherodevuelto = InfoFicheroRecibido.FullName
+                    End If
+                Catch ex As ArgumentException
+                Catch ex As NotSupportedException
+                Catch ex As PathTooLongException
+                End Try
             End If
             Return ficherodevuelto
         End Function
