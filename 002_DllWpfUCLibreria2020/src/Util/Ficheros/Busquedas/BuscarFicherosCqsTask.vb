@@ -203,8 +203,10 @@ Namespace Util.Ficheros.Busquedas
 
             ' - Limpiar los valores de la carga
             ResultadoValidacion = ValidationResult.ValidResult
-            ' The status is reset at the start of each run, so ResultadoValidacion and TaskStatus
-            ' only describe the latest execution.
+            ' The status, the file counters and the found files are reset at the start of each run,
+            ' so they only describe the latest execution.
+            ContadoresFicheros.Clear()
+            campoObservableCollectionFicherosEncontradosFI.Clear()
             TaskStatus = TaskStatus.WaitingForActivation
             ' IsBusy is set before the Try, so the Finally below always clears it, on success,
             ' cancellation, error or early exit.
