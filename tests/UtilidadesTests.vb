@@ -53,4 +53,25 @@ Public Class UtilidadesTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Un directorio que no existe vale si las opciones lo permiten; uno vacío sigue rechazado
+    ''' aunque sea oculto y los ocultos se permitan.
+    ''' </summary>
+    <Fact>
+    Public Sub DirectorioStringValidationRule_RespetaCadaOpcion()
+        Dim Base As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.IO.Path.GetRandomFileName())
+        Dim Oculto As System.IO.DirectoryInfo = System.IO.Directory.CreateDirectory(System.IO.Path.Combine(Base, ".oculto"))
+        Oculto.Attributes = Oculto.Attributes Or System.IO.FileAttributes.Hidden
+        Try
+            Using Regla As New DirectorioStringValidationRule(New OpcionesDeBusquedaVO With {.PermitirDirectoriosQueNoExistenEnDisco = True})
+                Assert.True(Regla.Validate(System.IO.Path.Combine(Base, "no existe")).IsValid)
+            End Using
+            Using Regla As New DirectorioStringValidationRule(New OpcionesDeBusquedaVO With {.PermitirDirectoriosVacios = False, .PermitirDirectoriosOcultos = True})
+                Assert.False(Regla.Validate(Oculto.FullName).IsValid)
+            End Using
+        Finally
+            System.IO.Directory.Delete(Base, True)
+        End Try
+    End Sub
+
 End Class

@@ -118,6 +118,9 @@ Public Class DirectorioStringValidationRule
 				Else
 					mensajeCompuesto = ComponerMensajeParaErrorContent(True, DirectorioQueSeAnalizaString, tipoProblema, "OBSERVACION - Se permiten nombres de directorio que no existen en disco, pero este directorio no existe en el disco")
 					mensajesCompuesto.Add(mensajeCompuesto)
+					' A folder that is not on disk has no content or attributes to check. As with files,
+					' the result stays valid with the DirectoryNotFoundException kind.
+					Exit Try
 				End If
 			End If
 			'- - - - -
@@ -162,7 +165,6 @@ Public Class DirectorioStringValidationRule
 					'' Es critero de valor true, siempre que sea True para permitir exploraciones de los directorios raizes de las unidades.
 					If OpcionesDeBusqueda.PermitirDirectoriosRaizDeUnidades AndAlso
 				   	 String.Equals(dic.Name.ToUpper, DirectorioQueSeAnalizaString.ToUpper) Then
-						resultado = True
 						mensajeCompuesto = ComponerMensajeParaErrorContent(True, DirectorioQueSeAnalizaString, tipoProblema, "Se permite la exploración de directorio raíz de unidades (Hidden + System)")
 						mensajesCompuesto.Add(mensajeCompuesto)
 					Else
@@ -179,8 +181,7 @@ Public Class DirectorioStringValidationRule
 						mensajeCompuesto = ComponerMensajeParaErrorContent(resultado, DirectorioQueSeAnalizaString, tipoProblema, "ERROR - El directorio es oculto (Hidden)")
 						mensajesCompuesto.Add(mensajeCompuesto)
 					Else
-						resultado = True
-						mensajeCompuesto = ComponerMensajeParaErrorContent(resultado, DirectorioQueSeAnalizaString, tipoProblema, "OBSERVACION - Se permiten directorios ocultos, y El directorio es oculto (Hidden)")
+						mensajeCompuesto = ComponerMensajeParaErrorContent(True, DirectorioQueSeAnalizaString, tipoProblema, "OBSERVACION - Se permiten directorios ocultos, y El directorio es oculto (Hidden)")
 						mensajesCompuesto.Add(mensajeCompuesto)
 					End If
 					' - - - - - - 
@@ -196,7 +197,6 @@ Public Class DirectorioStringValidationRule
 					If OpcionesDeBusqueda.PermitirDirectoriosRaizDeUnidades Then
 						Dim dir As New System.IO.DriveInfo(DirectorioQueSeAnalizaString)
 						If String.Equals(dir.Name.ToUpper, DirectorioQueSeAnalizaString.ToUpper) Then
-							resultado = True
 							mensajeCompuesto = ComponerMensajeParaErrorContent(True, DirectorioQueSeAnalizaString, tipoProblema, "Se permite la exploración de directorio raíz de unidades")
 							mensajesCompuesto.Add(mensajeCompuesto)
 						Else
