@@ -117,9 +117,9 @@ Public Class Uc_Wpf_TxtBoxMultiLinea2020
     End Sub
 
     ''' <summary>
-    ''' Null or empty text, and a read-only box, leave the content unchanged. The result is a line
-    ''' break, then the existing text, a space and the new text. With "abc" and "def" the box holds
-    ''' a new line followed by "abc def", and each later call adds one more leading line break.
+    ''' Null or empty text, and a read-only box, leave the content unchanged. The new text follows
+    ''' the existing text and ends with a line break, so each call adds one line. From an empty box,
+    ''' "abc" and then "def" give "abc", a line break, "def" and a line break.
     ''' </summary>
     Public Sub ZAppendLine(ByVal paramTextoQueSeAñade As String)
         If Me.ControlLocalTextBox Is Nothing Then Exit Sub
@@ -127,10 +127,8 @@ Public Class Uc_Wpf_TxtBoxMultiLinea2020
         If Not String.IsNullOrEmpty(paramTextoQueSeAñade) Then
             If Me.ControlLocalTextBox.ZIsReadOnly = False Then
                 Using msg As New StringWriter
-                    msg.WriteLine()
                     msg.Write(Me.ControlLocalTextBox.ZText)
-                    msg.Write(" "c)
-                    msg.Write(paramTextoQueSeAñade)
+                    msg.WriteLine(paramTextoQueSeAñade)
                     msg.Flush()
                     Me.ControlLocalTextBox.ZText = msg.ToString
                 End Using
