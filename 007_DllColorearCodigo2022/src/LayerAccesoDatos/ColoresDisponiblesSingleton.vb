@@ -84,7 +84,7 @@ Namespace LayerAccesoDatos
         Public Const ResetColorXamlEtiqueta As String = "A31515"
 
         Private Shared campoObjSingleton As ColoresDisponiblesSingleton = Nothing
-        Private Shared campoMutex As Mutex = Nothing
+        Private Shared ReadOnly campoMutex As New Mutex()
 
         Public Sub SaveMemento()
             Try
@@ -234,17 +234,13 @@ Namespace LayerAccesoDatos
                     ' Instances are created only here. Later calls find the field set and skip the
                     ' lock, so they return the same object.
                     If campoObjSingleton Is Nothing Then
-                        ' The mutex is unnamed, so it is local to this process. It is made only
-                        ' while no instance exists.
-                        If campoMutex Is Nothing Then campoMutex = New Mutex()
+                        ' The mutex is unnamed, so it is local to this process. It is made once
+                        ' with the class, so every thread waits on the same one.
                         campoMutex.WaitOne()
                         ' Checked again under the mutex so that a thread that waited does not
                         ' create a second instance.
                         If campoObjSingleton Is Nothing Then campoObjSingleton = New ColoresDisponiblesSingleton()
                         campoMutex.ReleaseMutex()
-                        ' Once the instance exists the mutex is no longer needed, because later
-                        ' calls never enter this block.
-                        If campoMutex IsNot Nothing Then campoMutex = Nothing
                     End If
                 Catch ex As Exception
                     Using sw As New StringWriter()
