@@ -161,8 +161,9 @@ Public Class WindowMenuHerramientasContarPalabrasDialog
         Dim CaracteresSinEspacios As Integer = CaracteresConEspacios - mcArrCaracteresSinEspacios.Count
 
         ' LineCount depends on layout. The temporary TextBox from the String overload is never
-        ' shown, so WPF reports -1 for it.
+        ' shown, so WPF reports -1 for it, and its lines are then counted by their line breaks.
         Dim Lineas As Integer = paramTextoBoxParaAnalizar.LineCount
+        If Lineas < 0 Then Lineas = paramTextoBoxParaAnalizar.Text.Split(miArrDeFinDeLinea, StringSplitOptions.None).Length
 
         Dim Paginas As Integer
         Paginas = 0
