@@ -182,6 +182,8 @@ EventManager.RegisterRoutedEvent("ZBotonCancelarPulsado", RoutingStrategy.Bubble
     ''' Async Sub: every exception must be caught inside, because the caller cannot observe it.
     ''' </summary>
     Private Async Sub AccionCargarFicherosOriginalesTask()
+        ' This call's own load. A later call replaces the shared field, and this one then stops.
+        Dim estaCarga As CargaFicherosDelDirectorioCQSTask = Nothing
         Try
             ' Aceptar stays disabled during and after any reload until the new names are
             ' validated again.
@@ -199,21 +201,25 @@ EventManager.RegisterRoutedEvent("ZBotonCancelarPulsado", RoutingStrategy.Bubble
             Dim directorioDI As New DirectoryInfo(ControlOpenFolder.ZText)
             ColeccionOriginaFI = New OriginalColeccion
             ColeccionFicherosSeleccionados = New RenameColeccion
-            ' A fresh source is made for each run, so a token cancelled in an earlier run does
-            ' not cancel this one.
+            ' A load still running for an earlier folder text is cancelled. A fresh source is made
+            ' for each run, so a token cancelled in an earlier run does not cancel this one.
+            If ObjCargaFicherosDelDirectorio IsNot Nothing AndAlso ObjCargaFicherosDelDirectorio.IsBusy Then SourceCancellationToken.Cancel()
             SourceCancellationToken = New CancellationTokenSource
             TokenCancelacion = SourceCancellationToken.Token
             BotonCancelarCanEjecute = True
 
             ControlTextBoxInformesDelProceso.ZWriteEntryInfo(" Iniciando el proceso....  Espera")
             ObjCargaFicherosDelDirectorio = New CargaFicherosDelDirectorioCQSTask(directorioDI) With {.Progress = Progress, .TokenCancelacion = TokenCancelacion, .SeEscribeElLog = Me.SeEscribeElLog}
+            estaCarga = ObjCargaFicherosDelDirectorio
 
             ' ExecuteTrabajo runs on the thread pool. The outcome is read from the object's
             ' own TaskStatus property, not from the Task returned here.
             Dim resultadoCarga As CargaFicherosDelDirectorioCQSTask = Await Task.Run(Function()
-                                                                                         ObjCargaFicherosDelDirectorio.ExecuteTrabajo()
-                                                                                         Return ObjCargaFicherosDelDirectorio
+                                                                                         estaCarga.ExecuteTrabajo()
+                                                                                         Return estaCarga
                                                                                      End Function)
+            ' A later load has taken the shared fields and reports its own result.
+            If resultadoCarga IsNot ObjCargaFicherosDelDirectorio Then Exit Sub
 
             Select Case ObjCargaFicherosDelDirectorio.TaskStatus
                 Case TaskStatus.RanToCompletion
@@ -279,7 +285,8 @@ EventManager.RegisterRoutedEvent("ZBotonCancelarPulsado", RoutingStrategy.Bubble
             WpfLanzarNotepad.MostarTextoToNotePad(ex.Message)
             My.Application.WriteEntryError(ex.ToString)
         Finally
-            BotonCancelarCanEjecute = False
+            ' Cancelar stays enabled while a later load still runs.
+            If estaCarga Is ObjCargaFicherosDelDirectorio Then BotonCancelarCanEjecute = False
         End Try
     End Sub
 
