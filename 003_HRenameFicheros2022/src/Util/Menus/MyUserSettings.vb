@@ -83,13 +83,13 @@ Public Class MyUserSettings
     End Property
 
     <UserScopedSetting()>
-    <DefaultSettingValue("System.Windows.Media.Colors")>
+    <DefaultSettingValue("White")>
     <SettingsDescription("Valor de la propiedad [Background] del formulario ")>
-    Public Property WindowBackgroundColor As Colors
+    Public Property WindowBackgroundColor As Color
         Get
-            Return CType(Me("WindowBackgroundColor"), Colors)
+            Return CType(Me("WindowBackgroundColor"), Color)
         End Get
-        Set(value As Colors)
+        Set(value As Color)
             Me("WindowBackgroundColor") = value
         End Set
     End Property

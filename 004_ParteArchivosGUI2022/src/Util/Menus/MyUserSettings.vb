@@ -79,13 +79,13 @@ Namespace Util.Menus
         End Property
 
         <UserScopedSetting()>
-        <DefaultSettingValue("System.Windows.Media.Colors")>
+        <DefaultSettingValue("White")>
         <SettingsDescription("Valor de la propiedad [Background] del formulario ")>
-        Public Property WindowBackgroundColor As Windows.Media.Colors
+        Public Property WindowBackgroundColor As Windows.Media.Color
             Get
-                Return CType(Me("WindowBackgroundColor"), Windows.Media.Colors)
+                Return CType(Me("WindowBackgroundColor"), Windows.Media.Color)
             End Get
-            Set(value As Windows.Media.Colors)
+            Set(value As Windows.Media.Color)
                 Me("WindowBackgroundColor") = value
             End Set
         End Property
