@@ -117,14 +117,14 @@ Public Class Uc_Wpf_ColeccionUris2020
     End Function
 
     ''' <summary>
-    ''' Nothing or an empty collection leaves the current list untouched. Only a non-empty
-    ''' collection clears and reloads it. Use ZReset to empty the list.
+    ''' The list is cleared first, so Nothing or an empty collection leaves it empty, as in the
+    ''' authors list.
     ''' </summary>
     Public Sub ZFromVO(paramUnaUriVO_Coleccion As LayerModelo.UnaUriVO_Coleccion)
         Try
+            UcListBoxDatos.ZClear()
             If paramUnaUriVO_Coleccion IsNot Nothing Then
                 If paramUnaUriVO_Coleccion.Count > 0 Then
-                    UcListBoxDatos.ZClear()
                     For Each unUnaUriVO As LayerModelo.UnaUriVO In paramUnaUriVO_Coleccion
                         If unUnaUriVO.IsEmpty Then Continue For
                         UcListBoxDatos.ZAdd(unUnaUriVO)
