@@ -106,8 +106,10 @@ Public Class BuscarDirectoriosCqsTask : Inherits VariablesTaskBase : Implements 
     ''' Rellena una colección con todas las opciones de búsqueda existentes en un directorio a partir de una ruta inicial.
     ''' </summary>
     Protected Sub CargarDirectorios()
-        ' Neither the collection nor the counters are cleared here, so running the same instance
-        ' twice adds to the earlier results.
+        ' The collection and the counters are cleared here, so running the same instance twice
+        ' gives only the latest results, as in BuscarFicherosCqsTask.
+        ColeccionDirectoriosObservableDI.Clear()
+        ContadoresDirectorios.Clear()
         ResultadoValidacion = Controls.ValidationResult.ValidResult
         TaskStatus = System.Threading.Tasks.TaskStatus.WaitingForActivation
         IsBusy = True
