@@ -1,6 +1,7 @@
 Imports Dll_Wpf_UC_Libreria_2020.Util.Numeros
 Imports Dll_Wpf_UC_Libreria_2020.Util.Ficheros.Busquedas
 Imports Dll_Wpf_UC_Libreria_2020.Util.IO.Soap
+Imports Dll_Wpf_UC_Libreria_2020.LayerModelo
 
 Public Class UtilidadesTests
 
@@ -50,6 +51,32 @@ Public Class UtilidadesTests
             Assert.Throws(Of Runtime.Serialization.SerializationException)(Function() GuardarYLeer(New Specialized.StringCollection From {"a"}))
         Finally
             Fichero.Delete()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Guardar y Abrir un autor en XML: el autor vuelve tal cual; un fichero cortado no se da por leído.
+    ''' </summary>
+    <Fact>
+    Public Sub AutorGuardadoEnXmlSeLeeIgual()
+        Dim Fichero As String = System.IO.Path.GetTempFileName()
+        Try
+            Using Autor = UnAutorVO.Create(EnumTipoAutor.Colaborador, "Ana", "Empresa", UnaUriVO.Create("https://a.es"), UnaUriVO.Create("mailto:ana@a.es"), "Nota")
+                Autor.XMLSaveFile(Fichero)
+            End Using
+            Using Leido = UnAutorVO.CreateNew()
+                Leido.XMLOpenFile(Fichero)
+                Assert.Equal("Ana", Leido.Nombre)
+                Assert.Equal(EnumTipoAutor.Colaborador, Leido.TipoDeAutor)
+                Assert.Equal("https://a.es", Leido.WebPersonal.ZUriGenerada)
+            End Using
+            Dim Texto As String = System.IO.File.ReadAllText(Fichero)
+            System.IO.File.WriteAllText(Fichero, Texto.Substring(0, Texto.Length \ 2), System.Text.Encoding.Unicode)
+            Using Leido = UnAutorVO.CreateNew()
+                Assert.ThrowsAny(Of Exception)(Function() Leido.XMLOpenFile(Fichero))
+            End Using
+        Finally
+            System.IO.File.Delete(Fichero)
         End Try
     End Sub
 

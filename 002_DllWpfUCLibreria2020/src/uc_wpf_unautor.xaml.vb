@@ -72,7 +72,14 @@ Public Class Uc_Wpf_UnAutor
         ' The VO is disposed at End Using, after ZFromVO has read it. If the dialog leaves it
         ' empty, ZFromVO returns and the fields stay as they were.
         Using oAutor As UnAutorVO = UnAutorVO.CreateNew
-            oAutor.XMLOpenFileDialog
+            Try
+                oAutor.XMLOpenFileDialog
+            Catch ex As Exception
+                ' A file that cannot be read, such as malformed XML, leaves the fields as they were.
+                MessageBox.Show(ex.Message, "Abrir", MessageBoxButton.OK, MessageBoxImage.Error)
+                e.Handled = True
+                Return
+            End Try
             ZFromVO(oAutor)
         End Using
 

@@ -1071,10 +1071,10 @@ Public Class UnAutorVO
                 ' Cargar la información desde el archivo xml
                 cadenaConLasPropiedadesXML = iOFichero.ReadToEnd
             End Using
-            ' XMLFromCadena resets the author first and swallows malformed XML, so this can return
-            ' normally with the author left reset.
+            ' XMLFromCadena resets the author first and rethrows malformed XML, which is wrapped
+            ' below.
             Me.XMLFromCadena(cadenaConLasPropiedadesXML)
-            ' Returns the file text as read, whether or not it parsed.
+            ' Returns the file text as read.
             Return cadenaConLasPropiedadesXML
         Catch ex As IO.FileNotFoundException
             Using miSalida As New IO.StringWriter()
@@ -1398,7 +1398,7 @@ Public Class UnAutorVO
         End If
 
         ' Whitespace-only text is not treated as empty here. It reaches LoadXml, whose
-        ' XmlException is swallowed below, leaving the author reset.
+        ' XmlException is rethrown below, leaving the author reset.
         If (paramUnaCadenaXML.Length = 0) Then
             ' No se ha recibido nada útil
             ' Pero como el estado resultante es identico al inicial
@@ -1594,8 +1594,9 @@ Public Class UnAutorVO
             Next
 
         Catch ex As XmlException
-            ' Esto no debería de pasar si disponemos de XML's fiables.
-            ' Por ahora, ignoramos el fallo
+            ' Malformed XML is rethrown as is, as UnaUriVO does, so a caller never takes the reset
+            ' author for a loaded one.
+            Throw
 
         Catch ex As InvalidCastException
             ' Esto no debería de pasar si disponemos de XML's fiables.
