@@ -312,11 +312,13 @@ Partial Public Class Uc_Coloreador
         Using aProcessStartCqs As New LanzarLinkProcessStartCqs(aFileInfo.FullName)
             If aProcessStartCqs.CanExecute Then
                 aProcessStartCqs.Execute()
+                ' The browser may read the page long after this returns, so a page handed to it
+                ' stays in the temporary folder.
+                Exit Sub
             End If
         End Using
 
-        ' The browser loads the page asynchronously, so this pause gives it one second to read the
-        ' file before it is deleted; without it the browser may find no file.
+        ' Only a page that no browser was given gets here, and it is removed.
         System.Threading.Thread.Sleep(1000)
         aFileInfo.Delete()
         If aDirectorioCreado Then

@@ -186,11 +186,12 @@ Public NotInheritable Class WpfLanzarUnTextoToNavegador
                 ' The viewer starts only if the command says it can.
                 If lanzador.CanExecute Then
                     lanzador.Execute()
+                    ' The browser may read the page long after this returns, so a page handed to it
+                    ' stays in the temporary folder and is not deleted in Finally.
+                    fichTempHtml = Nothing
                 End If
             End Using
-            ' The page is deleted in Finally one more second later, so the browser has about two
-            ' seconds to load it; both waits block the calling thread, the UI thread when called
-            ' from WPF.
+            ' Both waits block the calling thread, the UI thread when called from WPF.
             Thread.Sleep(1000)
             Return New ValidationResult(True, String.Empty)
 
